@@ -1,0 +1,54 @@
+using System;
+using System.Collections;
+
+namespace DirectMessageController.Buffer
+{
+    /// <summary>
+    /// Shared int values keyed by instrument code. It is not synchronised.
+    /// </summary>
+    public static class ContractCollection
+    {
+        static Hashtable mobjContractCollection;
+        public static Hashtable GetDataCollectionInstance()
+        {
+            if (mobjContractCollection == null)
+            {
+                mobjContractCollection = new Hashtable();
+            }
+            return mobjContractCollection;
+        }
+
+        public static void AddValueInCollection(Int64 pintKey, int pobjValue)
+        {
+            if (mobjContractCollection != null)
+            {
+                if (mobjContractCollection.ContainsKey(pintKey))
+                {
+                    mobjContractCollection[pintKey] = pobjValue;
+                }
+                else
+                {
+                    mobjContractCollection.Add(pintKey, pobjValue);
+                }
+            }
+            else
+            {
+                mobjContractCollection = new Hashtable();
+                AddValueInCollection(pintKey, pobjValue);
+            }
+        }
+
+        /// <summary>
+        /// If the table was never created the result is 1. An unknown key in an existing table
+        /// gives null, and unboxing that to int throws NullReferenceException.
+        /// </summary>
+        public static int GetValueFromCollection(Int64 pintKey)
+        {
+            if (mobjContractCollection != null)
+            {
+                return (int)mobjContractCollection[pintKey];
+            }
+            return 1;
+        }
+    }
+}

@@ -12,7 +12,7 @@ Module Module1
                 For x = 0 To restoredirectories.Length - 1 Step 1
                     ' Compares only the folder name, case-insensitively, against the two kept
                     ' folders.
-                    If Not restoredirectories(x).Replace(currdirectory + "\", "").Trim.ToUpper = "ChartsData".ToUpper AndAlso Not restoredirectories(x).Replace(currdirectory + "\", "").Trim.ToUpper = "Downloads".ToUpper Then
+                    If Not restoredirectories(x).Replace(currdirectory + IO.Path.DirectorySeparatorChar, "").Trim.ToUpper = "ChartsData".ToUpper AndAlso Not restoredirectories(x).Replace(currdirectory + IO.Path.DirectorySeparatorChar, "").Trim.ToUpper = "Downloads".ToUpper Then
                         ' A failed folder is logged and the loop continues.
                         Try
                             System.IO.Directory.Delete(restoredirectories(x), True)

@@ -1,0 +1,10 @@
+using System;
+
+namespace Constants
+{
+	/// <summary>Market watch servlet names.</summary>
+	public class MarketwatchConstants
+	{
+		public const string URL_DELETE_ARBITRAGE_MARKET_WATCH_TOKENS = "DeleteArbitrageMarketWatchTokens";
+	}
+}

@@ -43,6 +43,8 @@ Public MustInherit Class SecurityBase
 
     Public Property Field4 As String Implements IScript.Field4
 
+    Public Property Series As String
+
     ''' <summary>
     ''' MemberwiseClone is shallow. All members shown are value types or strings, so the copy holds
     ''' independent values, but any reference fields added in a subclass stay shared.

@@ -16,7 +16,7 @@ Public Class BackOffice
     Private mstrSubUserDetail As String = ""
     Private mstrSubUserParticipantCode As String = ""
 
-    Public Property LoginDetails As Object
+    Public Property LoginDetails As Utilities.UtilitiesHelper.UtilityLoginDetails
     Public Property CurrentDMA_Broker As String
     Public Property ShowAccountPrefix As Boolean
     Public Property SearchInstitutionalClientsOnly As Boolean

@@ -178,6 +178,15 @@ Public Class ContractSelector
         mstrMarketId = pstrMarketId
     End Sub
 
+    ''' <summary>Sets CurrentToken to the token of the contract the fields name (0 when none).</summary>
+    Public Sub PopulateCurrentToken()
+        Dim objScript As Utilities.UtilitiesHelper.UtilityScript = Utilities.UtilitiesHelper.UtilityScript.GetInstance
+        Dim objContract As Utilities.IScript = objScript.GetScript(CInt(Val(mstrExchangeId)), CInt(Val(mstrMarketId)), Symbol, InstrumentName, _
+            objScript.GetLongExpiryDateForScript(mstrExchangeId, ExpiryDate, mstrMarketId), _
+            Utilities.UtilitiesHelper.UtilityScript.GetActualStrikePrice(DisplayStrikePrice, mstrMarketId), OptionType)
+        If objContract Is Nothing Then CurrentToken = 0 Else CurrentToken = objContract.Token
+    End Sub
+
     Public Sub SetFocusToSymbol()
         txtSymbol.Focus()
     End Sub

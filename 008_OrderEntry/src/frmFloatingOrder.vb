@@ -239,6 +239,21 @@ Public Class frmFloatingOrder
 
     End Sub
 
+    ' The window has no caption bar to drag by: a press anywhere on it starts dragging, and the
+    ' window follows the pointer, keeping the point pressed under it, until the button is released.
+    Private Sub frmFloatingOrder_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        mblnClick = True
+        mouse_offset = New Point(-e.X, -e.Y)
+    End Sub
+
+    Private Sub frmFloatingOrder_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        If mblnClick AndAlso e.Button = MouseButtons.Left Then
+            newLocation = Control.MousePosition
+            newLocation.Offset(mouse_offset.X, mouse_offset.Y)
+            Me.Location = newLocation
+        End If
+    End Sub
+
     Private Sub frmFloatingOrder_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseUp
         mblnClick = False
 

@@ -2,7 +2,7 @@ Namespace Infrastructure
 
     ''' <summary>
     ''' The application log. Each line is appended, with its time, to FrontEnd.log in the Logs folder
-    ''' beside the program; a failure to write is swallowed so that logging never stops a screen.
+    ''' beside the program (beside this assembly); a failure to write is swallowed so that logging never stops a screen.
     ''' </summary>
     Public Module Logger
 
@@ -10,7 +10,7 @@ Namespace Infrastructure
 
         Public ReadOnly Property LogFilePath() As String
             Get
-                Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Logs", "FrontEnd.log")
+                Return Path.Combine(Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location), "Logs", "FrontEnd.log")
             End Get
         End Property
 

@@ -6,7 +6,7 @@ Namespace UtilitiesHelper
 
     ''' <summary>
     ''' The contract master: every security and contract the front end trades, read once from
-    ''' ContractMaster.txt beside the program. The file is tab-separated; its first line names the
+    ''' ContractMaster.txt beside the program (beside this assembly). The file is tab-separated; its first line names the
     ''' columns. Column Class names the type of a row (BSESecurity, NSESecurity, BSEContract,
     ''' NSEContract, NSECurrencyContract, NCDEXContract, NMCEContract, SLBContract); every other
     ''' column is the property of that name, filled through reflection since the types have private
@@ -27,7 +27,7 @@ Namespace UtilitiesHelper
         Public Shared ReadOnly Property GetInstance() As UtilityScript
             Get
                 If mobjInstance Is Nothing Then
-                    mobjInstance = New UtilityScript(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, CONTRACT_MASTER_FILE))
+                    mobjInstance = New UtilityScript(Path.Combine(Path.GetDirectoryName(GetType(UtilityScript).Assembly.Location), CONTRACT_MASTER_FILE))
                 End If
                 Return mobjInstance
             End Get

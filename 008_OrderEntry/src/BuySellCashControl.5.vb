@@ -508,7 +508,7 @@ Partial Public Class BuySellCashControl
     ''' In state 2 the order has already been validated and is waiting for confirmation, so it is
     ''' not validated again.
     ''' </summary>
-    Public Function ValidateArbitrageOrder() As Boolean
+    Public Function ValidateArbitrageOrder() As Boolean Implements IBuySellControl.ValidateArbitrageOrder
         If mobjOrderEntry.OrderEntryState = 2 Then
             Return True
         Else

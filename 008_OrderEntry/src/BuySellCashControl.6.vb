@@ -10,7 +10,16 @@ Partial Public Class BuySellCashControl
     Implements IBuySellControl
 
 
-    Private Declare Function Putfocus Lib "user32" Alias "SetFocus" (ByVal hwnd As IntPtr) As IntPtr
+    ' Win32 SetFocus is not to be had off Windows (EntryPointNotFoundException or
+    ' DllNotFoundException): focus then stays where it is and the caller goes on.
+    Private Function Putfocus(ByVal hwnd As IntPtr) As IntPtr
+        Try
+            Return SetFocus(hwnd)
+        Catch ex As EntryPointNotFoundException
+        Catch ex As DllNotFoundException
+        End Try
+        Return IntPtr.Zero
+    End Function
 
 #Region "Exchange Selected Event Handlers"
 
@@ -479,7 +488,7 @@ L1:     'Bringing control here to save code repeatition
 
 #End Region
 
-    Public Sub ReceiveBackOfficeIdChange(ByVal pstrBackOfficeId As String)
+    Public Sub ReceiveBackOfficeIdChange(ByVal pstrBackOfficeId As String) Implements IBuySellControl.ReceiveBackOfficeIdChange
         ' An incoming ID is ignored while mblnBackOfficeIDChanged is set. It is applied only when
         ' it differs from the current sub-user ID.
         If mblnBackOfficeIDChanged = False Then

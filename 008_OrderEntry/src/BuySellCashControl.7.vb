@@ -148,7 +148,7 @@ Partial Public Class BuySellCashControl
 #End Region
 
 #Region "Declaration"
-    Private Delegate Sub IVRS_UserChangedEventHandler(ByVal pstrUserLoginID As String)
+    Public Delegate Sub IVRS_UserChangedEventHandler(ByVal pstrUserLoginID As String)
 #End Region
 
 #Region "Handling the back office id changed event"
@@ -195,7 +195,7 @@ Partial Public Class BuySellCashControl
     ''' Setting the text fires txtVolume_TextChanged, so in arbitrage mode a received quantity is
     ''' raised again as QuantityChanged.
     ''' </summary>
-    Public Sub ReceiveQuantityChange(ByVal pstrQuantity As String)
+    Public Sub ReceiveQuantityChange(ByVal pstrQuantity As String) Implements IBuySellControl.ReceiveQuantityChange
         txtVolume.Text = pstrQuantity
     End Sub
 

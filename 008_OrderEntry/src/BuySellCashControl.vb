@@ -185,7 +185,7 @@ Partial Public Class BuySellCashControl
     ''' Win32 SetFocus under another name. It returns the handle that held focus before, or zero on
     ''' failure. The Ansi marking has no effect because only a handle is passed.
     ''' </summary>
-    Private Declare Ansi Function Putfocus Lib "user32" Alias "SetFocus" (ByVal hwnd As IntPtr) As IntPtr
+    Private Declare Ansi Function SetFocus Lib "user32" (ByVal hwnd As IntPtr) As IntPtr
 
     Private Shared lstrIVRS_UserLoginId As String = ""
     ''' <summary>

@@ -422,7 +422,6 @@ Partial Public Class BuySellFuturesControl
         End If
     End Sub
 
-    Public Shared Property RETAIN_CLIENT As Boolean
     Private Sub txtTriggerPrice_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles txtTriggerPrice.KeyPress
         'Trigger price must be smaller than 4 digit
         If (gobjUtilityEMS.GetExchangeId(mobjOrderEntry.Exchange) = EX_BSE_VALUE OrElse gobjUtilityEMS.GetExchangeId(mobjOrderEntry.Exchange) = gobjUtilityEMS.GetExchangeId(EX_USE)) _

@@ -10,7 +10,7 @@ Partial Public Class BuySellFuturesControl
 
 #Region "Class Variables"
     Delegate Sub ReturnOrderValuesEventHandler(ByVal pstrValues As String())
-    Private Delegate Sub IVRS_UserChangedEventHandler(ByVal pstrUserLoginID As String)
+    Public Delegate Sub IVRS_UserChangedEventHandler(ByVal pstrUserLoginID As String)
     Public Delegate Sub SaveArbitrageOrderEventHandler(ByVal KeyPressed As System.Windows.Forms.Keys)
     Public Delegate Sub SetFocusToOrderBookEventHandler()
 

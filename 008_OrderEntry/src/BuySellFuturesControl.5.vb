@@ -448,7 +448,7 @@ Partial Public Class BuySellFuturesControl
     ''' Add and Copy reload script details and may apply the default exchange, while Modify keeps
     ''' the order's exchange. There is no Return, so the result is always False.
     ''' </summary>
-    Public Function InitializeControl() As Boolean Implements IBuySellControl.InitializeControl
+    Public Function InitializeControl() As Boolean
 
         ClearControls()
 
@@ -498,7 +498,7 @@ Partial Public Class BuySellFuturesControl
     End Sub
 
 
-    Public Function AddOrder(ByVal pobjDerivativesOrderInfo As DerivativesOrderInfo, ByRef pstrErrorMessage As String, Optional ByVal pblnPrcNQty As Boolean = False) As Boolean Implements IBuySellControl.AddOrder
+    Public Function AddOrder(ByVal pobjDerivativesOrderInfo As DerivativesOrderInfo, ByRef pstrErrorMessage As String, Optional ByVal pblnPrcNQty As Boolean = False) As Boolean
 
         Try
 
@@ -554,7 +554,7 @@ Partial Public Class BuySellFuturesControl
 
     End Function
 
-    Public Function AddArbitrageOrder(ByVal pobjDerivativesOrderInfo As DerivativesOrderInfo, ByRef pstrErrorMessage As String) As Boolean Implements IBuySellControl.AddArbitrageOrder
+    Public Function AddArbitrageOrder(ByVal pobjDerivativesOrderInfo As DerivativesOrderInfo, ByRef pstrErrorMessage As String) As Boolean
 
         Try
 

@@ -151,7 +151,16 @@ Partial Public Class BuySellFuturesControl
     ''' Binds to the Win32 SetFocus call; it takes a window handle and returns the handle that
     ''' had focus before.
     ''' </summary>
-    Private Declare Function Putfocus Lib "user32" Alias "SetFocus" (ByVal hwnd As IntPtr) As IntPtr
+    ' Win32 SetFocus is not to be had off Windows (EntryPointNotFoundException or
+    ' DllNotFoundException): focus then stays where it is and the caller goes on.
+    Private Function Putfocus(ByVal hwnd As IntPtr) As IntPtr
+        Try
+            Return SetFocus(hwnd)
+        Catch ex As EntryPointNotFoundException
+        Catch ex As DllNotFoundException
+        End Try
+        Return IntPtr.Zero
+    End Function
     Private mblnLoadedFirst As Boolean = True
 #End Region
 

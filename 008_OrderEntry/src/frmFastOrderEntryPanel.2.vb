@@ -23,7 +23,6 @@ Partial Public Class frmFastOrderEntryPanel
     Dim pstrTriggerPrice As String, pintBookType As Integer
     Dim pdblLtp As Double, pdblBidPrice As Double, pdblOfferPrice As Double
     Private IsSpreadContract As Boolean = False
-    Private Property IsEquityOrder As Boolean
 
     'Order Message
 

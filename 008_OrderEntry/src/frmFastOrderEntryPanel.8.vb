@@ -286,6 +286,11 @@ Partial Public Class frmFastOrderEntryPanel
 
     End Sub
 
+    ' The panel is kept for reuse: closing only hides it.
+    Private Sub CloseForm()
+        Me.Visible = False
+    End Sub
+
     ''' <summary>
     ''' Each keystroke starts out rejected and is let through only if it is allowed. Keys already
     ''' handled by an earlier handler are left alone. On spread contracts in INDIAINX commodities, a

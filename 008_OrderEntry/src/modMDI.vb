@@ -113,7 +113,7 @@ Public Module modMDI
         gobjUtilityLoginDetails.UserLoginId = Setting(lobjSettings, "LoginId")
         gobjUtilityLoginDetails.LoginKeyValue = Setting(lobjSettings, "LoginKey")
         gobjUtilityLoginDetails.UserType = Setting(lobjSettings, "UserType")
-        gstrTransactionPwd = Setting(lobjSettings, "TransactionPassword")
+        gstrUserTransactionPwd = Setting(lobjSettings, "TransactionPassword")
 
         gobjUtilityEMS = UtilityEMS.GetInstance
         InitializeEMS(Setting(lobjSettings, "ExchangeMarketSegments"))

@@ -1,0 +1,62 @@
+Imports Utilities
+Imports Utilities.UtilitiesHelper
+''' <summary>
+''' Order entry from the main window: the Orders menu (Buy F1, Sell F2 for equity; Shift+F1,
+''' Shift+F2 for derivatives) opens the floating order window with a ticket in which the contract is
+''' chosen.
+''' </summary>
+Partial Public Class frmMDI
+
+    Private mfrmFloatingOrder As frmFloatingOrder
+
+    Private Sub AddOrdersMenu(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        Dim lmnuOrders As New ToolStripMenuItem("&Orders")
+        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Buy", Nothing, Sub() OpenOrderWindow(New CashOrderInfo(), Constants.General.BUY), Keys.F1))
+        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Sell", Nothing, Sub() OpenOrderWindow(New CashOrderInfo(), Constants.General.SELL), Keys.F2))
+        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Derivatives Buy", Nothing, Sub() OpenOrderWindow(New DerivativesOrderInfo(), Constants.General.BUY), Keys.Shift Or Keys.F1))
+        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("D&erivatives Sell", Nothing, Sub() OpenOrderWindow(New DerivativesOrderInfo(), Constants.General.SELL), Keys.Shift Or Keys.F2))
+        mnuMain.Items.Add(lmnuOrders)
+    End Sub
+
+    ''' <summary>Shows the floating order window with a new order of the given side.</summary>
+    Public Function OpenOrderWindow(ByVal pobjOrder As OrderInfo, ByVal pstrBuySellIndicator As String) As frmFloatingOrder
+        If mfrmFloatingOrder Is Nothing OrElse mfrmFloatingOrder.IsDisposed Then
+            mfrmFloatingOrder = New frmFloatingOrder()
+            mfrmFloatingOrder.SetMaxScreenBounds = Me.ClientSize.Width
+            mfrmFloatingOrder.Owner = Me
+        End If
+        pobjOrder.BuySellIndicator = pstrBuySellIndicator
+        mfrmFloatingOrder.Addorder(New ArrayList() From {pobjOrder})
+        Return mfrmFloatingOrder
+    End Function
+
+    ''' <summary>
+    ''' The orders for a script key (id^exchange^market) of the contract master: one order, a sell
+    ''' when pintOrderCount is 2, else a buy.
+    ''' </summary>
+    Public Function GetCurrentlySelectedScript(ByVal pstrKey As String, ByVal pintOrderCount As Integer, ByVal pintLegId As Integer, ByVal pblnBulk As Boolean, ByVal pstrMWKey As String, ByVal pblnFromMW As Boolean) As ArrayList
+        Dim lstrKey() As String = pstrKey.Split("^"c)
+        Dim lobjContract As ContractBase = TryCast(gobjUtilityScript.GetScript(CInt(lstrKey(1)), CLng(lstrKey(0)), CInt(lstrKey(2))), ContractBase)
+        If lobjContract Is Nothing Then Return Nothing
+        Dim lobjOrder As New DerivativesOrderInfo()
+        lobjOrder.Exchange = lstrKey(1)
+        lobjOrder.Market = lstrKey(2)
+        lobjOrder.Token = lobjContract.Token
+        lobjOrder.ContractInfo = lobjContract
+        lobjOrder.InstrumentName = lobjContract.InstrumentName
+        lobjOrder.Symbol = lobjContract.Symbol
+        lobjOrder.ExpiryDate = lobjContract.DisplayExpiryDate
+        lobjOrder.StrikePrice = If(lobjContract.StrikePrice = 0, "-1", lobjContract.DisplayStrikePrice.ToString())
+        lobjOrder.OptionType = lobjContract.OptionType
+        lobjOrder.BuySellIndicator = If(pintOrderCount = 2, Constants.General.SELL, Constants.General.BUY)
+        Return New ArrayList() From {lobjOrder}
+    End Function
+
+    ''' <summary>The last traded price of a script (LDB's price cache), 0 when none has come.</summary>
+    Public Function getLTPForProtectionPercn(ByVal pstrToken As String, ByVal pstrExchange As String, ByVal pstrMarket As String, ByVal pstrLegId As String) As Double
+        Dim lstrKey As String = pstrToken & "-" & gobjUtilityEMS.GetExchangeId(pstrExchange) & "-" & gobjUtilityEMS.GetMarketId(pstrMarket, "")
+        If LDB.CurrentMarketByPrice.mobjLTPDataHash.ContainsKey(lstrKey) Then Return CDbl(LDB.CurrentMarketByPrice.mobjLTPDataHash(lstrKey).LTP)
+        Return 0
+    End Function
+
+End Class

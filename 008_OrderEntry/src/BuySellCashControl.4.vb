@@ -537,7 +537,7 @@ Partial Public Class BuySellCashControl
 
         mblnLoadingComplete = True
     End Sub
-    Private Sub SetFocusOnPrice()
+    Private Sub SetFocusOnPrice() Handles txtPrice.GotFocus
         txtPrice.SelectAll()
     End Sub
 

@@ -42,6 +42,8 @@ namespace ServletServer
         {
             Servlets = new Dictionary<string, Func<ServletRequest, IEnumerable<string[]>>>
             {
+                { Constants.OrderConstants.URL_ADD_ORDER, AddOrder },
+                { Constants.OrderConstants.URL_EDIT_ORDER, EditOrder },
             };
             mobjListener.Prefixes.Add(url);
         }

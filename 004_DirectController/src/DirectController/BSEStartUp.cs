@@ -171,6 +171,32 @@ namespace DirectController
 
                         }
                         break;
+                    case "SensexBCast":
+                        ConciseIndicesMessageBean conciseIndicesMessage = new ConciseIndicesMessageBean();
+                        conciseIndicesMessage.FillMessage(args.objMessage, args.objMessageType);
+                        List<string> listIndex = modMain.gobjBSEINXDirectController.GetDataCollection.GetClientCollectionForConciseIndex69((int)conciseIndicesMessage.INDEXCODE);
+                        if (listIndex.Count > 0)
+                        {
+                            ClientData clientData = new ClientData();
+                            clientData.objClientList = listIndex;
+                            clientData.strData = conciseIndicesMessage.GetMessage();
+                            modMain.gobjClientHandler.Enqueue(clientData);
+                        }
+
+                        if (modMain.gobjBSEINXDirectController.GetDataCollection.GetIndexBCast)
+                        {
+                            IndicesMessageBean indicesMessage = new IndicesMessageBean();
+                            indicesMessage.FillMessage(args.objMessage, args.objMessageType);
+                            List<string> listAllClient = modMain.gobjBSEINXDirectController.GetDataCollection.GetAllClient();
+                            if (listAllClient.Count > 0)
+                            {
+                                ClientData clientData = new ClientData();
+                                clientData.objClientList = listAllClient;
+                                clientData.strData = indicesMessage.GetMessage();
+                                modMain.gobjClientHandler.Enqueue(clientData);
+                            }
+                        }
+                        break;
 
                     default:
                         WriteLogToLogFile("BSEINXDirectController - Unhandled Code :: " + args.objMessageType.Name.ToString());

@@ -11,10 +11,10 @@ Partial Public Class frmMDI
 
     Private Sub AddOrdersMenu(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Dim lmnuOrders As New ToolStripMenuItem("&Orders")
-        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Buy", Nothing, Sub() OpenOrderWindow(New CashOrderInfo(), Constants.General.BUY), Keys.F1))
-        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Sell", Nothing, Sub() OpenOrderWindow(New CashOrderInfo(), Constants.General.SELL), Keys.F2))
-        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Derivatives Buy", Nothing, Sub() OpenOrderWindow(New DerivativesOrderInfo(), Constants.General.BUY), Keys.Shift Or Keys.F1))
-        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("D&erivatives Sell", Nothing, Sub() OpenOrderWindow(New DerivativesOrderInfo(), Constants.General.SELL), Keys.Shift Or Keys.F2))
+        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Buy", Nothing, Sub() OpenOrderWindow(New CashOrderInfo() With {.Market = Constants.General.MKT_EQUITY}, Constants.General.BUY), Keys.F1))
+        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Sell", Nothing, Sub() OpenOrderWindow(New CashOrderInfo() With {.Market = Constants.General.MKT_EQUITY}, Constants.General.SELL), Keys.F2))
+        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Derivatives Buy", Nothing, Sub() OpenOrderWindow(New DerivativesOrderInfo() With {.Market = Constants.General.MKT_DERIVATIVE}, Constants.General.BUY), Keys.Shift Or Keys.F1))
+        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("D&erivatives Sell", Nothing, Sub() OpenOrderWindow(New DerivativesOrderInfo() With {.Market = Constants.General.MKT_DERIVATIVE}, Constants.General.SELL), Keys.Shift Or Keys.F2))
         mnuMain.Items.Add(lmnuOrders)
     End Sub
 

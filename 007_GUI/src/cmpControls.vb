@@ -169,6 +169,10 @@ Public Class cmpTabPage
     Public Sub New()
     End Sub
 
+    Public Sub New(ByVal container As IContainer)
+        container.Add(Me)
+    End Sub
+
     Public Property MyText As String
         Get
             Return Text
@@ -221,6 +225,17 @@ Public Class cmpForm
     ''' <summary>The logical caption (tab header, message title), apart from Text.</summary>
     Public Property MyText As String
     Public Property IS_OpenInTab As Boolean
-    Public Property IS_DockObjReq As Boolean
     Public Property SkipForeColorOverride As Boolean
+    ''' <summary>The form's docking manager, there once IS_DockObjReq is set.</summary>
+    Protected dockmanger As DockingManager
+
+    Public Property IS_DockObjReq As Boolean
+        Get
+            Return dockmanger IsNot Nothing
+        End Get
+        Set(ByVal value As Boolean)
+            If value AndAlso dockmanger Is Nothing Then dockmanger = New DockingManager
+            If Not value Then dockmanger = Nothing
+        End Set
+    End Property
 End Class

@@ -42,6 +42,8 @@ namespace ServletServer
         {
             Servlets = new Dictionary<string, Func<ServletRequest, IEnumerable<string[]>>>
             {
+                { Constants.AFXContractBean.SERVLET_NAME_AFX_CONTRACTS_SEARCH, AFXContractsSearch },
+                { Constants.AFXContractBean.SERVLET_NAME_GET_AFX_CONTRACT_DETAILS, ListAFXContracts },
             };
             mobjListener.Prefixes.Add(url);
         }

@@ -1,0 +1,92 @@
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports DataForStocks
+Imports Search
+Imports ServletServer
+Imports Xunit
+
+Public Class ContractSearchTests
+
+    ''' <summary>A control of the form (its Friend WithEvents fields).</summary>
+    Private Shared Function Ctl(Of T)(ByVal pobjForm As Object, ByVal pstrName As String) As T
+        Return CType(pobjForm.GetType().GetProperty(pstrName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(pobjForm), T)
+    End Function
+
+    Private Shared Function StartServer() As Server
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim url = "http://127.0.0.1:" & CType(listener.LocalEndpoint, IPEndPoint).Port & "/"
+        listener.Stop()
+        Dim server As New Server(url)
+        server.Start()
+        GetDataForStocks.GetInstance.ConnectionParameters.ServletServerURL = url
+        Return server
+    End Function
+
+    ''' <summary>Closes the message box the click opens and returns its text.</summary>
+    Private Shared Function MessageOf(ByVal pobjClick As Action) As String
+        Dim strMessage As String = Nothing
+        Dim objTimer As New Timer With {.Interval = 100}
+        AddHandler objTimer.Tick, Sub()
+                                      For Each objForm As Form In Application.OpenForms
+                                          Dim objText = objForm.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+                                          If objText IsNot Nothing Then
+                                              strMessage = CStr(objText.GetValue(objForm))
+                                              objTimer.Stop()
+                                              objForm.Close()
+                                              Exit For
+                                          End If
+                                      Next
+                                  End Sub
+        objTimer.Start()
+        pobjClick()
+        objTimer.Dispose()
+        Return strMessage
+    End Function
+
+    <Fact>
+    Public Sub FindListsTheContractsOfTheCodeTypedAndADoubleClickFillsTheContractsDetails()
+        Dim server = StartServer()
+        Dim objForm As New frmContractAFX
+        Try
+            objForm.Show()
+            Dim txtSymbol = Ctl(Of GUI.AutoCompleteTextBox)(objForm, "txtSymbol")
+            Assert.Contains("ABCITP", txtSymbol.Choices)
+
+            txtSymbol.Text = "ABCITP"
+            Ctl(Of Button)(objForm, "btnFind").PerformClick()
+            Dim lstContract = Ctl(Of ListView)(objForm, "lstContract")
+            Dim objItem = Assert.IsType(Of ContractItem)(Assert.Single(lstContract.Items.Cast(Of ListViewItem)))
+            Assert.Equal(870001L, objItem.Id)
+            Assert.Equal("ABC ITP", objItem.SubItems(1).Text)
+            Assert.Equal("ABCITP", server.Received(0)("Symbol"))
+
+            objItem.Selected = True
+            GetType(ListView).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lstContract, {EventArgs.Empty})
+            Assert.Equal("870001", server.Received(1)(Constants.AFXContractBean.f_Id))
+            Assert.Equal("870001", Ctl(Of TextBox)(objForm, "txtBINXToken").Text)
+            Assert.Equal("ITPINS", Ctl(Of TextBox)(objForm, "txtBINXInstrumentName").Text)
+            Assert.Equal("1000", Ctl(Of TextBox)(objForm, "txtBINXTradableLot").Text)
+        Finally
+            objForm.Close()
+            server.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FindWithNoContractCodeIsRefusedWithItsMessageAndAskNothingOfTheServer()
+        Dim server = StartServer()
+        Dim objForm As New frmContractAFX
+        Try
+            objForm.Show()
+            Ctl(Of GUI.AutoCompleteTextBox)(objForm, "txtSymbol").Text = ""
+            Assert.Equal("Please enter the Symbol", MessageOf(Sub() Ctl(Of Button)(objForm, "btnFind").PerformClick()))
+            Assert.Empty(server.Received)
+        Finally
+            objForm.Close()
+            server.Stop()
+        End Try
+    End Sub
+
+End Class

@@ -218,7 +218,7 @@ Public Module modMDI
     Public Function GetMBPMessageString(ByVal penmCalledFrom As MBPMessageCalledFrom, ByVal pblnOpen As Boolean, ByVal pstrKey As String) As String
         Dim lstrParts() As String = pstrKey.Split(New String() {"||"}, StringSplitOptions.None)
         Dim lstrToken As String = lstrParts(1)
-        Dim lstrScript As String = lstrToken & "^" & gobjUtilityEMS.GetExchangeId(lstrParts(2)) & "^" & lstrParts(0) & "^" & lstrToken & "^X"
+        Dim lstrScript As String = lstrToken & "^" & gobjUtilityEMS.GetExchangeId(lstrParts(2)) & "^" & lstrParts(0) & "^" & lstrToken & "^0"
         Return If(pblnOpen, "OPENMBP", "CLOSEMBP") & "|" & gobjUtilityLoginDetails.UserId & "|" & gobjUtilityLoginDetails.LoginKeyValue & "|" & lstrScript
     End Function
 

@@ -23,13 +23,15 @@ Partial Class frmMDI
         Me.mnuMain = New System.Windows.Forms.MenuStrip()
         Me.mnuSettings = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuMulticastSettings = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuSearch = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuContractAFX = New System.Windows.Forms.ToolStripMenuItem()
         Me.txtBroadcast = New GUI.cmpTextbox(Me.components)
         Me.mnuMain.SuspendLayout()
         Me.SuspendLayout()
         '
         'mnuMain
         '
-        Me.mnuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuSettings})
+        Me.mnuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuSettings, Me.mnuSearch})
         Me.mnuMain.Name = "mnuMain"
         '
         'mnuSettings
@@ -42,6 +44,17 @@ Partial Class frmMDI
         '
         Me.mnuMulticastSettings.Name = "mnuMulticastSettings"
         Me.mnuMulticastSettings.Text = "&Multicast Settings"
+        '
+        'mnuSearch
+        '
+        Me.mnuSearch.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuContractAFX})
+        Me.mnuSearch.Name = "mnuSearch"
+        Me.mnuSearch.Text = "Sea&rch"
+        '
+        'mnuContractAFX
+        '
+        Me.mnuContractAFX.Name = "mnuContractAFX"
+        Me.mnuContractAFX.Text = "&IIBX Contracts"
         '
         'txtBroadcast
         '
@@ -69,5 +82,7 @@ Partial Class frmMDI
     Friend WithEvents mnuMain As System.Windows.Forms.MenuStrip
     Friend WithEvents mnuSettings As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuMulticastSettings As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSearch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuContractAFX As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents txtBroadcast As GUI.cmpTextbox
 End Class

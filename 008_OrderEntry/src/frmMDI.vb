@@ -63,4 +63,10 @@ Public Class frmMDI
         lfrmSettings.Dispose()
     End Sub
 
+    Private Sub mnuContractAFX_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuContractAFX.Click
+        Dim lfrmContractAFX As New Search.frmContractAFX()
+        lfrmContractAFX.MdiParent = Me
+        lfrmContractAFX.Show()
+    End Sub
+
 End Class

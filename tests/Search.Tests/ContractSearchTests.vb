@@ -48,9 +48,12 @@ Public Class ContractSearchTests
     <Fact>
     Public Sub FindListsTheContractsOfTheCodeTypedAndADoubleClickFillsTheContractsDetails()
         Dim server = StartServer()
-        Dim objForm As New frmContractAFX
+        Dim objMDI As New OrderEntry.frmMDI
         Try
-            objForm.Show()
+            objMDI.Show()
+            Dim mnuSearch = CType(objMDI.MainMenuStrip.Items("mnuSearch"), ToolStripMenuItem)
+            mnuSearch.DropDownItems("mnuContractAFX").PerformClick()
+            Dim objForm = objMDI.MdiChildren.OfType(Of frmContractAFX).Single()
             Dim txtSymbol = Ctl(Of GUI.AutoCompleteTextBox)(objForm, "txtSymbol")
             Assert.Contains("ABCITP", txtSymbol.Choices)
 
@@ -69,7 +72,7 @@ Public Class ContractSearchTests
             Assert.Equal("ITPINS", Ctl(Of TextBox)(objForm, "txtBINXInstrumentName").Text)
             Assert.Equal("1000", Ctl(Of TextBox)(objForm, "txtBINXTradableLot").Text)
         Finally
-            objForm.Close()
+            objMDI.Close()
             server.Stop()
         End Try
     End Sub

@@ -23,6 +23,12 @@ Public Module modMDI
     ''' lines add their handlers.
     ''' </summary>
     Public gobjDirectControllerSocket As ClientSocket
+    ''' <summary>
+    ''' The user's local SQL Server transaction database, opened at start in LDB mode (gblnLDBSelf or
+    ''' gblnLDBAll), where each 61 line's last traded price is kept (LDB.CurrentMarketByPrice).
+    ''' </summary>
+    Public gobjLDBConnection As System.Data.SqlClient.SqlConnection
+    Private mobjCurrentMarketByPrice As New LDB.CurrentMarketByPrice()
     ''' <summary>The order socket. Nothing in the settings names an order server, so it stays unconnected and orders take HTTP.</summary>
     Public gobjInteractiveSocket As New ClientSocket()
     ''' <summary>Open popup windows by form name; gstrActivePopupWin names the one in front.</summary>
@@ -129,12 +135,23 @@ Public Module modMDI
         End If
 
         gobjDirectControllerSocket = New ClientSocket()
+        If gblnLDBSelf OrElse gblnLDBAll Then
+            LDB.CurrentMarketByPrice.mstrAppPath = Application.StartupPath
+            LDB.CurrentMarketByPrice.OpenTable(gobjLDBConnection, gobjUtilityLoginDetails.UserId, True)
+            AddHandler gobjDirectControllerSocket.MessageReceived, AddressOf SaveLTP
+        End If
         If gobjDirectControllerSocket.Connect(Setting(lobjSettings, "DirectControllerIP"), CInt(Setting(lobjSettings, "DirectControllerPort"))) Then
             gobjDirectControllerSocket.send("CONNECT|" & gobjUtilityLoginDetails.UserId & "|" & gobjUtilityLoginDetails.LoginKeyValue, True)
         End If
 
         gfrmMDIMain = New frmMDI()
         gfrmMDIMain.Text = gstrMyTitle & " - " & gobjUtilityLoginDetails.UserLoginId
+    End Sub
+
+    ''' <summary>Keeps the last traded price of each 61 line DirectController sends (LDB mode).</summary>
+    Private Sub SaveLTP(ByVal pstrMessage As String)
+        Dim lstrFields() As String = pstrMessage.Split("|"c)
+        If lstrFields(0) = "61" Then mobjCurrentMarketByPrice.SaveLTP_FromBroadCast(gobjLDBConnection, gobjUtilityLoginDetails.UserId, lstrFields)
     End Sub
 
     Private Function Setting(ByVal pobjSettings As KeyValueConfigurationCollection, ByVal pstrKey As String) As String

@@ -56,7 +56,8 @@ Namespace UtilitiesHelper
             End Try
         End Sub
 
-        Private Function GetScripts(ByVal pintExchangeId As Integer, ByVal pintMarketId As Integer) As IEnumerable(Of IScript)
+        ''' <summary>The scripts of an exchange and market (the contract picker lists them).</summary>
+        Public Function GetScripts(ByVal pintExchangeId As Integer, ByVal pintMarketId As Integer) As IEnumerable(Of IScript)
             Return mlstScripts.Where(Function(s) s.ExchangeId = pintExchangeId AndAlso s.MarketId = pintMarketId)
         End Function
 

@@ -12,7 +12,7 @@ using System.Diagnostics;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using Utilities;
-using GetDataForStocks;
+using DataForStocks;
 using Microsoft.VisualBasic.CompilerServices;
 
 namespace Chart

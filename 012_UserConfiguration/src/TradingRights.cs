@@ -8,7 +8,7 @@ using Utilities;
 using Infrastructure;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
-using static Utilities.UtilitiesHelper;
+using Utilities.UtilitiesHelper;
 
 namespace UserConfiguration
 {

@@ -3,7 +3,7 @@
 ''' and option type of the exchange and market set with SetExchangeMarket. A change of the expiry date
 ''' raises ExpiryDateValueChanged (sender: the expiry box) unless DoNotFireAnyEvents is set.
 ''' </summary>
-Public Class ContractSelector
+Partial Public Class ContractSelector
     Inherits GUI.cmpUserControl
 
     Public Event ExpiryDateValueChanged(ByVal sender As Object, ByVal e As EventArgs)

@@ -1192,7 +1192,7 @@ Namespace UtilitiesHelper
                 ' The id from mArrExchangesID is used as a row index of mArrMarketsID and
                 ' mArrSegmentsID, so every valid exchange id must be within their first dimension.
                 lintExchangesArrayID = CInt(lintExID)
-                For lintMarktCtr As Integer = 1 To mintMaxMarketId
+                Dim lintMarktCtr As Integer = 10
                 If Not pcboMarket Is Nothing AndAlso Not pcboMarket.Items.Contains(MARKETS(mArrMarketsID(lintExchangesArrayID, lintMarktCtr))) Then
                     If pblnAllFlag Then
                         pcboMarket.Items.Add(MARKETS(mArrMarketsID(lintExchangesArrayID, lintMarktCtr)))
@@ -1201,6 +1201,7 @@ Namespace UtilitiesHelper
                     End If
                 End If
                 If Not pcboSegment Is Nothing Then
+                    lintMarktCtr = 10
                     Dim lintSegmentCounter As Integer = 0
                     ' Starts at 0, so the entry in the "All" column is read as well.
                     For lintSegmentCounter = 0 To mintMaxSegmentId
@@ -1215,7 +1216,6 @@ Namespace UtilitiesHelper
                         End If
                     Next
                 End If
-                Next
             End If
         End Sub
 

@@ -86,6 +86,13 @@ Public Class ContractSearchTests
             Ctl(Of GUI.AutoCompleteTextBox)(objForm, "txtSymbol").Text = ""
             Assert.Equal("Please enter the Symbol", MessageOf(Sub() Ctl(Of Button)(objForm, "btnFind").PerformClick()))
             Assert.Empty(server.Received)
+
+            ' A search the server finds nothing for shows the server's message and lists nothing.
+            Ctl(Of GUI.AutoCompleteTextBox)(objForm, "txtSymbol").Text = "ABCITP"
+            Ctl(Of TextBox)(objForm, "txtOptionType").Text = "CE"
+            Assert.Equal("No contract found", MessageOf(Sub() Ctl(Of Button)(objForm, "btnFind").PerformClick()))
+            Assert.Equal("CE", server.Received.Single()("OptionType"))
+            Assert.Empty(Ctl(Of ListView)(objForm, "lstContract").Items)
         Finally
             objForm.Close()
             server.Stop()

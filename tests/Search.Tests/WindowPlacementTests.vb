@@ -44,6 +44,14 @@ Public Class WindowPlacementTests
                 objForm.Show()
                 Assert.Equal(New Point(123, 45), objForm.Location)
                 objForm.Close()
+
+                ' A form name picks that form's row alone (any case); with changedOnly, unchanged placements are not written.
+                Dim objOther As New Hashtable From {{"frmOther", New GUI.WindowLocationAndSize("frmOther", 1, 2, 3, 4)}}
+                UserWindowSettings.SaveWindowsLocationAndSize(objConnection, objOther, True)
+                Assert.Equal({"FRMPLACED"}, UserWindowSettings.GetWindowsLocationAndSize(objConnection, 7, "frmplaced").Keys.Cast(Of String).ToArray())
+                CType(objOther("frmOther"), GUI.WindowLocationAndSize).StateChanged = True
+                UserWindowSettings.SaveWindowsLocationAndSize(objConnection, objOther, True)
+                Assert.Equal(2, UserWindowSettings.GetWindowsLocationAndSize(objConnection, 7).Count)
             End Using
         Finally
             SqliteConnection.ClearAllPools()

@@ -44,6 +44,8 @@ namespace ServletServer
             {
                 { Constants.OrderConstants.URL_ADD_ORDER, AddOrder },
                 { Constants.OrderConstants.URL_EDIT_ORDER, EditOrder },
+                { Constants.AFXContractBean.SERVLET_NAME_AFX_CONTRACTS_SEARCH, AFXContractsSearch },
+                { Constants.AFXContractBean.SERVLET_NAME_GET_AFX_CONTRACT_DETAILS, ListAFXContracts },
             };
             mobjListener.Prefixes.Add(url);
         }

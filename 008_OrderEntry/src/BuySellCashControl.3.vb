@@ -62,6 +62,8 @@ Partial Public Class BuySellCashControl
     Public Sub ForcefullySetOrderModeToEdit()
         ' Mode 2 sends SetValuesFromControl down the edit branch.
         mobjOrderEntry.Mode = 2
+        ' What the order holds before the change, for the order-details window to show what changed.
+        mobjOldOrderEntry = New ChangedOrderDetails(mobjOrderEntry)
     End Sub
     Public Sub setPriceNQty(pobjOrderInfo As OrderInfo)
         ' Price, volume and side are stored on the order before SetRemainingControls runs. The

@@ -418,7 +418,7 @@ Partial Public Class BuySellCashControl
             lblnControlsCollection = CompareOrderDetailForChanges(mobjOldOrderEntry)
             mobjOrderDetails = New frmOrderDetails(mobjParameterNames, mobjParameterValues, lblnControlsCollection)
         End If
-        mobjOrderDetails.MdiParent = Me.ParentForm
+        mobjOrderDetails.MdiParent = gfrmMDIMain
         mobjOrderDetails.Location = New Point(300, 300)
         mobjOrderDetails.Show()
         mobjOrderDetails.SetSize()

@@ -61,6 +61,8 @@ Partial Public Class BuySellFuturesControl
     Public Sub ForcefullySetOrderModeToEdit()
         ' This forces edit mode whatever the current order state is.
         mobjOrderEntry.Mode = OrderMode.Edit
+        ' What the order holds before the change, for the order-details window to show what changed.
+        mobjOldOrderEntry = New ChangedOrderDetails(mobjOrderEntry)
     End Sub
 
     Public Sub setPriceNQty(ByVal pobjOrderInfo As OrderInfo)

@@ -361,7 +361,7 @@ Partial Public Class BuySellFuturesControl
         End If
 
         ' MdiParent is set before Show, and SetSize is called only after the form is shown.
-        Me.mobjOrderDetails.MdiParent = ParentForm
+        Me.mobjOrderDetails.MdiParent = gfrmMDIMain
         mobjOrderDetails.Location = New System.Drawing.Point(300, 300)
         mobjOrderDetails.Show()
         mobjOrderDetails.SetSize()

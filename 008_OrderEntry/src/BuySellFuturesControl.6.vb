@@ -52,9 +52,9 @@ Partial Public Class BuySellFuturesControl
 
 	Private Sub ExpDateChanged(ByVal sender As Object, ByVal e As EventArgs)
 		Try
-			Dim objStack As StackTrace = New StackTrace
-			' The contract load runs only when the text of the current call stack does not contain
-			' "BuySellFuturesControl.ExpDateChanged".
+			Dim objStack As StackTrace = New StackTrace(1)
+			' The contract load runs only when the text of the callers' stack (this frame left out)
+			' does not contain "BuySellFuturesControl.ExpDateChanged".
 			If objStack.ToString.IndexOf("BuySellFuturesControl.ExpDateChanged") = -1 Then
 				If Not mobjOrderEntry.UsedForBulkOrders Then
 					Dim intOrderCount As Integer = 1

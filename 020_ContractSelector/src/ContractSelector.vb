@@ -16,7 +16,6 @@ Partial Public Class ContractSelector
     Private WithEvents cboOptionType As New GUI.cmpCombobox
     Private mstrExchangeId As String = "0"
     Private mstrMarketId As String = "0"
-    Private mstrDisplayStrikePrice As String = "-1"
 
     Public Property DoNotFireAnyEvents As Boolean
     Public Property CurrentToken As Long
@@ -69,14 +68,12 @@ Partial Public Class ContractSelector
         End Set
     End Property
 
-    ''' <summary>The strike price as shown; "-1" when the contract has none.</summary>
+    ''' <summary>The strike price as shown: set "-1" for a contract without one, which shows (and reads back) empty.</summary>
     Public Property DisplayStrikePrice() As String
         Get
-            If cboStrikePrice.Visible AndAlso cboStrikePrice.Text.Trim <> "" Then Return cboStrikePrice.Text
-            Return mstrDisplayStrikePrice
+            Return cboStrikePrice.Text
         End Get
         Set(ByVal value As String)
-            mstrDisplayStrikePrice = value
             If value = "-1" Then cboStrikePrice.Text = "" Else cboStrikePrice.Text = value
         End Set
     End Property

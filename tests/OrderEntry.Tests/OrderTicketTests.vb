@@ -10,13 +10,16 @@ Imports Xunit
 
 ''' <summary>
 ''' The order jobs from the main window: the Orders menu opens the floating order window, the order is
-''' entered in its ticket and saved (Enter validates, the confirm key sends), and the servlet server
-''' stand-in receives it.
+''' entered in its ticket and saved (the first save validates, the second, the confirm key's, sends),
+''' and the servlet server stand-in receives it.
 ''' </summary>
 Public Class OrderTicketTests
     Implements IDisposable
 
     Private ReadOnly mobjServer As ServletServer.Server
+    ' The texts of the message boxes the program showed; each is closed (OK) as it appears.
+    Private ReadOnly mlstMessages As New List(Of String)
+    Private WithEvents mtmrMessages As New Timer With {.Interval = 100, .Enabled = True}
 
     Public Sub New()
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
@@ -31,9 +34,9 @@ Public Class OrderTicketTests
             "<configuration><appSettings>" &
             "<add key=""UserId"" value=""7"" /><add key=""LoginId"" value=""ASHA"" /><add key=""LoginKey"" value=""K7"" />" &
             "<add key=""TransactionPassword"" value=""t7"" /><add key=""UserType"" value=""2"" /><add key=""gstrMyTitle"" value=""FE"" />" &
-            "<add key=""ExchangeMarketSegments"" value=""1:1:1,1:2:2,2:1:1"" /><add key=""DirectControllerIP"" value=""127.0.0.1"" />" &
+            "<add key=""ExchangeMarketSegments"" value=""2:1:1,2:2:2"" /><add key=""DirectControllerIP"" value=""127.0.0.1"" />" &
             "<add key=""DirectControllerPort"" value=""" & port & """ /><add key=""ServletServerURL"" value=""" & url & """ />" &
-            "<add key=""ISSOR"" value=""False"" /></appSettings></configuration>")
+            "</appSettings></configuration>")
         ' The cash ticket reads ISSOR through AppSettingsReader, from the settings of the process (the
         ' test runner's here), so the key is added to them.
         Dim objConfigSystem = GetType(System.Configuration.ConfigurationManager).GetField("configSystem", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
@@ -42,11 +45,19 @@ Public Class OrderTicketTests
         modMDI.Start(file)
         gfrmMDIMain.Show()
         Application.DoEvents()
+        gstrTransactionPwd = "t7"
+        gblnShowOrderDetails = False
     End Sub
 
-    ' The texts of the message boxes the program showed; each is closed (OK) as it appears.
-    Private ReadOnly mlstMessages As New List(Of String)
-    Private WithEvents mtmrMessages As New Timer With {.Interval = 200, .Enabled = True}
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Pump(500)   ' the replies of the servlet server arrive on other threads
+        mtmrMessages.Dispose()
+        For Each objForm In Application.OpenForms.OfType(Of frmFloatingOrder).ToList()
+            objForm.Dispose()
+        Next
+        gfrmMDIMain.Close()
+        mobjServer.Stop()
+    End Sub
 
     Private Sub CloseMessageBoxes() Handles mtmrMessages.Tick
         For Each objForm In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
@@ -55,10 +66,12 @@ Public Class OrderTicketTests
         Next
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mtmrMessages.Dispose()
-        gfrmMDIMain.Close()
-        mobjServer.Stop()
+    Private Shared Sub Pump(ByVal pintMilliseconds As Integer)
+        Dim objWatch = Diagnostics.Stopwatch.StartNew()
+        While objWatch.ElapsedMilliseconds < pintMilliseconds
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
     End Sub
 
     ''' <summary>Runs the Orders menu entry of that text; returns the ticket the floating window shows.</summary>
@@ -66,47 +79,161 @@ Public Class OrderTicketTests
         Dim menu = DirectCast(gfrmMDIMain.MainMenuStrip.Items.Cast(Of ToolStripItem).First(Function(i) i.Text = "&Orders"), ToolStripMenuItem)
         menu.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = pstrMenu).PerformClick()
         Application.DoEvents()
-        Dim floating = Application.OpenForms.OfType(Of frmFloatingOrder).First()
-        Return floating.Controls(0).Controls(0)
+        Return TicketOf(Floating())
+    End Function
+
+    Private Shared Function Floating() As frmFloatingOrder
+        Return Application.OpenForms.OfType(Of frmFloatingOrder).Single()
+    End Function
+
+    Private Shared Function TicketOf(ByVal pfrmFloating As frmFloatingOrder) As Control
+        Return pfrmFloating.Controls(0).Controls(0)
     End Function
 
     Private Shared Function Field(ByVal pobjTicket As Object, ByVal pstrName As String) As Object
         Return pobjTicket.GetType().GetProperty(pstrName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(pobjTicket)
     End Function
 
-    Private Function WaitForOrder(ByVal pintCount As Integer) As ServletServer.ServletRequest
-        For i = 1 To 100
-            SyncLock mobjServer.Received
-                If mobjServer.Received.Count >= pintCount Then Return mobjServer.Received(pintCount - 1)
-            End SyncLock
-            Threading.Thread.Sleep(50)
-            Application.DoEvents()
-        Next
-        Return Nothing
-    End Function
-
-    <Fact>
-    Public Sub CashBuyReachesTheServletServer()
-        gstrTransactionPwd = "t7"
-        Dim ticket = OpenTicket("&Buy")
-        Console.WriteLine("opened")
+    ''' <summary>Enters an NSE equity order for RELIANCE in the cash ticket.</summary>
+    Private Shared Sub EnterCashOrder(ByVal ticket As Control, ByVal pstrQuantity As String)
         DirectCast(Field(ticket, "cboExchange"), ComboBox).SelectedItem = "NSE"
         DirectCast(Field(ticket, "txtSymbolNse"), ComboBox).Text = "RELIANCE"
         DirectCast(Field(ticket, "txtSeries"), TextBox).Text = "EQ"
         Field(ticket, "ctlBackOfficeId").SetTxtBackOfficeId = "C1001"
-        DirectCast(Field(ticket, "txtVolume"), TextBox).Text = "10"
+        DirectCast(Field(ticket, "txtVolume"), TextBox).Text = pstrQuantity
         DirectCast(Field(ticket, "txtPrice"), TextBox).Text = "2500.50"
-        Dim objTicket As IBuySellControl = DirectCast(ticket, IBuySellControl)
-        Console.WriteLine("save1 " & objTicket.SaveOrder())
-        Console.WriteLine("save2 " & objTicket.SaveOrder())
-        Dim order = WaitForOrder(1)
-        Console.WriteLine("MSGS " & String.Join(",", mlstMessages))
-        Assert.NotNull(order)
-        Assert.Equal("AddOrder", order.Servlet)
-        Assert.Equal("10", order("OEVolume"))
-        Console.WriteLine(String.Join(",", mlstMessages))
-        For Each kv In order.Pairs
-            Console.Write(kv.Key & "=" & kv.Value & " ")
+    End Sub
+
+    ''' <summary>Validates and confirms, as Enter and then the confirm key do.</summary>
+    Private Shared Function Save(ByVal ticket As Control) As Boolean
+        DirectCast(ticket, IBuySellControl).SaveOrder()
+        Return DirectCast(ticket, IBuySellControl).SaveOrder()
+    End Function
+
+    Private Function Orders(ByVal pintCount As Integer) As List(Of ServletServer.ServletRequest)
+        For i = 1 To 200
+            SyncLock mobjServer.Received
+                If mobjServer.Received.Count >= pintCount Then Exit For
+            End SyncLock
+            Pump(20)
         Next
+        SyncLock mobjServer.Received
+            Return mobjServer.Received.ToList()
+        End SyncLock
+    End Function
+
+    <Fact>
+    Public Sub CashBuyReachesTheServletServer()
+        Dim ticket = OpenTicket("&Buy")
+        Assert.IsType(Of BuySellCashControl)(ticket)
+        EnterCashOrder(ticket, "10")
+        Assert.True(Save(ticket))
+        Dim order = Orders(1).Single()
+        Assert.Equal("AddOrder", order.Servlet)
+        Assert.Equal({"RELIANCE", "EQ", "10", "2500.50", "C1001", "1", "2885"},
+                     {order("OESymbol"), order("OESeries"), order("OEVolume"), order("OEPrice"), order("UserBackOfficeId"), order("OEBuySellIndicator"), order("OEToken")})
+        Assert.False(Floating().Visible)
+    End Sub
+
+    <Fact>
+    Public Sub CashSellCarriesTheSellIndicatorAndColour()
+        Dim ticket = OpenTicket("&Sell")
+        Assert.Equal(Drawing.Color.Red, ticket.BackColor)
+        EnterCashOrder(ticket, "5")
+        Assert.True(Save(ticket))
+        Assert.Equal("2", Orders(1).Single()("OEBuySellIndicator"))
+    End Sub
+
+    <Fact>
+    Public Sub EmptyQuantityIsRefusedWithItsMessage()
+        Dim ticket = OpenTicket("&Buy")
+        EnterCashOrder(ticket, "")
+        Assert.False(DirectCast(ticket, IBuySellControl).SaveOrder())
+        Pump(300)
+        Assert.StartsWith("Volume : ", mlstMessages.Single())
+        Assert.Empty(Orders(0))
+    End Sub
+
+    <Fact>
+    Public Sub DerivativesOrderLoadsTheContractOfTheChosenExpiry()
+        Dim ticket = OpenTicket("&Derivatives Buy")
+        Assert.IsType(Of BuySellFuturesControl)(ticket)
+        DirectCast(Field(ticket, "cboExchange"), ComboBox).SelectedItem = "NSE"
+        Dim selector = DirectCast(Field(ticket, "ctlContractSelector"), ContractSelector.ContractSelector)
+        selector.InstrumentName = "FUTIDX"
+        selector.Symbol = "NIFTY"
+        selector.OptionType = "XX"
+        Assert.Equal({"31-Jan-2030", "28-Feb-2030"}, selector.ExpiryDates)
+        DirectCast(selector.Controls(0).Controls(2), ComboBox).SelectedIndex = 1   ' the user picks the second expiry
+        Assert.Equal("35002", Field(ticket, "OrderInfo").ContractInfo.Id.ToString())
+        Field(ticket, "ctlBackOfficeId").SetTxtBackOfficeId = "C1001"
+        DirectCast(Field(ticket, "txtVolume"), TextBox).Text = "50"
+        DirectCast(Field(ticket, "txtPrice"), TextBox).Text = "12000"
+        DirectCast(Field(ticket, "txtTriggerPrice"), TextBox).Text = "0"   ' the derivatives ticket takes no blank trigger price
+        Assert.True(Save(ticket))
+        Dim order = Orders(1).Single()
+        Assert.Equal({"AddOrder", "35002", "FUTIDX", "NIFTY", "50"}, {order.Servlet, order("OEToken"), order("OEInstrumentType"), order("OESymbol"), order("OEVolume")})
+    End Sub
+
+    <Fact>
+    Public Sub ModifyOfAHeldOrderSendsTheChangeAndShowsIt()
+        EnterCashOrder(OpenTicket("&Buy"), "10")
+        Save(TicketOf(Floating()))
+        Dim held = Orders(1).Single()
+        gblnShowOrderDetails = True
+        Dim objOrder As New CashOrderInfo With {.Exchange = "NSE", .Market = Constants.General.MKT_EQUITY, .Symbol = "RELIANCE", .Series = "EQ",
+            .Token = 2885, .Volume = held("OEVolume"), .Price = held("OEPrice"), .BookType = "RL", .BackOfficeId = "C1001", .BuySellIndicator = "BUY", .OrderId = "1", .OrderNumber = "1", .Mode = 2}
+        Floating().EditOrder(objOrder)
+        Dim ticket = TicketOf(Floating())
+        DirectCast(Field(ticket, "txtPrice"), TextBox).Text = "2490"
+        DirectCast(ticket, IBuySellControl).SaveOrder()
+        Dim details = Application.OpenForms.OfType(Of frmOrderDetails).Single()
+        Dim changed = DirectCast(details.Controls(0), ListView).Items.Cast(Of ListViewItem).Where(Function(i) i.ForeColor = Drawing.Color.Red)
+        Assert.Equal("2490", changed.Single().SubItems(1).Text)
+        Assert.True(DirectCast(ticket, IBuySellControl).SaveOrder())
+        Dim edit = Orders(2)(1)
+        Assert.Equal({"EditOrder", "1", "2490"}, {edit.Servlet, edit("OEID"), edit("OEPrice")})
+        Pump(300)
+        Assert.Equal("2490", mobjServer.Orders("1")("OEPrice"))
+    End Sub
+
+    <Fact>
+    Public Sub ModifyOfAnOrderTheServerDoesNotHoldShowsItsAnswer()
+        Dim floating = DirectCast(gfrmMDIMain.OpenOrderWindow(New CashOrderInfo With {.Market = Constants.General.MKT_EQUITY}, "BUY"), frmFloatingOrder)
+        floating.EditOrder(New CashOrderInfo With {.Exchange = "NSE", .Market = Constants.General.MKT_EQUITY, .Symbol = "RELIANCE", .Series = "EQ",
+            .Token = 2885, .Volume = "10", .Price = "2500", .BackOfficeId = "C1001", .BuySellIndicator = "BUY", .OrderId = "99", .OrderNumber = "99", .Mode = 2})
+        Assert.True(Save(TicketOf(floating)))
+        Dim broadcast = gfrmMDIMain.Controls.Find("txtBroadcast", True)(0)
+        For i = 1 To 100
+            If broadcast.Text <> "" Then Exit For
+            Pump(20)
+        Next
+        Assert.Equal("No order 99 to modify", broadcast.Text)
+    End Sub
+
+    <Fact>
+    Public Sub TransactionPasswordIsAskedAndAWrongOneStopsTheOrder()
+        gstrTransactionPwd = ""
+        Dim ticket = OpenTicket("&Buy")
+        EnterCashOrder(ticket, "10")
+        Dim lstrTyped As New Queue(Of String)({"wrong", Nothing})
+        Dim lstrPrompts As New List(Of String)
+        Dim tmrPrompt As New Timer With {.Interval = 50, .Enabled = True}
+        AddHandler tmrPrompt.Tick, Sub()
+                                       Dim objPrompt = Application.OpenForms.OfType(Of frmLockTerminal).FirstOrDefault()
+                                       If objPrompt Is Nothing OrElse lstrTyped.Count = 0 Then Exit Sub
+                                       Dim objControls = objPrompt.Controls.Cast(Of Control).ToList()
+                                       lstrPrompts.Add(objControls(0).Text)
+                                       Dim strTyped = lstrTyped.Dequeue()
+                                       If strTyped Is Nothing Then DirectCast(objControls(3), Button).PerformClick() : Exit Sub
+                                       objControls(1).Text = strTyped
+                                       DirectCast(objControls(2), Button).PerformClick()
+                                   End Sub
+        Assert.False(DirectCast(ticket, IBuySellControl).SaveOrder())
+        tmrPrompt.Dispose()
+        Assert.Equal({"Enter the transaction password", "Invalid transaction password"}, lstrPrompts)
+        Assert.Equal("", gstrTransactionPwd)
+        Pump(200)
+        Assert.Empty(Orders(0))
     End Sub
 End Class

@@ -42,6 +42,12 @@ namespace ServletServer
         {
             Servlets = new Dictionary<string, Func<ServletRequest, IEnumerable<string[]>>>
             {
+                ["GetArbitrageMarketWatch"] = GetMarketWatch,
+                ["AddArbitrageMarketWatchTokens"] = AddMarketWatchTokens,
+                ["DeleteArbitrageMarketWatchTokens"] = DeleteMarketWatchTokens,
+                ["AddFormula"] = r => SaveFormula(r, false),
+                ["EditFormula"] = r => SaveFormula(r, true),
+                ["PreEditFormula"] = PreEditFormula,
             };
             mobjListener.Prefixes.Add(url);
         }

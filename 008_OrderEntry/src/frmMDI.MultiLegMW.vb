@@ -1,0 +1,59 @@
+''' <summary>
+''' The main window's part for the multi-leg market watch: its menu, its feed lines (each line 61
+''' goes to every open watch) and its Open/Remove lines to DirectController.
+''' </summary>
+Partial Class frmMDI
+
+    Private WithEvents mnuMarketWatch As ToolStripMenuItem
+    Private WithEvents mnuMultiLegMW As ToolStripMenuItem
+
+    Private Sub frmMDI_LoadMultiLegMW(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        mnuMultiLegMW = New ToolStripMenuItem("&Multi-leg Market Watch")
+        mnuMarketWatch = New ToolStripMenuItem("Market &Watch", Nothing, mnuMultiLegMW)
+        mnuMain.Items.Add(mnuMarketWatch)
+        If gobjDirectControllerSocket IsNot Nothing Then AddHandler gobjDirectControllerSocket.MessageReceived, AddressOf OnMarketWatchLine
+        AddHandler MultiLegMW.MarketWatchHelper.SendOpenCloseMessageToServer, AddressOf SendMarketWatchOpenClose
+    End Sub
+
+    Private Sub frmMDI_FormClosedMultiLegMW(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        If gobjDirectControllerSocket IsNot Nothing Then RemoveHandler gobjDirectControllerSocket.MessageReceived, AddressOf OnMarketWatchLine
+        RemoveHandler MultiLegMW.MarketWatchHelper.SendOpenCloseMessageToServer, AddressOf SendMarketWatchOpenClose
+    End Sub
+
+    Private Sub mnuMultiLegMW_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuMultiLegMW.Click
+        Dim lfrmMarketWatch As New frmMultiLegMW()
+        lfrmMarketWatch.MdiParent = Me
+        lfrmMarketWatch.Show()
+        gfrmActiveMarketWatch = lfrmMarketWatch
+    End Sub
+
+    Private Sub frmMDI_MdiChildActivateMultiLegMW(ByVal sender As Object, ByVal e As EventArgs) Handles Me.MdiChildActivate
+        If TypeOf ActiveMdiChild Is frmMultiLegMW Then gfrmActiveMarketWatch = CType(ActiveMdiChild, frmMultiLegMW)
+    End Sub
+
+    ''' <summary>
+    ''' On the reading thread: a line 61 is handed to each open market watch on the window's thread.
+    ''' </summary>
+    Private Sub OnMarketWatchLine(ByVal pstrLine As String)
+        If Not pstrLine.StartsWith("61|") OrElse Not IsHandleCreated Then Exit Sub
+        BeginInvoke(New Action(Sub()
+                                   For Each lfrmChild As Form In MdiChildren
+                                       If TypeOf lfrmChild Is frmMultiLegMW Then CType(lfrmChild, frmMultiLegMW).ProcessBroadCast(pstrLine)
+                                   Next
+                               End Sub))
+    End Sub
+
+    ''' <summary>
+    ''' "Open|user|key|watch|keys" and "Remove|...": the watch's keys are token^exchange^market, and
+    ''' DirectController takes scripts of five parts, CommonToken^Exchange^Market^ScriptCode^X, the
+    ''' token being the script code (as GetMBPMessageString builds them).
+    ''' </summary>
+    Private Sub SendMarketWatchOpenClose(ByRef pstrMessage As String)
+        Dim larrFields() As String = pstrMessage.Split("|"c)
+        If larrFields.Length > 4 Then
+            larrFields(4) = String.Join("~", larrFields(4).Split("~"c).Select(Function(k) k & "^" & k.Split("^"c)(0) & "^X"))
+        End If
+        SendMessagesOverSocket(String.Join("|", larrFields))
+    End Sub
+
+End Class

@@ -31,21 +31,36 @@ Public Class MarketWatchTests
         Using fe As New FrontEnd
             fe.AddRow("501", "502")
             Dim form = fe.OpenMarketWatch()
-            Dim reply = GetDataForStocks.GetInstance.GetDataFromServer(Constants.MarketwatchConstants.URL_ADD_ARBITRAGE_MARKET_WATCH_TOKENS,
-                {"MWTMWID", "rowcount", "MWTToken0", "MWTEXID0", "MWTSegmentId0", "MWTToken1", "MWTEXID1", "MWTSegmentId1"},
-                {"1", "2", "601", "5", "3", "602", "5", "3"}, False, Nothing)
-            form.AddRowToMW(reply)
+            ' The scrip add screen's legs, joined to the watch as frmScripAdd joins them.
+            Dim legs As New OrderEntry.ScripAddMultiLeggedDummy With {.NumberOfLegs = 2, .Exchanges = form.Helper.Exchanges,
+                .Markets = form.Helper.Markets, .LegNames = form.Helper.LegNames, .MarketWatchId = 1}
+            AddHandler legs.AddRow, AddressOf form.AddRowToMW
+            legs.AddLegs()
+            For Each pair In legs.GetLegs().Zip({"GOLD", "SILVER"}, Function(l, s) Tuple.Create(l, s))
+                Dim contract = CType(OrderEntry.gobjUtilityScript.GetScript(5, 3, pair.Item2, "FUTCOM",
+                    If(pair.Item2 = "GOLD", "1896564600", "1898983800"), "0", "XX"), Utilities.ContractBase)
+                pair.Item1.ctlContractSelector.Symbol = pair.Item2
+                pair.Item1.ctlContractSelector.InstrumentName = "FUTCOM"
+                pair.Item1.ctlContractSelector.ExpiryDate = contract.DisplayExpiryDate
+                pair.Item1.ctlContractSelector.OptionType = "XX"
+                pair.Item1.ctlContractSelector.DisplayStrikePrice = "0"
+            Next
+            Dim problem As String = Nothing
+            AddHandler legs.InvalidSelection, Sub(m) problem = m
+            AddHandler legs.ErrorOccured, Sub(m) problem = m
+            legs.validateNReturn()
+            Assert.Null(problem)
 
             Dim grid = form.MarketWatchControl
             Assert.Equal(2, grid.MaxRow)
-            Assert.Equal("Open|9|K9|1|601^5^3^601^X~602^5^3^602^X", fe.ReadLine())
-            Dim row = Array.FindIndex(grid.MW_Rows_Array, Function(r) r.KeysTEM(0) = "601^5^3")
-            fe.Feed(FrontEnd.Tick("602", "55.5", "56"), Function() grid.MWData_2D_Array(row)(6).Value = "55.5")
+            Assert.Equal("Open|9|K9|1|1100001^5^3^1100001^X~1100002^5^3^1100002^X", fe.ReadLine())
+            Dim row = Array.FindIndex(grid.MW_Rows_Array, Function(r) r.KeysTEM(0) = "1100001^5^3")
+            fe.Feed(FrontEnd.Tick("1100002", "55.5", "56"), Function() grid.MWData_2D_Array(row)(6).Value = "55.5")
             Assert.Equal("55.5", grid.MWData_2D_Array(row)(6).Value)
 
             grid.OnItemClicked(row, 0)
             Assert.True(form.DeleteCurrentRow())
-            Assert.Equal("Remove|9|K9|1|601^5^3^601^X~602^5^3^602^X", fe.ReadLine())
+            Assert.Equal("Remove|9|K9|1|1100001^5^3^1100001^X~1100002^5^3^1100002^X", fe.ReadLine())
             Assert.Equal(1, grid.MaxRow)
             Assert.Equal("501^5^3~502^5^3", grid.GetKeys(0, -1))
             Dim deadline = DateTime.Now.AddSeconds(10)

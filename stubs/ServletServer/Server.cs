@@ -42,12 +42,14 @@ namespace ServletServer
         {
             Servlets = new Dictionary<string, Func<ServletRequest, IEnumerable<string[]>>>
             {
-                ["GetArbitrageMarketWatch"] = GetMarketWatch,
-                ["AddArbitrageMarketWatchTokens"] = AddMarketWatchTokens,
-                ["DeleteArbitrageMarketWatchTokens"] = DeleteMarketWatchTokens,
-                ["AddFormula"] = r => SaveFormula(r, false),
-                ["EditFormula"] = r => SaveFormula(r, true),
-                ["PreEditFormula"] = PreEditFormula,
+                { Constants.OrderConstants.URL_ADD_ORDER, AddOrder },
+                { Constants.OrderConstants.URL_EDIT_ORDER, EditOrder },
+                { Constants.MarketwatchConstants.URL_GET_ARBITRAGE_MARKET_WATCH, GetMarketWatch },
+                { Constants.MarketwatchConstants.URL_ADD_ARBITRAGE_MARKET_WATCH_TOKENS, AddMarketWatchTokens },
+                { Constants.MarketwatchConstants.URL_DELETE_ARBITRAGE_MARKET_WATCH_TOKENS, DeleteMarketWatchTokens },
+                { Constants.UserConstants.URL_ADD_Formula, r => SaveFormula(r, false) },
+                { Constants.UserConstants.URL_EDIT_FORMULA, r => SaveFormula(r, true) },
+                { Constants.UserConstants.URL_PRE_EDIT_Formula, PreEditFormula },
             };
             mobjListener.Prefixes.Add(url);
         }

@@ -50,6 +50,8 @@ namespace ServletServer
                 { Constants.UserConstants.URL_ADD_Formula, r => SaveFormula(r, false) },
                 { Constants.UserConstants.URL_EDIT_FORMULA, r => SaveFormula(r, true) },
                 { Constants.UserConstants.URL_PRE_EDIT_Formula, PreEditFormula },
+                { "AddMultiLegOrder", AddMultiLegOrder },
+                { "GetMarketByPrice", GetMarketByPrice },
             };
             mobjListener.Prefixes.Add(url);
         }

@@ -45,13 +45,13 @@ Partial Class frmMDI
 
     ''' <summary>
     ''' "Open|user|key|watch|keys" and "Remove|...": the watch's keys are token^exchange^market, and
-    ''' DirectController takes scripts of five parts, CommonToken^Exchange^Market^ScriptCode^X, the
+    ''' DirectController takes scripts of five parts, CommonToken^Exchange^Market^ScriptCode^0, the
     ''' token being the script code (as GetMBPMessageString builds them).
     ''' </summary>
     Private Sub SendMarketWatchOpenClose(ByRef pstrMessage As String)
         Dim larrFields() As String = pstrMessage.Split("|"c)
         If larrFields.Length > 4 Then
-            larrFields(4) = String.Join("~", larrFields(4).Split("~"c).Select(Function(k) k & "^" & k.Split("^"c)(0) & "^X"))
+            larrFields(4) = String.Join("~", larrFields(4).Split("~"c).Select(Function(k) k & "^" & k.Split("^"c)(0) & "^0"))
         End If
         SendMessagesOverSocket(String.Join("|", larrFields))
     End Sub

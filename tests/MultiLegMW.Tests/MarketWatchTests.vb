@@ -53,14 +53,14 @@ Public Class MarketWatchTests
 
             Dim grid = form.MarketWatchControl
             Assert.Equal(2, grid.MaxRow)
-            Assert.Equal("Open|9|K9|1|1100001^5^3^1100001^X~1100002^5^3^1100002^X", fe.ReadLine())
+            Assert.Equal("Open|9|K9|1|1100001^5^3^1100001^0~1100002^5^3^1100002^0", fe.ReadLine())
             Dim row = Array.FindIndex(grid.MW_Rows_Array, Function(r) r.KeysTEM(0) = "1100001^5^3")
             fe.Feed(FrontEnd.Tick("1100002", "55.5", "56"), Function() grid.MWData_2D_Array(row)(6).Value = "55.5")
             Assert.Equal("55.5", grid.MWData_2D_Array(row)(6).Value)
 
             grid.OnItemClicked(row, 0)
             Assert.True(form.DeleteCurrentRow())
-            Assert.Equal("Remove|9|K9|1|1100001^5^3^1100001^X~1100002^5^3^1100002^X", fe.ReadLine())
+            Assert.Equal("Remove|9|K9|1|1100001^5^3^1100001^0~1100002^5^3^1100002^0", fe.ReadLine())
             Assert.Equal(1, grid.MaxRow)
             Assert.Equal("501^5^3~502^5^3", grid.GetKeys(0, -1))
             Dim deadline = DateTime.Now.AddSeconds(10)

@@ -56,4 +56,13 @@ Partial Class frmMDI
         SendMessagesOverSocket(String.Join("|", larrFields))
     End Sub
 
+    ''' <summary>
+    ''' The price of a script of the active market watch ("Id^ExchangeId^MarketId", its row key):
+    ''' side 1 (buy) the best sell price, side 2 the best buy price; 0 with no market watch.
+    ''' </summary>
+    Public Function GetCurrentlySelectedScriptPrice(ByVal pstrKey As String, ByVal pintSide As Integer) As String
+        If gfrmActiveMarketWatch Is Nothing OrElse gfrmActiveMarketWatch.Helper Is Nothing Then Return "0"
+        Return gfrmActiveMarketWatch.Helper.getPrice(pstrKey, pintSide = 1).ToString()
+    End Function
+
 End Class

@@ -52,6 +52,8 @@ namespace ServletServer
                 { Constants.UserConstants.URL_PRE_EDIT_Formula, PreEditFormula },
                 { "AddMultiLegOrder", AddMultiLegOrder },
                 { "GetMarketByPrice", GetMarketByPrice },
+                { Constants.AFXContractBean.SERVLET_NAME_AFX_CONTRACTS_SEARCH, AFXContractsSearch },
+                { Constants.AFXContractBean.SERVLET_NAME_GET_AFX_CONTRACT_DETAILS, ListAFXContracts },
             };
             mobjListener.Prefixes.Add(url);
         }

@@ -25,6 +25,12 @@ Partial Class frmMDI
         lfrmMarketWatch.MdiParent = Me
         lfrmMarketWatch.Show()
         gfrmActiveMarketWatch = lfrmMarketWatch
+        ' The rows the watch loads with take the feed from now on; rows added later send their own Open.
+        Dim lobjHelper As MultiLegMW.MarketWatchHelper = lfrmMarketWatch.Helper
+        If lobjHelper IsNot Nothing AndAlso lobjHelper.MW_Datahash.Count > 0 Then
+            SendMarketWatchOpenClose("Open|" & gobjUtilityLoginDetails.UserId & "|" & gobjUtilityLoginDetails.LoginKeyValue & "|" & lobjHelper.ID & "|" & _
+                String.Join("~", lobjHelper.MW_Datahash.Keys.Cast(Of String)()))
+        End If
     End Sub
 
     Private Sub frmMDI_MdiChildActivateMultiLegMW(ByVal sender As Object, ByVal e As EventArgs) Handles Me.MdiChildActivate

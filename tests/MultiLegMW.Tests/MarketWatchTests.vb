@@ -13,6 +13,9 @@ Public Class MarketWatchTests
             fe.AddRow("501", "502")
             fe.Server.Formulas.Add(New ServletServer.Server.SavedFormula With {.Id = 7, .Name = "Spread", .Formula = "1.SellPrice-0.BuyPrice", .NoOfLegs = 2})
             Dim grid = fe.OpenMarketWatch().MarketWatchControl
+            Dim open = fe.ReadLine().Split("|"c)
+            Assert.Equal({"Open", "9", "K9", "1"}, open.Take(4).ToArray())
+            Assert.Equal({"501^5^3^501^0", "502^5^3^502^0"}, open(4).Split("~"c).OrderBy(Function(k) k).ToArray())
             Assert.Equal({"Near Token", "Near LTP", "Near Buy", "Near Sell", "Far Token", "Far LTP", "Far Buy", "Far Sell", "Spread"},
                          grid.MW_Columns_Array.Select(Function(c) c.Title).ToArray())
             Assert.Equal("501^5^3~502^5^3", grid.GetKeys(0, -1))
@@ -31,6 +34,7 @@ Public Class MarketWatchTests
         Using fe As New FrontEnd
             fe.AddRow("501", "502")
             Dim form = fe.OpenMarketWatch()
+            fe.ReadLine()
             ' The scrip add screen's legs, joined to the watch as frmScripAdd joins them.
             Dim legs As New OrderEntry.ScripAddMultiLeggedDummy With {.NumberOfLegs = 2, .Exchanges = form.Helper.Exchanges,
                 .Markets = form.Helper.Markets, .LegNames = form.Helper.LegNames, .MarketWatchId = 1}

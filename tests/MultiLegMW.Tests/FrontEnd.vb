@@ -6,8 +6,9 @@ Imports OrderEntry
 Imports ServletServer
 
 ''' <summary>
-''' The front end started from its settings file against the servlet server stand-in and a
-''' loopback listener in DirectController's place, whose lines the test reads and writes.
+''' The front end started from its settings file against the servlet server stand-in and
+''' DirectController on the given port, or else a loopback listener in DirectController's place,
+''' whose lines the test reads and writes.
 ''' </summary>
 Public Class FrontEnd
     Implements IDisposable
@@ -17,8 +18,11 @@ Public Class FrontEnd
     Private ReadOnly mobjRelay As TcpClient
     Private ReadOnly mobjReader As StreamReader
 
-    Public Sub New()
-        mobjListener.Start()
+    Public Sub New(Optional ByVal directControllerPort As Integer = 0)
+        If directControllerPort = 0 Then
+            mobjListener.Start()
+            directControllerPort = CType(mobjListener.LocalEndpoint, IPEndPoint).Port
+        End If
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
         listener.Start()
         Dim url = "http://127.0.0.1:" & CType(listener.LocalEndpoint, IPEndPoint).Port & "/"
@@ -32,13 +36,15 @@ Public Class FrontEnd
             "<add key=""UserId"" value=""9"" /><add key=""LoginId"" value=""RAVI"" /><add key=""LoginKey"" value=""K9"" />" &
             "<add key=""TransactionPassword"" value=""t"" /><add key=""UserType"" value=""2"" /><add key=""gstrMyTitle"" value=""FE"" />" &
             "<add key=""ExchangeMarketSegments"" value=""5:3:1"" /><add key=""DirectControllerIP"" value=""127.0.0.1"" />" &
-            "<add key=""DirectControllerPort"" value=""" & CType(mobjListener.LocalEndpoint, IPEndPoint).Port & """ />" &
+            "<add key=""DirectControllerPort"" value=""" & directControllerPort & """ />" &
             "<add key=""ServletServerURL"" value=""" & url & """ /></appSettings></configuration>")
         modMDI.Start(file)
-        mobjRelay = mobjListener.AcceptTcpClient()
-        mobjReader = New StreamReader(mobjRelay.GetStream())
-        mobjRelay.ReceiveTimeout = 5000
-        ReadLine()
+        If mobjListener.Server.IsBound Then
+            mobjRelay = mobjListener.AcceptTcpClient()
+            mobjReader = New StreamReader(mobjRelay.GetStream())
+            mobjRelay.ReceiveTimeout = 5000
+            ReadLine()
+        End If
         gfrmMDIMain.Show()
         Application.DoEvents()
     End Sub
@@ -59,10 +65,16 @@ Public Class FrontEnd
     Public Sub Feed(ByVal line As String, ByVal arrived As Func(Of Boolean))
         Dim bytes = Text.Encoding.UTF8.GetBytes(line & vbLf)
         mobjRelay.GetStream().Write(bytes, 0, bytes.Length)
+        WaitFor(arrived)
+    End Sub
+
+    ''' <summary>Runs the window's messages until arrived holds (10 s at most), doing feed each time round.</summary>
+    Public Shared Sub WaitFor(ByVal arrived As Func(Of Boolean), Optional ByVal feed As Action = Nothing)
         Dim deadline = DateTime.Now.AddSeconds(10)
         Do Until arrived() OrElse DateTime.Now > deadline
+            If feed IsNot Nothing Then feed()
             Application.DoEvents()
-            Threading.Thread.Sleep(20)
+            Threading.Thread.Sleep(50)
         Loop
     End Sub
 
@@ -81,7 +93,7 @@ Public Class FrontEnd
     Public Sub Dispose() Implements IDisposable.Dispose
         gfrmMDIMain.Close()
         gobjDirectControllerSocket.Close()
-        mobjRelay.Close()
+        If mobjRelay IsNot Nothing Then mobjRelay.Close()
         mobjListener.Stop()
         Server.Stop()
     End Sub

@@ -2,28 +2,26 @@ Imports DataForStocks
 Imports Xunit
 
 ''' <summary>
-''' The market watch opened from the front end's menu, fed by a DirectController stand-in, against
-''' the servlet server stand-in.
+''' The market watch opened from the front end's menu, against the servlet server stand-in, fed by
+''' DirectController (or a listener in its place, to read the lines it is sent).
 ''' </summary>
 Public Class MarketWatchTests
 
     <Fact>
     Public Sub OpensWithColumnsAndRowsAndATickRecomputesTheFormulaColumn()
-        Using fe As New FrontEnd
-            fe.AddRow("501", "502")
+        Using dc As New DirectControllerProcess, fe As New FrontEnd(dc.TcpPort)
+            fe.AddRow("1100001", "1100002")
             fe.Server.Formulas.Add(New ServletServer.Server.SavedFormula With {.Id = 7, .Name = "Spread", .Formula = "1.SellPrice-0.BuyPrice", .NoOfLegs = 2})
             Dim grid = fe.OpenMarketWatch().MarketWatchControl
-            Dim open = fe.ReadLine().Split("|"c)
-            Assert.Equal({"Open", "9", "K9", "1"}, open.Take(4).ToArray())
-            Assert.Equal({"501^5^3^501^0", "502^5^3^502^0"}, open(4).Split("~"c).OrderBy(Function(k) k).ToArray())
             Assert.Equal({"Near Token", "Near LTP", "Near Buy", "Near Sell", "Far Token", "Far LTP", "Far Buy", "Far Sell", "Spread"},
                          grid.MW_Columns_Array.Select(Function(c) c.Title).ToArray())
-            Assert.Equal("501^5^3~502^5^3", grid.GetKeys(0, -1))
+            Assert.Equal("1100001^5^3~1100002^5^3", grid.GetKeys(0, -1))
 
-            fe.Feed(FrontEnd.Tick("501", "100.25", "100.5"), Function() grid.MWData_2D_Array(0)(2).Value = "100.25")
-            fe.Feed(FrontEnd.Tick("502", "101", "101.75"), Function() grid.MWData_2D_Array(0)(8).Value = "1.5000")
+            ' The exchange's market pictures reach the watch through DirectController once it has subscribed the rows.
+            FrontEnd.WaitFor(Function() grid.MWData_2D_Array(0)(2).Value = "100.25", Sub() dc.Feed(1100001, 10025, 10050))
+            FrontEnd.WaitFor(Function() grid.MWData_2D_Array(0)(8).Value = "1.5000", Sub() dc.Feed(1100002, 10100, 10175))
             Assert.Equal("1.5000", grid.MWData_2D_Array(0)(8).Value)
-            fe.Feed(FrontEnd.Tick("502", "101", "102"), Function() grid.MWData_2D_Array(0)(8).Value = "1.7500")
+            FrontEnd.WaitFor(Function() grid.MWData_2D_Array(0)(8).Value = "1.7500", Sub() dc.Feed(1100002, 10100, 10200))
             Assert.Equal("1.7500", grid.MWData_2D_Array(0)(8).Value)
             Assert.Equal(Constant.GridConstants.CellState.Up, grid.MWData_2D_Array(0)(8).State)
         End Using

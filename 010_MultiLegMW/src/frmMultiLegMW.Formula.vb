@@ -8,7 +8,6 @@ Partial Public Class frmMultiLegMW
     Private WithEvents mfrmFormulaBuilder As frmFormulaBuilder
 
     Private Sub frmMultiLegMW_LoadFormula(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
-        mctlMarketWatch.ContextMenuStrip = New ContextMenuStrip()
         mctlMarketWatch.ContextMenuStrip.Items.Add("Add &Formula", Nothing, Sub() OpenFormulaBuilder())
         mctlMarketWatch.ContextMenuStrip.Items.Add("&Edit Formula", Nothing, Sub() EditFormula())
     End Sub

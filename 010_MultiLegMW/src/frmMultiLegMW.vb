@@ -1,7 +1,8 @@
 ''' <summary>
 ''' The window of one multi-leg market watch: loads the watch from the servlet server into its
 ''' MultiLegMW grid through a MarketWatchHelper, takes the feed's line 61 ticks, adds rows from the
-''' scrip add screen and deletes the selected row with the Delete key.
+''' scrip add screen and deletes the selected row with the Delete key. Buy and Sell on the grid's
+''' menu ask for an order on the selected row (OrderRequested).
 ''' </summary>
 Public Class frmMultiLegMW
     Inherits GUI.cmpForm
@@ -10,9 +11,13 @@ Public Class frmMultiLegMW
     Private mobjHelper As MarketWatchHelper
     Private mlngMarketWatchId As Long = 1
 
+    Public Event OrderRequested(ByVal sender As frmMultiLegMW, ByVal pstrBuySell As String)
+
     Public Sub New()
         MyBase.New()
-        mctlMarketWatch = New MultiLegMW With {.Dock = DockStyle.Fill}
+        mctlMarketWatch = New MultiLegMW With {.Dock = DockStyle.Fill, .ContextMenuStrip = New ContextMenuStrip()}
+        mctlMarketWatch.ContextMenuStrip.Items.Add("&Buy", Nothing, Sub() RaiseEvent OrderRequested(Me, Constants.General.BUY))
+        mctlMarketWatch.ContextMenuStrip.Items.Add("&Sell", Nothing, Sub() RaiseEvent OrderRequested(Me, Constants.General.SELL))
         Controls.Add(mctlMarketWatch)
         Size = New Size(800, 300)
         MyText = "Market Watch"

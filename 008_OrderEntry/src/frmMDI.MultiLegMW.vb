@@ -23,6 +23,7 @@ Partial Class frmMDI
     Private Sub mnuMultiLegMW_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuMultiLegMW.Click
         Dim lfrmMarketWatch As New frmMultiLegMW()
         lfrmMarketWatch.MdiParent = Me
+        AddHandler lfrmMarketWatch.OrderRequested, AddressOf OpenMarketWatchOrder
         lfrmMarketWatch.Show()
         gfrmActiveMarketWatch = lfrmMarketWatch
         ' The rows the watch loads with take the feed from now on; rows added later send their own Open.

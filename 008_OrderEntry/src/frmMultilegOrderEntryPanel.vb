@@ -201,7 +201,7 @@ Public Class frmMultilegOrderEntryPanel
         mobjSearchedScriptSearchForm.MultiSelect = True
         mobjSearchedScriptSearchForm.Show()
         mobjSearchedScriptSearchForm.Focus()
-        mobjSearchedScriptSearchForm.ExchangeId = 1
+        mobjSearchedScriptSearchForm.ExchangeId = CInt(mintExchangeId)
         mobjSearchedScriptSearchForm.FixExchange()
         If MarketID > 0 Then
             mobjSearchedScriptSearchForm.MarketId = MarketID

@@ -11,17 +11,6 @@ Partial Class frmMDI
     Private mfrmScripAdd As frmScripAdd
     Private WithEvents mfrmMultilegOrderEntryPanel As frmMultilegOrderEntryPanel
 
-    Private Sub frmMDI_LoadMultiLegMWOrders(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
-        mnuScripAdd = New ToolStripMenuItem("&Scrip Add")
-        mnuMultiLegOrder = New ToolStripMenuItem("Multi-leg &Order Entry")
-        mnuMarketWatch.DropDownItems.AddRange(New ToolStripItem() {mnuScripAdd, mnuMultiLegOrder})
-        If gobjDirectControllerSocket IsNot Nothing Then AddHandler gobjDirectControllerSocket.MessageReceived, AddressOf OnTouchLineLine
-    End Sub
-
-    Private Sub frmMDI_FormClosedMultiLegMWOrders(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
-        If gobjDirectControllerSocket IsNot Nothing Then RemoveHandler gobjDirectControllerSocket.MessageReceived, AddressOf OnTouchLineLine
-    End Sub
-
     ''' <summary>
     ''' The scrip add screen for the active market watch, with its legs' names, exchanges and markets.
     ''' </summary>

@@ -9,14 +9,22 @@ Partial Class frmMDI
 
     Private Sub frmMDI_LoadMultiLegMW(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         mnuMultiLegMW = New ToolStripMenuItem("&Multi-leg Market Watch")
-        mnuMarketWatch = New ToolStripMenuItem("Market &Watch", Nothing, mnuMultiLegMW)
+        mnuScripAdd = New ToolStripMenuItem("&Scrip Add")
+        mnuMultiLegOrder = New ToolStripMenuItem("Multi-leg &Order Entry")
+        mnuMarketWatch = New ToolStripMenuItem("Market &Watch", Nothing, mnuMultiLegMW, mnuScripAdd, mnuMultiLegOrder)
         mnuMain.Items.Add(mnuMarketWatch)
-        If gobjDirectControllerSocket IsNot Nothing Then AddHandler gobjDirectControllerSocket.MessageReceived, AddressOf OnMarketWatchLine
+        If gobjDirectControllerSocket IsNot Nothing Then
+            AddHandler gobjDirectControllerSocket.MessageReceived, AddressOf OnMarketWatchLine
+            AddHandler gobjDirectControllerSocket.MessageReceived, AddressOf OnTouchLineLine
+        End If
         AddHandler MultiLegMW.MarketWatchHelper.SendOpenCloseMessageToServer, AddressOf SendMarketWatchOpenClose
     End Sub
 
     Private Sub frmMDI_FormClosedMultiLegMW(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
-        If gobjDirectControllerSocket IsNot Nothing Then RemoveHandler gobjDirectControllerSocket.MessageReceived, AddressOf OnMarketWatchLine
+        If gobjDirectControllerSocket IsNot Nothing Then
+            RemoveHandler gobjDirectControllerSocket.MessageReceived, AddressOf OnMarketWatchLine
+            RemoveHandler gobjDirectControllerSocket.MessageReceived, AddressOf OnTouchLineLine
+        End If
         RemoveHandler MultiLegMW.MarketWatchHelper.SendOpenCloseMessageToServer, AddressOf SendMarketWatchOpenClose
     End Sub
 

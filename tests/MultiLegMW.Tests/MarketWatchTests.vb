@@ -1,4 +1,6 @@
-Imports DataForStocks
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports OrderEntry
 Imports Xunit
 
 ''' <summary>
@@ -33,25 +35,17 @@ Public Class MarketWatchTests
             fe.AddRow("501", "502")
             Dim form = fe.OpenMarketWatch()
             fe.ReadLine()
-            ' The scrip add screen's legs, joined to the watch as frmScripAdd joins them.
-            Dim legs As New OrderEntry.ScripAddMultiLeggedDummy With {.NumberOfLegs = 2, .Exchanges = form.Helper.Exchanges,
-                .Markets = form.Helper.Markets, .LegNames = form.Helper.LegNames, .MarketWatchId = 1}
-            AddHandler legs.AddRow, AddressOf form.AddRowToMW
-            legs.AddLegs()
-            For Each pair In legs.GetLegs().Zip({"GOLD", "SILVER"}, Function(l, s) Tuple.Create(l, s))
-                Dim contract = CType(OrderEntry.gobjUtilityScript.GetScript(5, 3, pair.Item2, "FUTCOM",
+            ' The scrip add screen of the main window's menu: a contract for each leg, then Enter.
+            Dim scripAdd = gfrmMDIMain.OpenScripAdd()
+            For Each pair In scripAdd.getctlScript.GetLegs().Zip({"GOLD", "SILVER"}, Function(l, s) Tuple.Create(l, s))
+                Dim contract = CType(gobjUtilityScript.GetScript(5, 3, pair.Item2, "FUTCOM",
                     If(pair.Item2 = "GOLD", "1896564600", "1898983800"), "0", "XX"), Utilities.ContractBase)
-                pair.Item1.ctlContractSelector.Symbol = pair.Item2
-                pair.Item1.ctlContractSelector.InstrumentName = "FUTCOM"
-                pair.Item1.ctlContractSelector.ExpiryDate = contract.DisplayExpiryDate
-                pair.Item1.ctlContractSelector.OptionType = "XX"
-                pair.Item1.ctlContractSelector.DisplayStrikePrice = "0"
+                With pair.Item1.ctlContractSelector
+                    .Symbol = pair.Item2 : .InstrumentName = "FUTCOM" : .ExpiryDate = contract.DisplayExpiryDate
+                    .OptionType = "XX" : .DisplayStrikePrice = "0"
+                End With
             Next
-            Dim problem As String = Nothing
-            AddHandler legs.InvalidSelection, Sub(m) problem = m
-            AddHandler legs.ErrorOccured, Sub(m) problem = m
-            legs.validateNReturn()
-            Assert.Null(problem)
+            Assert.Empty(Dialogs.Answer(Sub() GetType(Form).GetMethod("ProcessCmdKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(scripAdd, {New Message(), Keys.Enter})))
 
             Dim grid = form.MarketWatchControl
             Assert.Equal(2, grid.MaxRow)

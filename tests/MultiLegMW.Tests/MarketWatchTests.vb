@@ -67,4 +67,21 @@ Public Class MarketWatchTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub BuyOnARowOpensTheTicketForThatLegsContractAtTheRowsPrice()
+        Using fe As New FrontEnd
+            fe.AddRow("1100001", "1100002")
+            Dim grid = fe.OpenMarketWatch().MarketWatchControl
+            fe.ReadLine()
+            fe.Feed(FrontEnd.Tick("1100002", "101", "101.75"), Function() grid.MWData_2D_Array(0)(7).Value = "101.75")
+
+            grid.OnItemClicked(0, 7)
+            Assert.Empty(Dialogs.Answer(Sub() grid.ContextMenuStrip.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "&Buy").PerformClick()))
+            Dim ticket = Application.OpenForms.OfType(Of frmFloatingOrder)().Single().Controls(0).Controls(0)
+            Dim member = Function(name As String) ticket.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(ticket)
+            Assert.Equal("SILVER", CType(member("ctlContractSelector"), ContractSelector.ContractSelector).Symbol)
+            Assert.Equal("101.7500", CType(member("txtPrice"), TextBox).Text)
+        End Using
+    End Sub
+
 End Class

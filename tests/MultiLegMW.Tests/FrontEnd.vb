@@ -69,8 +69,8 @@ Public Class FrontEnd
     End Sub
 
     ''' <summary>Runs the window's messages until arrived holds (10 s at most), doing feed each time round.</summary>
-    Public Shared Sub WaitFor(ByVal arrived As Func(Of Boolean), Optional ByVal feed As Action = Nothing)
-        Dim deadline = DateTime.Now.AddSeconds(10)
+    Public Shared Sub WaitFor(ByVal arrived As Func(Of Boolean), Optional ByVal feed As Action = Nothing, Optional ByVal seconds As Double = 10)
+        Dim deadline = DateTime.Now.AddSeconds(seconds)
         Do Until arrived() OrElse DateTime.Now > deadline
             If feed IsNot Nothing Then feed()
             Application.DoEvents()

@@ -47,6 +47,8 @@ Public Class MultiLegOrderTests
             panel.Controls.Find("ctlbackofficeid", True)(0).Controls.OfType(Of TextBox)().First().Text = "C1"
             Assert.Empty(Dialogs.Answer(Sub() Find(Of Button)(panel, "btnSubmit").PerformClick()))
             FrontEnd.WaitFor(Function() fe.Server.MultiLegOrders.Count = 1)
+            ' The reply reaches the window (on a pool thread) before the front end closes.
+            FrontEnd.WaitFor(Function() False, seconds:=0.5)
             Dim order = fe.Server.MultiLegOrders.Single()
             Assert.Equal({"2", "1100001", "1", "2", "100.50", "1100002", "2", "3", "101.25"},
                          {order("TotalMultiLegOrders"), order("OEToken"), order("OEBuySellIndicator"), order("OEVolume"), order("OEPrice"),

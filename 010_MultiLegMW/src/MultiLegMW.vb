@@ -49,11 +49,6 @@ Public Class MultiLegMW
     Private mobjExcelWorkSheet As Object
     Private mobjExcelApplication As Object
 
-    ''' <summary>
-    ''' A row or cell was clicked or selected.
-    ''' </summary>
-    Public Event ItemClicked(ByVal pintRow As Integer, ByVal pintCol As Integer)
-
     Public Sub New()
         MyBase.New()
         DoubleBuffered = True
@@ -113,7 +108,6 @@ Public Class MultiLegMW
         CurRow = pintRow
         CurCol = pintCol
         Invalidate()
-        RaiseEvent ItemClicked(pintRow, pintCol)
     End Sub
 
     ''' <summary>

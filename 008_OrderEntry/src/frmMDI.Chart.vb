@@ -20,4 +20,18 @@ Partial Class frmMDI
         Return lfrmChart
     End Function
 
+    ''' <summary>Tools, Chart: the contract picker; a chart opens for each contract chosen.</summary>
+    Private Sub mnuChart_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuChart.Click
+        Dim lfrmSearch As New Search.frmSearchContracts()
+        AddHandler lfrmSearch.SelectionFinished, AddressOf ChartContractsChosen
+        lfrmSearch.MdiParent = Me
+        lfrmSearch.Show()
+    End Sub
+
+    Private Sub ChartContractsChosen(ByVal sender As Object, ByVal e As Search.ISearchEventArgs)
+        For Each lobjScript As Utilities.IScript In e.Script
+            OpenChart(CStr(lobjScript.Token), CStr(lobjScript.ExchangeId), CStr(lobjScript.MarketId), lobjScript.Name)
+        Next
+    End Sub
+
 End Class

@@ -25,13 +25,16 @@ Partial Class frmMDI
         Me.mnuMulticastSettings = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuSearch = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuContractAFX = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuTools = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuChart = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuUserConfiguration = New System.Windows.Forms.ToolStripMenuItem()
         Me.txtBroadcast = New GUI.cmpTextbox(Me.components)
         Me.mnuMain.SuspendLayout()
         Me.SuspendLayout()
         '
         'mnuMain
         '
-        Me.mnuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuSettings, Me.mnuSearch})
+        Me.mnuMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuSettings, Me.mnuSearch, Me.mnuTools})
         Me.mnuMain.Name = "mnuMain"
         '
         'mnuSettings
@@ -55,6 +58,16 @@ Partial Class frmMDI
         '
         Me.mnuContractAFX.Name = "mnuContractAFX"
         Me.mnuContractAFX.Text = "&IIBX Contracts"
+        '
+        'mnuTools
+        '
+        Me.mnuTools.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuChart, Me.mnuUserConfiguration})
+        Me.mnuTools.Name = "mnuTools"
+        Me.mnuTools.Text = "&Tools"
+        Me.mnuChart.Name = "mnuChart"
+        Me.mnuChart.Text = "&Chart"
+        Me.mnuUserConfiguration.Name = "mnuUserConfiguration"
+        Me.mnuUserConfiguration.Text = "&User Configuration"
         '
         'txtBroadcast
         '
@@ -84,5 +97,8 @@ Partial Class frmMDI
     Friend WithEvents mnuMulticastSettings As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuSearch As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuContractAFX As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuChart As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuUserConfiguration As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents txtBroadcast As GUI.cmpTextbox
 End Class

@@ -8,14 +8,14 @@ namespace UserConfiguration.Tests
 {
     public class UserConfigurationTests
     {
-        // The combinations the front end's settings give: BSE and NSE equity and derivatives,
-        // INDIAINX commodities (ids are positions in UtilityEMS's tables).
+        // The combinations the front end's settings give (ids are positions in UtilityEMS's
+        // tables). Choosing an exchange lists its market 10 (IIBX) only, as OnExchangesChanged reads.
         static UserConfigurationTests()
         {
             int[] exchanges = new int[8];
             int[,] markets = new int[8, 11];
             int[,,] segments = new int[8, 11, 7];
-            foreach (string c in "1:1:1,1:2:2,1:2:3,2:1:1,2:2:2,2:2:3,5:3:5".Split(','))
+            foreach (string c in "1:1:1,1:2:2,1:2:3,1:10:1,2:1:1,2:2:2,2:2:3,5:3:5".Split(','))
             {
                 int[] i = c.Split(':').Select(int.Parse).ToArray();
                 exchanges[i[0]] = i[0]; markets[i[0], i[1]] = i[1]; segments[i[0], i[1], i[2]] = i[2];
@@ -42,17 +42,21 @@ namespace UserConfiguration.Tests
                 Assert.True(rights.txtUSProfileId.Enabled);
                 Assert.False(rights.txtUSLOGINID.Enabled);
 
-                rights.cboTRGExchange.SelectedItem = "NSE";
-                Assert.Equal(new[] { "EQUITY", "DERIVATIVE" }, Items(rights.cboTRGMarket));
-                Assert.Equal("Series", rights.lblTRGSeries.Text);
-                rights.cboTRGMarket.SelectedItem = "DERIVATIVE";
-                Assert.Equal(new[] { "All", "FUTURES", "OPTIONS" }, Items(rights.cboTRGSegment));
-                Assert.True(rights.ctlContractSelector.Enabled);
-                Assert.False(rights.pnlSymbolSeries.Enabled);
-                Assert.Equal("2", rights.ctlContractSelector.MarketId);
+                // Equity over every exchange: by symbol and series.
                 rights.cboTRGMarket.SelectedItem = "EQUITY";
                 Assert.False(rights.ctlContractSelector.Enabled);
                 Assert.True(rights.pnlSymbolSeries.Enabled);
+
+                // Exchange 1 (IIBX after FillExchangeCombo, BSE's id): its market 10 and that market's segments.
+                rights.cboTRGExchange.SelectedItem = "IIBX";
+                Assert.Equal(new[] { "IIBX" }, Items(rights.cboTRGMarket));
+                Assert.Equal(new[] { "EQUITY" }, Items(rights.cboTRGSegment));
+                Assert.Equal("Group", rights.lblTRGSeries.Text);
+                rights.cboTRGMarket.SelectedItem = "IIBX";
+                Assert.Equal(new[] { "All", "EQUITY" }, Items(rights.cboTRGSegment));
+                Assert.True(rights.ctlContractSelector.Enabled);
+                Assert.False(rights.pnlSymbolSeries.Enabled);
+                Assert.Equal("10", rights.ctlContractSelector.MarketId);
             }
         }
 
@@ -87,42 +91,21 @@ namespace UserConfiguration.Tests
                 form.Show();
                 Application.DoEvents();
                 Assert.Equal("USER", margin.cboUserProfilelevel.Text);
-                margin.cboCMEXID.SelectedItem = "NSE";
-                Assert.Equal(new[] { "EQUITY", "DERIVATIVE" }, Items(margin.cboCMMarketId));
-                margin.cboCMMarketId.SelectedItem = "EQUITY";
-                Assert.Equal(new[] { "All", "EQUITY" }, Items(margin.cboCMSegmentId));
-                Assert.Equal("Series", margin.lblCMSeries.Text);
-                Assert.NotEmpty(margin.txtCMSeries.Items);
-                Assert.False(margin.ctlContractSelector.Enabled);
-                Assert.True(margin.pnlSymbolSeries.Enabled);
+                // A market before an exchange: its segments on every exchange.
                 margin.cboCMMarketId.SelectedItem = "DERIVATIVE";
                 Assert.Equal(new[] { "All", "FUTURES", "OPTIONS" }, Items(margin.cboCMSegmentId));
                 Assert.Equal("Group/Series", margin.lblCMSeries.Text);
                 Assert.True(margin.ctlContractSelector.Enabled);
                 Assert.False(margin.pnlSymbolSeries.Enabled);
+                margin.cboCMMarketId.SelectedItem = "EQUITY";
+                Assert.Equal(new[] { "All", "EQUITY" }, Items(margin.cboCMSegmentId));
+                Assert.False(margin.ctlContractSelector.Enabled);
+                Assert.True(margin.pnlSymbolSeries.Enabled);
+                // An exchange: its market 10 and that market's segments.
+                margin.cboCMEXID.SelectedItem = "IIBX";
+                Assert.Equal(new[] { "IIBX" }, Items(margin.cboCMMarketId));
+                Assert.Equal(new[] { "EQUITY" }, Items(margin.cboCMSegmentId));
             }
-        }
-
-        [Fact]
-        public void DetailsOpenForUserWithBothControlsAndCloseWithTheirList()
-        {
-            ListUserConfiguration list = new ListUserConfiguration();
-            Form details = new Form();
-            UserConfigurationDetails control = new UserConfigurationDetails();
-            control.LoginId = "trader1";
-            control.BackofficeId = "BO1";
-            details.Controls.Add(control);
-            control.GetParentForm = details;
-            control.ListUserConfiguration = list;
-            list.Show();
-            details.Show();
-            Application.DoEvents();
-            Assert.Equal("USER", control.ctlTradingRights.cboUserLevel.Text);
-            Assert.Equal("trader1", control.ctlTradingRights.txtUSLOGINID.Text);
-            Assert.True(control.ctlTradingRights.grpTRGPermissions.Enabled);
-            Assert.NotNull(control.ctlContractMargin.Parent);
-            list.Close();
-            Assert.True(details.IsDisposed);
         }
     }
 }

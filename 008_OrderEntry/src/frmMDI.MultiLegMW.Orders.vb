@@ -16,7 +16,7 @@ Partial Class frmMDI
     ''' </summary>
     Public Function OpenScripAdd() As frmScripAdd
         If gfrmActiveMarketWatch Is Nothing OrElse gfrmActiveMarketWatch.IsDisposed OrElse gfrmActiveMarketWatch.Helper Is Nothing Then Return Nothing
-        If mfrmScripAdd Is Nothing Then mfrmScripAdd = New frmScripAdd() With {.Owner = Me}
+        If mfrmScripAdd Is Nothing Then mfrmScripAdd = New frmScripAdd()
         Dim lobjHelper As MultiLegMW.MarketWatchHelper = gfrmActiveMarketWatch.Helper
         mfrmScripAdd.setActiveMW = gfrmActiveMarketWatch
         mfrmScripAdd.setInitialInfo(CShort(lobjHelper.NoOfLegs), lobjHelper.Exchanges, lobjHelper.Markets, lobjHelper.LegNames, CLng(lobjHelper.ID))
@@ -30,7 +30,7 @@ Partial Class frmMDI
     End Sub
 
     Public Function OpenMultiLegOrderEntry() As frmMultilegOrderEntryPanel
-        If mfrmMultilegOrderEntryPanel Is Nothing Then mfrmMultilegOrderEntryPanel = New frmMultilegOrderEntryPanel() With {.Owner = Me}
+        If mfrmMultilegOrderEntryPanel Is Nothing Then mfrmMultilegOrderEntryPanel = New frmMultilegOrderEntryPanel()
         mfrmMultilegOrderEntryPanel.Show()
         Return mfrmMultilegOrderEntryPanel
     End Function

@@ -44,6 +44,14 @@ namespace ServletServer
             {
                 { Constants.OrderConstants.URL_ADD_ORDER, AddOrder },
                 { Constants.OrderConstants.URL_EDIT_ORDER, EditOrder },
+                { Constants.MarketwatchConstants.URL_GET_ARBITRAGE_MARKET_WATCH, GetMarketWatch },
+                { Constants.MarketwatchConstants.URL_ADD_ARBITRAGE_MARKET_WATCH_TOKENS, AddMarketWatchTokens },
+                { Constants.MarketwatchConstants.URL_DELETE_ARBITRAGE_MARKET_WATCH_TOKENS, DeleteMarketWatchTokens },
+                { Constants.UserConstants.URL_ADD_Formula, r => SaveFormula(r, false) },
+                { Constants.UserConstants.URL_EDIT_FORMULA, r => SaveFormula(r, true) },
+                { Constants.UserConstants.URL_PRE_EDIT_Formula, PreEditFormula },
+                { "AddMultiLegOrder", AddMultiLegOrder },
+                { "GetMarketByPrice", GetMarketByPrice },
                 { Constants.AFXContractBean.SERVLET_NAME_AFX_CONTRACTS_SEARCH, AFXContractsSearch },
                 { Constants.AFXContractBean.SERVLET_NAME_GET_AFX_CONTRACT_DETAILS, ListAFXContracts },
             };

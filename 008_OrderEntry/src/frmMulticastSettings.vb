@@ -65,6 +65,8 @@ Public Class frmMulticastSettings
             DisablePanel()
             txtCurrMulticastIP.Text = inxIP
             txtCurrMulticastPort.Text = inxport
+            ' The saved interface (the loopback, say) is shown even when the host lookup does not list it.
+            If cinterfaceIP <> "" AndAlso Not cboCurrInterfaceIP.Items.Contains(cinterfaceIP) Then cboCurrInterfaceIP.Items.Add(cinterfaceIP)
             cboCurrInterfaceIP.SelectedItem = cinterfaceIP.ToString
             txtClientListenIP.Text = cListenIP
             txtClientListenPort.Text = cListenPort

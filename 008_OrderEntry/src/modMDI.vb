@@ -135,6 +135,7 @@ Public Module modMDI
 
         gfrmMDIMain = New frmMDI()
         gfrmMDIMain.Text = gstrMyTitle & " - " & gobjUtilityLoginDetails.UserLoginId
+        gfrmMDIMain.StartUserAlerts(IO.Path.Combine(IO.Path.GetDirectoryName(pstrSettingsFile), frmMDI.USER_ALERTS_FILE), gobjUtilityLoginDetails.UserId)
     End Sub
 
     Private Function Setting(ByVal pobjSettings As KeyValueConfigurationCollection, ByVal pstrKey As String) As String

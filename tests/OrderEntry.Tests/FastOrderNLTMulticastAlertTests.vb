@@ -1,0 +1,225 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports OrderEntry
+Imports Xunit
+
+Public Class FastOrderNLTMulticastAlertTests
+
+#Region " Helpers "
+    Private Shared ReadOnly mstrBin As String = Path.GetDirectoryName(GetType(FastOrderNLTMulticastAlertTests).Assembly.Location)
+
+    Private Shared Function FreePort(ByVal penmType As SocketType, ByVal penmProtocol As ProtocolType) As Integer
+        Using lobjSocket As New Socket(AddressFamily.InterNetwork, penmType, penmProtocol)
+            lobjSocket.Bind(New IPEndPoint(IPAddress.Loopback, 0))
+            Return CType(lobjSocket.LocalEndPoint, IPEndPoint).Port
+        End Using
+    End Function
+
+    Private Shared Function NewFolder() As String
+        Dim lstrFolder = Path.Combine(Path.GetTempPath(), "OrderEntry.Tests." & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(lstrFolder)
+        Return lstrFolder
+    End Function
+
+    Private Shared Function DirectControllerConfig(ByVal pintTcpPort As Integer, ByVal pstrGroup As String, ByVal pintUdpPort As Integer) As String
+        Return "<configuration><appSettings>" &
+            "<add key=""ClientListenIP"" value=""127.0.0.1"" /><add key=""ClientListenPort"" value=""" & pintTcpPort & """ />" &
+            "<add key=""IsBSEINX"" value=""True"" /><add key=""BSEINXMultiCastIP"" value=""" & pstrGroup & """ />" &
+            "<add key=""BSEINXMultiCastInterfaceIP"" value=""127.0.0.1"" /><add key=""BSEINXMultiCastPort"" value=""" & pintUdpPort & """ />" &
+            "</appSettings></configuration>"
+    End Function
+
+    Private Shared Function Run(ByVal pstrExe As String, ByVal pstrArgs As String, ByVal pstrFolder As String) As Process
+        Dim lobjStart As New ProcessStartInfo("mono", """" & pstrExe & """ " & pstrArgs)
+        lobjStart.WorkingDirectory = pstrFolder
+        lobjStart.UseShellExecute = False
+        lobjStart.RedirectStandardOutput = True
+        Return Process.Start(lobjStart)
+    End Function
+
+    ''' <summary>DirectController run from a folder of its own with the given config file.</summary>
+    Private Shared Function StartDirectController(ByVal pstrConfig As String) As Process
+        Dim lstrFolder = NewFolder()
+        For Each lstrFile In {"DirectController.exe", "BSEINXDirectController.dll", "DirectMessageController.dll"}
+            File.Copy(Path.Combine(mstrBin, lstrFile), Path.Combine(lstrFolder, lstrFile))
+        Next
+        File.WriteAllText(Path.Combine(lstrFolder, "DirectController.exe.config"), pstrConfig)
+        Return Run(Path.Combine(lstrFolder, "DirectController.exe"), "", lstrFolder)
+    End Function
+
+    ''' <summary>The exchange feed stand-in multicasting one MBP tick (LTP 105.50 on instrument 1001) every 100 ms.</summary>
+    Private Shared Function StartFeed(ByVal pstrGroup As String, ByVal pintUdpPort As Integer) As Process
+        Dim lstrFolder = NewFolder()
+        File.WriteAllText(Path.Combine(lstrFolder, "ticks.txt"), "MBP InstrumentCode=1001 DecimalLocator=2 LTP=10550 Volume=1500 Buy=10545x50x3 Sell=10555x45x2" & vbLf)
+        Return Run(Path.Combine(mstrBin, "ExchangeFeed.exe"), "ticks.txt " & pstrGroup & " " & pintUdpPort & " 127.0.0.1 100", lstrFolder)
+    End Function
+
+    Private Shared Function ConnectWhenListening(ByVal pintPort As Integer) As TcpClient
+        Dim ldtEnd = DateTime.Now.AddSeconds(15)
+        Do
+            Try
+                Return New TcpClient("127.0.0.1", pintPort)
+            Catch ex As SocketException
+                If DateTime.Now > ldtEnd Then Throw
+                Threading.Thread.Sleep(100)
+            End Try
+        Loop
+    End Function
+
+    Private Shared Sub StopAll(ByVal ParamArray pobjProcesses() As Process)
+        For Each lobjProcess In pobjProcesses
+            If lobjProcess IsNot Nothing AndAlso Not lobjProcess.HasExited Then lobjProcess.Kill()
+        Next
+    End Sub
+
+    ''' <summary>Runs the action and closes each message box it shows, returning their texts.</summary>
+    Private Shared Function MessagesShownBy(ByVal pobjAction As Action) As List(Of String)
+        Dim lobjTexts As New List(Of String)
+        Using lobjTimer As New Timer()
+            lobjTimer.Interval = 100
+            AddHandler lobjTimer.Tick, Sub()
+                                           For Each lfrmBox As Form In Application.OpenForms
+                                               Dim lobjField = lfrmBox.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                               If lobjField IsNot Nothing Then
+                                                   lobjTexts.Add(CStr(lobjField.GetValue(lfrmBox)))
+                                                   lfrmBox.Close()
+                                                   Exit For
+                                               End If
+                                           Next
+                                       End Sub
+            lobjTimer.Start()
+            pobjAction()
+        End Using
+        Return lobjTexts
+    End Function
+
+    Private Shared Function Find(Of T As Control)(ByVal pfrmForm As Form, ByVal pstrName As String) As T
+        Return DirectCast(pfrmForm.Controls.Find(pstrName, True)(0), T)
+    End Function
+#End Region
+
+#Region " Multicast settings "
+    <Fact>
+    Public Sub MulticastSettingsShowTheConfigAndSaveWhereDirectControllerThenListensAndJoins()
+        Dim lstrConfigFile = Path.Combine(Application.StartupPath, "DirectController.exe.config")
+        Dim lintTcpPort = FreePort(SocketType.Stream, ProtocolType.Tcp), lintUdpPort = FreePort(SocketType.Dgram, ProtocolType.Udp)
+        Dim lobjController As Process = Nothing, lobjFeed As Process = Nothing
+        File.WriteAllText(lstrConfigFile, DirectControllerConfig(1, "239.255.7.1", 2))
+        Try
+            Using lfrmSettings As New frmMulticastSettings()
+                lfrmSettings.Show()
+                Assert.Equal("239.255.7.1", Find(Of TextBox)(lfrmSettings, "txtCurrMulticastIP").Text)
+                Assert.Equal("2", Find(Of TextBox)(lfrmSettings, "txtCurrMulticastPort").Text)
+                Assert.Equal("127.0.0.1", Find(Of ComboBox)(lfrmSettings, "cboCurrInterfaceIP").Text)
+                Assert.Equal("127.0.0.1", Find(Of TextBox)(lfrmSettings, "txtClientListenIP").Text)
+                Assert.Equal("1", Find(Of TextBox)(lfrmSettings, "txtClientListenPort").Text)
+                Assert.True(Find(Of CheckBox)(lfrmSettings, "ckbBSEINXMulticast").Checked)
+
+                Find(Of TextBox)(lfrmSettings, "txtCurrMulticastIP").Text = "239.255.7.2"
+                Find(Of TextBox)(lfrmSettings, "txtCurrMulticastPort").Text = CStr(lintUdpPort)
+                Find(Of TextBox)(lfrmSettings, "txtClientListenPort").Text = CStr(lintTcpPort)
+                Assert.Equal({"Setting save successfully"}, MessagesShownBy(Sub() Find(Of Button)(lfrmSettings, "btnUpdate").PerformClick()))
+            End Using
+
+            lobjController = StartDirectController(File.ReadAllText(lstrConfigFile))
+            Using lobjClient = ConnectWhenListening(lintTcpPort), lobjReader As New StreamReader(lobjClient.GetStream())
+                Dim lbytLines = Text.Encoding.UTF8.GetBytes("CONNECT|7|K7" & vbLf & "OPENMBP|7|K7|1001^5^3^1001^X" & vbLf)
+                lobjClient.GetStream().Write(lbytLines, 0, lbytLines.Length)
+                lobjFeed = StartFeed("239.255.7.2", lintUdpPort)
+                lobjClient.ReceiveTimeout = 15000
+                Dim lstrLine As String
+                Do
+                    lstrLine = lobjReader.ReadLine()
+                Loop Until lstrLine.StartsWith("60|")
+                Assert.StartsWith("60|", lstrLine)
+                Assert.Equal("105.50", lstrLine.Split("|"c)(8))
+            End Using
+        Finally
+            StopAll(lobjController, lobjFeed)
+            File.Delete(lstrConfigFile)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MulticastSettingsRefuseABadAddressAndLeaveTheFile()
+        Dim lstrConfigFile = Path.Combine(Application.StartupPath, "DirectController.exe.config")
+        Dim lstrConfig = DirectControllerConfig(1, "239.255.7.1", 2)
+        File.WriteAllText(lstrConfigFile, lstrConfig)
+        Try
+            Using lfrmSettings As New frmMulticastSettings()
+                lfrmSettings.Show()
+                Find(Of TextBox)(lfrmSettings, "txtClientListenIP").Text = "127.0.0.300"
+                Assert.Equal({"Enter valid Client Listen Address!"}, MessagesShownBy(Sub() Find(Of Button)(lfrmSettings, "btnUpdate").PerformClick()))
+                Assert.True(lfrmSettings.Visible)
+            End Using
+            Assert.Equal(lstrConfig, File.ReadAllText(lstrConfigFile))
+        Finally
+            File.Delete(lstrConfigFile)
+        End Try
+    End Sub
+#End Region
+
+#Region " User alerts "
+    <Fact>
+    Public Sub LastTradedPriceAlertFiresAtItsValueAtMostCountTimesIntervalApart()
+        Dim lintTcpPort = FreePort(SocketType.Stream, ProtocolType.Tcp), lintUdpPort = FreePort(SocketType.Dgram, ProtocolType.Udp)
+        Dim lobjController = StartDirectController(DirectControllerConfig(lintTcpPort, "239.255.7.3", lintUdpPort))
+        Dim lobjFeed As Process = Nothing
+        Dim lstrFolder = NewFolder()
+        File.WriteAllText(Path.Combine(lstrFolder, "FrontEnd.config"),
+            "<configuration><appSettings><add key=""UserId"" value=""7"" /><add key=""LoginId"" value=""ASHA"" /><add key=""LoginKey"" value=""K7"" />" &
+            "<add key=""ExchangeMarketSegments"" value=""5:3:5"" /><add key=""DirectControllerIP"" value=""127.0.0.1"" />" &
+            "<add key=""DirectControllerPort"" value=""" & lintTcpPort & """ /></appSettings></configuration>")
+        ' The user's alert (105.50 reaches 105.00, twice at most, 1 s apart) and another user's.
+        File.WriteAllText(Path.Combine(lstrFolder, frmMDI.USER_ALERTS_FILE),
+            "7|1001|5|3|INXFUT|2|1|watch|11|1|2|1|1050000" & vbLf & "8|1001|5|3|INXFUT|9|0|other|12|1|2|1|1000000" & vbLf)
+        Try
+            ConnectWhenListening(lintTcpPort).Close()
+            modMDI.Start(Path.Combine(lstrFolder, "FrontEnd.config"))
+            gfrmMDIMain.Show()
+            lobjFeed = StartFeed("239.255.7.3", lintUdpPort)
+            Dim lobjShown As New List(Of String), lobjAt As New List(Of Double)
+            Dim lobjWatch = Stopwatch.StartNew()
+            Dim lobjBroadcast = gfrmMDIMain.Controls.Find("txtBroadcast", True)(0)
+            While lobjWatch.Elapsed.TotalSeconds < 15 AndAlso (lobjShown.Count = 0 OrElse lobjWatch.Elapsed.TotalSeconds < lobjAt(0) + 4)
+                Application.DoEvents()
+                If lobjBroadcast.Text <> "" AndAlso (lobjShown.Count = 0 OrElse lobjShown(lobjShown.Count - 1) <> lobjBroadcast.Text) Then
+                    lobjShown.Add(lobjBroadcast.Text) : lobjAt.Add(lobjWatch.Elapsed.TotalSeconds)
+                End If
+                Threading.Thread.Sleep(20)
+            End While
+            Assert.Equal(2, lobjShown.Count)
+            Assert.StartsWith("Alert 11 : INXFUT at 105.5 reached 105 (1 of 2", lobjShown(0))
+            Assert.StartsWith("Alert 11 : INXFUT at 105.5 reached 105 (2 of 2", lobjShown(1))
+            Assert.True(lobjAt(1) - lobjAt(0) >= 1, "hits " & (lobjAt(1) - lobjAt(0)) & " s apart")
+        Finally
+            StopAll(lobjController, lobjFeed)
+            gobjDirectControllerSocket.Close()
+            gfrmMDIMain.Close()
+        End Try
+    End Sub
+
+    <Theory>
+    <InlineData("1", 1055000L, "1001^5^3", "105.50", True)>
+    <InlineData("1", 1050000L, "1001^5^3", "105.50", False)>
+    <InlineData("2", 1060000L, "1001^5^3", "105.50", False)>
+    <InlineData("3", 1060000L, "1001^5^3", "105.50", True)>
+    <InlineData("3", 1060000L, "1001^5^3", "0.00", False)>
+    <InlineData("2", 1000000L, "1002^5^3", "105.50", False)>
+    Public Sub AlertComparesTheLastTradedPriceOfItsOwnScriptOnly(ByVal pstrType As String, ByVal plngValue As Long, ByVal pstrKey As String, ByVal pstrLTP As String, ByVal pblnHit As Boolean)
+        Dim lobjAlert As New UserAlert(pstrKey)
+        lobjAlert.Count = 1
+        lobjAlert.UserAlertDetails.Add(New UserAlertDetails With {.AlertID = "1", .PriceType = "1", .Type = pstrType, .Value = plngValue})
+        Dim lobjThread As New UserAlertThread(lobjAlert)
+        Dim lintHits As Integer
+        AddHandler lobjThread.AlertHit, Sub(a, b, c, d, e, f, g, h, i, j, k, l) lintHits += 1
+        lobjThread.CheckValues("1001^5^3", "60|t|5|3|1001|||1500|" & pstrLTP & "|")
+        Assert.Equal(If(pblnHit, 1, 0), lintHits)
+    End Sub
+#End Region
+
+End Class

@@ -163,6 +163,25 @@ Public Class FastOrderNLTMulticastAlertTests
     End Sub
 #End Region
 
+#Region " NLT square-off "
+    <Fact>
+    Public Sub NLTSquareOffRefusesAQuantityAboveThePosition()
+        Dim lobjDetails As New List(Of NLTSquareoffDetail)
+        Using lfrmNLT As New frmNLTSquareOff(-10, 105D)
+            AddHandler lfrmNLT.NLTDetail, Sub(d) lobjDetails.Add(d)
+            lfrmNLT.Show()
+            Assert.Equal("10", Find(Of TextBox)(lfrmNLT, "txtQty").Text)
+            Find(Of TextBox)(lfrmNLT, "txtQty").Text = "11"
+            Find(Of TextBox)(lfrmNLT, "txtBrokerId").Text = "77"
+            Assert.Equal({"Please Select a Quantity Smaller or equal to 10"}, MessagesShownBy(Sub() Find(Of Button)(lfrmNLT, "btnSend").PerformClick()))
+            Assert.True(lfrmNLT.Visible)
+            Assert.Empty(lobjDetails)
+            Find(Of Button)(lfrmNLT, "btnCancel").PerformClick()
+            Assert.Equal({CType(Nothing, NLTSquareoffDetail)}, lobjDetails)
+        End Using
+    End Sub
+#End Region
+
 #Region " User alerts "
     <Fact>
     Public Sub LastTradedPriceAlertFiresAtItsValueAtMostCountTimesIntervalApart()

@@ -11,6 +11,7 @@ Partial Public Class frmMDI
         If mfrmFastOrderEntryPanel Is Nothing OrElse mfrmFastOrderEntryPanel.IsDisposed Then
             mfrmFastOrderEntryPanel = New frmFastOrderEntryPanel()
             mfrmFastOrderEntryPanel.Owner = Me
+            mfrmFastOrderEntryPanel.InitializeBackOfficeIDControl()
         End If
         mfrmFastOrderEntryPanel.Show()
         If TypeOf pobjOrder Is CashOrderInfo Then

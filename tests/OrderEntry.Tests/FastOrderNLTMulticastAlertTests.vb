@@ -76,9 +76,12 @@ Public Class FastOrderNLTMulticastAlertTests
         Next
     End Sub
 
-    ''' <summary>Runs the action and closes each message box it shows, returning their texts.</summary>
-    Private Shared Function MessagesShownBy(ByVal pobjAction As Action) As List(Of String)
-        Dim lobjTexts As New List(Of String)
+    ''' <summary>
+    ''' Runs the action and closes each message box it shows, returning their texts; an NLT square-off
+    ''' window it opens is handed to pobjNLT once.
+    ''' </summary>
+    Private Shared Function MessagesShownBy(ByVal pobjAction As Action, Optional ByVal pobjNLT As Action(Of frmNLTSquareOff) = Nothing) As List(Of String)
+        Dim lobjTexts As New List(Of String), lobjSeen As New List(Of Form)
         Using lobjTimer As New Timer()
             lobjTimer.Interval = 100
             AddHandler lobjTimer.Tick, Sub()
@@ -87,6 +90,10 @@ Public Class FastOrderNLTMulticastAlertTests
                                                If lobjField IsNot Nothing Then
                                                    lobjTexts.Add(CStr(lobjField.GetValue(lfrmBox)))
                                                    lfrmBox.Close()
+                                                   Exit For
+                                               ElseIf pobjNLT IsNot Nothing AndAlso TypeOf lfrmBox Is frmNLTSquareOff AndAlso lfrmBox.Visible AndAlso Not lobjSeen.Contains(lfrmBox) Then
+                                                   lobjSeen.Add(lfrmBox)
+                                                   pobjNLT(DirectCast(lfrmBox, frmNLTSquareOff))
                                                    Exit For
                                                End If
                                            Next
@@ -100,6 +107,103 @@ Public Class FastOrderNLTMulticastAlertTests
     Private Shared Function Find(Of T As Control)(ByVal pfrmForm As Form, ByVal pstrName As String) As T
         Return DirectCast(pfrmForm.Controls.Find(pstrName, True)(0), T)
     End Function
+#End Region
+
+#Region " Fast order entry panel "
+    ''' <summary>The start with its servlet server at the stand-in (DirectController down), the main window shown.</summary>
+    Private Shared Function StartWithServletServer() As ServletServer.Server
+        Dim lstrURL = "http://127.0.0.1:" & FreePort(SocketType.Stream, ProtocolType.Tcp) & "/"
+        Dim lobjServer As New ServletServer.Server(lstrURL)
+        lobjServer.Start()
+        Dim lstrSettings = Path.Combine(NewFolder(), "FrontEnd.config")
+        File.WriteAllText(lstrSettings,
+            "<configuration><appSettings><add key=""UserId"" value=""7"" /><add key=""LoginId"" value=""ASHA"" /><add key=""LoginKey"" value=""K7"" />" &
+            "<add key=""gstrMyTitle"" value=""FE"" /><add key=""ExchangeMarketSegments"" value=""1:1:1,2:2:2"" /><add key=""gblnAllowNLTOrders"" value=""True"" />" &
+            "<add key=""DirectControllerIP"" value=""127.0.0.1"" /><add key=""DirectControllerPort"" value=""" & FreePort(SocketType.Stream, ProtocolType.Tcp) & """ />" &
+            "<add key=""ServletServerURL"" value=""" & lstrURL & """ /></appSettings></configuration>")
+        modMDI.Start(lstrSettings)
+        gfrmMDIMain.Show()
+        Return lobjServer
+    End Function
+
+    Private Shared Function Received(ByVal pobjServer As ServletServer.Server, ByVal pintCount As Integer) As ServletServer.ServletRequest
+        Dim lobjWatch = Stopwatch.StartNew()
+        While pobjServer.Received.Count < pintCount AndAlso lobjWatch.Elapsed.TotalSeconds < 10
+            Application.DoEvents() : Threading.Thread.Sleep(20)
+        End While
+        Return pobjServer.Received(pintCount - 1)
+    End Function
+
+    Private Shared Function CashOrder() As CashOrderInfo
+        Dim lobjOrder As New CashOrderInfo()
+        lobjOrder.SecurityInfo = DirectCast(gobjUtilityScript.GetScript(1, 500325, 1), Utilities.SecurityBase)
+        lobjOrder.Mode = 1 : lobjOrder.BuySellIndicator = "BUY" : lobjOrder.Exchange = "BSE" : lobjOrder.Market = "EQUITY"
+        lobjOrder.Token = 500325 : lobjOrder.Symbol = "RELIANCE" : lobjOrder.Series = "A"
+        lobjOrder.Price = "2500" : lobjOrder.DisclosedVolume = ""
+        Return lobjOrder
+    End Function
+
+    Private Shared Function DerivativesOrder(ByVal pintMode As Integer) As DerivativesOrderInfo
+        Dim lobjOrder As New DerivativesOrderInfo()
+        lobjOrder.ContractInfo = DirectCast(gobjUtilityScript.GetScript(2, 35001, 2), Utilities.ContractBase)
+        lobjOrder.Mode = pintMode : lobjOrder.BuySellIndicator = "SELL" : lobjOrder.Exchange = "NSE" : lobjOrder.Market = "DERIVATIVE"
+        lobjOrder.Token = 35001 : lobjOrder.Symbol = "NIFTY" : lobjOrder.InstrumentName = "FUTIDX"
+        lobjOrder.Price = "24000" : lobjOrder.Volume = "50" : lobjOrder.DisclosedVolume = ""
+        lobjOrder.OrderId = "99" : lobjOrder.OrderNumber = "99" : lobjOrder.BackOfficeId = "C2"
+        Return lobjOrder
+    End Function
+
+    <Fact>
+    Public Sub FastOrderPanelSendsCashAndDerivativesOrdersAndShowsAFailedReply()
+        Dim lobjServer = StartWithServletServer()
+        Try
+            Dim lfrmPanel = gfrmMDIMain.OpenFastOrderEntryPanel(CashOrder())
+            lfrmPanel.Controls.Find("ctlBackOfficeId", True)(0).Controls(0).Text = "C1"
+            Find(Of TextBox)(lfrmPanel, "txtVolume").Text = "10"
+            Assert.Empty(MessagesShownBy(Sub() Find(Of Button)(lfrmPanel, "btnSend").PerformClick()))
+            Dim lobjCash = Received(lobjServer, 1)
+            Assert.Equal({"AddOrder", "RELIANCE", "10", "2500", "C1"}, {lobjCash.Servlet, lobjCash("OESymbol"), lobjCash("OEVolume"), lobjCash("OEPrice"), lobjCash("UserBackOfficeId")})
+
+            lfrmPanel = gfrmMDIMain.OpenFastOrderEntryPanel(DerivativesOrder(1))
+            lfrmPanel.Controls.Find("ctlBackOfficeId", True)(0).Controls(0).Text = "C2"
+            Assert.Empty(MessagesShownBy(Sub() Find(Of Button)(lfrmPanel, "btnSend").PerformClick()))
+            Dim lobjDerivatives = Received(lobjServer, 2)
+            Assert.Equal({"AddOrder", "35001", "50", "24000"}, {lobjDerivatives.Servlet, lobjDerivatives("OEToken"), lobjDerivatives("OEVolume"), lobjDerivatives("OEPrice")})
+
+            ' A modification of an order the server does not hold fails; its message shows in the main window.
+            lfrmPanel = gfrmMDIMain.OpenFastOrderEntryPanel(DerivativesOrder(2))
+            Assert.Empty(MessagesShownBy(Sub() Find(Of Button)(lfrmPanel, "btnSend").PerformClick()))
+            Assert.Equal("EditOrder", Received(lobjServer, 3).Servlet)
+            Dim lobjBroadcast = gfrmMDIMain.Controls.Find("txtBroadcast", True)(0)
+            Dim lobjWatch = Stopwatch.StartNew()
+            While lobjBroadcast.Text = "" AndAlso lobjWatch.Elapsed.TotalSeconds < 10
+                Application.DoEvents() : Threading.Thread.Sleep(20)
+            End While
+            Assert.Equal("No order 99 to modify", lobjBroadcast.Text)
+        Finally
+            lobjServer.Stop()
+            gfrmMDIMain.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FastOrderPanelRefusesAnEmptyQuantity()
+        Dim lobjServer = StartWithServletServer()
+        Try
+            Dim lfrmPanel = gfrmMDIMain.OpenFastOrderEntryPanel(CashOrder())
+            lfrmPanel.Controls.Find("ctlBackOfficeId", True)(0).Controls(0).Text = "C1"
+            Find(Of TextBox)(lfrmPanel, "txtVolume").Text = ""
+            Dim lobjShown = MessagesShownBy(Sub() Find(Of Button)(lfrmPanel, "btnSend").PerformClick())
+            Assert.Equal(1, lobjShown.Count)
+            Assert.StartsWith("Quantity : ", lobjShown(0))
+            Assert.True(lfrmPanel.Visible)
+            Threading.Thread.Sleep(200)
+            Assert.Empty(lobjServer.Received)
+        Finally
+            lobjServer.Stop()
+            gfrmMDIMain.Close()
+        End Try
+    End Sub
 #End Region
 
 #Region " Multicast settings "
@@ -164,6 +268,49 @@ Public Class FastOrderNLTMulticastAlertTests
 #End Region
 
 #Region " NLT square-off "
+    Private Shared Function Field(Of T)(ByVal pobjTicket As Object, ByVal pstrName As String) As T
+        Return DirectCast(pobjTicket.GetType().GetProperty(pstrName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(pobjTicket), T)
+    End Function
+
+    <Fact>
+    Public Sub NLTSquareOffFromTheFuturesTicketCarriesQuantityPriceAndBrokerIntoTheOrder()
+        Dim lobjServer = StartWithServletServer()
+        Try
+            Dim lfrmFloating = DirectCast(gfrmMDIMain.OpenOrderWindow(New DerivativesOrderInfo With {.Market = Constants.General.MKT_DERIVATIVE}, "SELL"), frmFloatingOrder)
+            Application.DoEvents()
+            Dim lctlTicket = DirectCast(lfrmFloating.Controls(0).Controls(0), BuySellFuturesControl)
+            Field(Of ComboBox)(lctlTicket, "cboExchange").SelectedItem = "NSE"
+            Dim lctlSelector = Field(Of ContractSelector.ContractSelector)(lctlTicket, "ctlContractSelector")
+            lctlSelector.InstrumentName = "FUTIDX" : lctlSelector.Symbol = "NIFTY"
+            Field(Of Object)(lctlTicket, "ctlBackOfficeId").SetTxtBackOfficeId = "C1"
+            Field(Of TextBox)(lctlTicket, "txtVolume").Text = "50"
+            Field(Of TextBox)(lctlTicket, "txtPrice").Text = "24000"
+
+            Dim lchkNLT = Field(Of CheckBox)(lctlTicket, "chkBlockDeal")
+            Assert.Empty(MessagesShownBy(Sub() GetType(CheckBox).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(lchkNLT, {EventArgs.Empty}),
+                                         Sub(nlt)
+                                             Assert.Equal("50", Find(Of TextBox)(nlt, "txtQty").Text)
+                                             Assert.Equal("24000", Find(Of TextBox)(nlt, "txtPrice").Text)
+                                             Find(Of TextBox)(nlt, "txtQty").Text = "20"
+                                             Find(Of TextBox)(nlt, "txtPrice").Text = "23990"
+                                             Find(Of TextBox)(nlt, "txtBrokerId").Text = "321"
+                                             Find(Of Button)(nlt, "btnSend").PerformClick()
+                                         End Sub))
+            Assert.True(lchkNLT.Checked)
+            Assert.Equal({"20", "23990", "321"}, {Field(Of TextBox)(lctlTicket, "txtVolume").Text, Field(Of TextBox)(lctlTicket, "txtPrice").Text, Field(Of TextBox)(lctlTicket, "txtBrokerCode").Text})
+
+            ' Enter: the ticket takes its fields into its order (and validates it).
+            MessagesShownBy(Sub() DirectCast(lctlTicket, IBuySellControl).SaveOrder())
+            Dim lobjOrder = Field(Of DerivativesOrderInfo)(lctlTicket, "OrderInfo")
+            Assert.Equal({"20", "23990", "321"}, {lobjOrder.Volume, lobjOrder.Price, lobjOrder.NLTBrokerID})
+            Assert.True(lobjOrder.BlockDeal)
+            lfrmFloating.Dispose()
+        Finally
+            lobjServer.Stop()
+            gfrmMDIMain.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub NLTSquareOffRefusesAQuantityAboveThePosition()
         Dim lobjDetails As New List(Of NLTSquareoffDetail)

@@ -123,6 +123,7 @@ Public Class FastOrderNLTMulticastAlertTests
             "<add key=""ServletServerURL"" value=""" & lstrURL & """ /></appSettings></configuration>")
         modMDI.Start(lstrSettings)
         gfrmMDIMain.Show()
+        gstrTransactionPwd = "t7"   ' as when the user has entered it this session
         Return lobjServer
     End Function
 
@@ -281,29 +282,40 @@ Public Class FastOrderNLTMulticastAlertTests
             Dim lctlTicket = DirectCast(lfrmFloating.Controls(0).Controls(0), BuySellFuturesControl)
             Field(Of ComboBox)(lctlTicket, "cboExchange").SelectedItem = "NSE"
             Dim lctlSelector = Field(Of ContractSelector.ContractSelector)(lctlTicket, "ctlContractSelector")
-            lctlSelector.InstrumentName = "FUTIDX" : lctlSelector.Symbol = "NIFTY"
+            lctlSelector.InstrumentName = "FUTIDX" : lctlSelector.Symbol = "NIFTY" : lctlSelector.OptionType = "XX"
+            DirectCast(lctlSelector.Controls(0).Controls(2), ComboBox).SelectedIndex = 1   ' the second expiry: contract 35002
             Field(Of Object)(lctlTicket, "ctlBackOfficeId").SetTxtBackOfficeId = "C1"
-            Field(Of TextBox)(lctlTicket, "txtVolume").Text = "50"
+            Field(Of TextBox)(lctlTicket, "txtVolume").Text = "100"
             Field(Of TextBox)(lctlTicket, "txtPrice").Text = "24000"
+            Field(Of TextBox)(lctlTicket, "txtTriggerPrice").Text = "0"
 
             Dim lchkNLT = Field(Of CheckBox)(lctlTicket, "chkBlockDeal")
             Assert.Empty(MessagesShownBy(Sub() GetType(CheckBox).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(lchkNLT, {EventArgs.Empty}),
                                          Sub(nlt)
-                                             Assert.Equal("50", Find(Of TextBox)(nlt, "txtQty").Text)
+                                             Assert.Equal("100", Find(Of TextBox)(nlt, "txtQty").Text)
                                              Assert.Equal("24000", Find(Of TextBox)(nlt, "txtPrice").Text)
-                                             Find(Of TextBox)(nlt, "txtQty").Text = "20"
+                                             Find(Of TextBox)(nlt, "txtQty").Text = "50"
                                              Find(Of TextBox)(nlt, "txtPrice").Text = "23990"
                                              Find(Of TextBox)(nlt, "txtBrokerId").Text = "321"
                                              Find(Of Button)(nlt, "btnSend").PerformClick()
                                          End Sub))
             Assert.True(lchkNLT.Checked)
-            Assert.Equal({"20", "23990", "321"}, {Field(Of TextBox)(lctlTicket, "txtVolume").Text, Field(Of TextBox)(lctlTicket, "txtPrice").Text, Field(Of TextBox)(lctlTicket, "txtBrokerCode").Text})
+            Assert.Equal({"50", "23990", "321"}, {Field(Of TextBox)(lctlTicket, "txtVolume").Text, Field(Of TextBox)(lctlTicket, "txtPrice").Text, Field(Of TextBox)(lctlTicket, "txtBrokerCode").Text})
 
-            ' Enter: the ticket takes its fields into its order (and validates it).
-            MessagesShownBy(Sub() DirectCast(lctlTicket, IBuySellControl).SaveOrder())
+            ' Enter validates, the confirm key sends.
+            Assert.Empty(MessagesShownBy(Sub()
+                                             DirectCast(lctlTicket, IBuySellControl).SaveOrder()
+                                             DirectCast(lctlTicket, IBuySellControl).SaveOrder()
+                                         End Sub))
+            Dim lobjSent = Received(lobjServer, 1)
+            Assert.Equal({"AddOrder", "35002", "50", "23990"}, {lobjSent.Servlet, lobjSent("OEToken"), lobjSent("OEVolume"), lobjSent("OEPrice")})
             Dim lobjOrder = Field(Of DerivativesOrderInfo)(lctlTicket, "OrderInfo")
-            Assert.Equal({"20", "23990", "321"}, {lobjOrder.Volume, lobjOrder.Price, lobjOrder.NLTBrokerID})
+            Assert.Equal("321", lobjOrder.NLTBrokerID)
             Assert.True(lobjOrder.BlockDeal)
+            Dim lobjWatch = Stopwatch.StartNew()
+            While lobjWatch.ElapsedMilliseconds < 500   ' the reply arrives on another thread
+                Application.DoEvents() : Threading.Thread.Sleep(20)
+            End While
             lfrmFloating.Dispose()
         Finally
             lobjServer.Stop()

@@ -49,6 +49,8 @@ Public Class frmMDI
     ''' sell. May be called from any thread.
     ''' </summary>
     Public Sub OrderSentShowBroadCastMsg(ByVal pstrMessage As String, ByVal pstrBuySellIndicator As String)
+        ' A reply that arrives after the window has closed has nowhere to show.
+        If Me.IsDisposed OrElse Me.Disposing Then Exit Sub
         If Me.InvokeRequired Then
             Me.BeginInvoke(New Action(Of String, String)(AddressOf OrderSentShowBroadCastMsg), pstrMessage, pstrBuySellIndicator)
             Exit Sub

@@ -146,6 +146,7 @@ Public Module modMDI
 
         gfrmMDIMain = New frmMDI()
         gfrmMDIMain.Text = gstrMyTitle & " - " & gobjUtilityLoginDetails.UserLoginId
+        gfrmMDIMain.StartUserAlerts(IO.Path.Combine(IO.Path.GetDirectoryName(pstrSettingsFile), frmMDI.USER_ALERTS_FILE), gobjUtilityLoginDetails.UserId)
     End Sub
 
     ''' <summary>Keeps the last traded price of each 61 line DirectController sends (LDB mode).</summary>

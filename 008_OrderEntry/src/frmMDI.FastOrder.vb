@@ -1,6 +1,7 @@
 ''' <summary>
-''' The fast order entry panel, opened from the main window for an order (PlaceOrder); the failed
-''' replies it reports (OrderSent) show in the broadcast line.
+''' The fast order entry panel, opened from the main window for an order (PlaceOrder): Orders, Fast
+''' Buy or Fast Sell, for the selected row of the active market watch. The failed replies it reports
+''' (OrderSent) show in the broadcast line.
 ''' </summary>
 Partial Public Class frmMDI
 
@@ -21,6 +22,16 @@ Partial Public Class frmMDI
         End If
         Return mfrmFastOrderEntryPanel
     End Function
+
+    ''' <summary>The fast order panel for the selected row of the active market watch, at the row's price.</summary>
+    Private Sub OpenFastOrderFromMarketWatch(ByVal pstrBuySell As String)
+        If gfrmActiveMarketWatch Is Nothing OrElse gfrmActiveMarketWatch.IsDisposed Then Exit Sub
+        Dim lobjOrder As OrderInfo = GetMarketWatchOrder(gfrmActiveMarketWatch, pstrBuySell)
+        If lobjOrder Is Nothing Then Exit Sub
+        lobjOrder.BuySellIndicator = pstrBuySell
+        lobjOrder.Mode = BuySellCashControl.MODES.Add
+        OpenFastOrderEntryPanel(lobjOrder)
+    End Sub
 
     Private Sub mfrmFastOrderEntryPanel_OrderSent(ByVal pstrMessage As String, ByVal pstrBuySellIndicator As String) Handles mfrmFastOrderEntryPanel.OrderSent
         OrderSentShowBroadCastMsg(pstrMessage, pstrBuySellIndicator)

@@ -59,18 +59,24 @@ Partial Class frmMDI
     ''' (leg 0 on a formula column) at the row's price for that side.
     ''' </summary>
     Private Sub OpenMarketWatchOrder(ByVal sender As frmMultiLegMW, ByVal pstrBuySell As String)
+        Dim lobjOrder As OrderInfo = GetMarketWatchOrder(sender, pstrBuySell)
+        If lobjOrder IsNot Nothing Then OpenOrderWindow(lobjOrder, pstrBuySell)
+    End Sub
+
+    ''' <summary>The order for the selected cell's leg of a watch's row, at the row's price for that side.</summary>
+    Private Function GetMarketWatchOrder(ByVal sender As frmMultiLegMW, ByVal pstrBuySell As String) As OrderInfo
         Dim lctlGrid As MultiLegMW.MultiLegMW = sender.MarketWatchControl
-        If lctlGrid.CurRow < 0 OrElse lctlGrid.CurRow >= lctlGrid.MaxRow Then Exit Sub
+        If lctlGrid.CurRow < 0 OrElse lctlGrid.CurRow >= lctlGrid.MaxRow Then Return Nothing
         Dim lintLeg As Integer = 0
         If lctlGrid.CurCol < lctlGrid.MaxCol AndAlso lctlGrid.MW_Columns_Array(lctlGrid.CurCol).FormulaText.Trim = "" Then lintLeg = lctlGrid.MW_Columns_Array(lctlGrid.CurCol).LegID
         Dim lstrKey As String = lctlGrid.GetKeys(lctlGrid.CurRow, lintLeg)
         Dim lintSide As Integer = If(pstrBuySell = Constants.General.SELL, 2, 1)
         Dim lobjOrders As ArrayList = GetCurrentlySelectedScript(lstrKey, lintSide, lintLeg, False, lstrKey, True)
-        If lobjOrders Is Nothing OrElse lobjOrders.Count = 0 Then Exit Sub
+        If lobjOrders Is Nothing OrElse lobjOrders.Count = 0 Then Return Nothing
         gfrmActiveMarketWatch = sender
         Dim lobjOrder As OrderInfo = CType(lobjOrders(0), OrderInfo)
         lobjOrder.Price = GetCurrentlySelectedScriptPrice(lstrKey, lintSide)
-        OpenOrderWindow(lobjOrder, pstrBuySell)
-    End Sub
+        Return lobjOrder
+    End Function
 
 End Class

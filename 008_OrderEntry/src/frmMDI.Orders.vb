@@ -15,6 +15,8 @@ Partial Public Class frmMDI
         lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Sell", Nothing, Sub() OpenOrderWindow(New CashOrderInfo() With {.Market = Constants.General.MKT_EQUITY}, Constants.General.SELL), Keys.F2))
         lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Derivatives Buy", Nothing, Sub() OpenOrderWindow(New DerivativesOrderInfo() With {.Market = Constants.General.MKT_DERIVATIVE}, Constants.General.BUY), Keys.Shift Or Keys.F1))
         lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("D&erivatives Sell", Nothing, Sub() OpenOrderWindow(New DerivativesOrderInfo() With {.Market = Constants.General.MKT_DERIVATIVE}, Constants.General.SELL), Keys.Shift Or Keys.F2))
+        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Fast Buy", Nothing, Sub() OpenFastOrderFromMarketWatch(Constants.General.BUY)))
+        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("Fast Se&ll", Nothing, Sub() OpenFastOrderFromMarketWatch(Constants.General.SELL)))
         mnuMain.Items.Add(lmnuOrders)
     End Sub
 

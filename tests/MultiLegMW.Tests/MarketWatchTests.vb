@@ -84,4 +84,26 @@ Public Class MarketWatchTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FastBuyOnTheMenuSendsTheSelectedRowsContractFromTheFastOrderPanel()
+        Using fe As New FrontEnd
+            fe.AddRow("1100001", "1100002")
+            Dim grid = fe.OpenMarketWatch().MarketWatchControl
+            fe.ReadLine()
+            fe.Feed(FrontEnd.Tick("1100002", "101", "101.75"), Function() grid.MWData_2D_Array(0)(7).Value = "101.75")
+
+            grid.OnItemClicked(0, 7)
+            Dim orders = gfrmMDIMain.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).Single(Function(m) m.Text = "&Orders")
+            orders.DropDownItems.OfType(Of ToolStripMenuItem).Single(Function(m) m.Text = "&Fast Buy").PerformClick()
+            Dim panel = Application.OpenForms.OfType(Of frmFastOrderEntryPanel)().Single()
+            panel.Controls.Find("ctlBackOfficeId", True)(0).Controls(0).Text = "C1"
+            panel.Controls.Find("txtVolume", True)(0).Text = "2"
+            Assert.Empty(Dialogs.Answer(Sub() CType(panel.Controls.Find("btnSend", True)(0), Button).PerformClick()))
+            FrontEnd.WaitFor(Function() fe.Server.Orders.Count = 1)
+            FrontEnd.WaitFor(Function() False, seconds:=0.5)
+            Dim order = fe.Server.Orders.Values.Single()
+            Assert.Equal({"1100002", "1", "2", "101.75"}, {order("OEToken"), order("OEBuySellIndicator"), order("OEVolume"), order("OEPrice")})
+        End Using
+    End Sub
+
 End Class

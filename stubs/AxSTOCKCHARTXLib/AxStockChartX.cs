@@ -1,4 +1,4 @@
-// Stands in for AxSTOCKCHARTXLib.AxStockChartX, the StockChartX ActiveX stock chart control
+// Stands in for AxSTOCKCHARTXLib.AxStockChartX, the ActiveX stock chart control
 // (a renderer) that frmChart (001_Chart) hosts. An ActiveX control (AxHost) cannot be shown under
 // Mono, so this is a plain Control holding only the members frmChart uses: it keeps the bars it is
 // given and draws them in the price style, scale, axes, grid, labels and crosshairs it is set to,

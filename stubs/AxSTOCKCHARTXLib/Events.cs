@@ -1,4 +1,4 @@
-// Stands in for the event types of AxSTOCKCHARTXLib, the .NET wrapper of the StockChartX ActiveX
+// Stands in for the event types of AxSTOCKCHARTXLib, the .NET wrapper of the ActiveX
 // stock chart control that frmChart (001_Chart) hosts: one delegate and one argument class per
 // event frmChart subscribes to, named as the ActiveX import names them.
 namespace AxSTOCKCHARTXLib

@@ -20,6 +20,11 @@ Partial Public Class frmMDI
         mnuMain.Items.Add(lmnuOrders)
     End Sub
 
+    ' The floating order window only hides when closed; where it was left is saved as the main window closes.
+    Private Sub frmMDI_FormClosedOrders(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        If mfrmFloatingOrder IsNot Nothing Then mfrmFloatingOrder.SaveWinSizenLoc()
+    End Sub
+
     ''' <summary>Shows the floating order window with a new order of the given side.</summary>
     Public Function OpenOrderWindow(ByVal pobjOrder As OrderInfo, ByVal pstrBuySellIndicator As String) As frmFloatingOrder
         If mfrmFloatingOrder Is Nothing OrElse mfrmFloatingOrder.IsDisposed Then

@@ -37,16 +37,22 @@ Public Class OrderTicketTests
             "<add key=""ExchangeMarketSegments"" value=""2:1:1,2:2:2"" /><add key=""DirectControllerIP"" value=""127.0.0.1"" />" &
             "<add key=""DirectControllerPort"" value=""" & port & """ /><add key=""ServletServerURL"" value=""" & url & """ />" &
             "</appSettings></configuration>")
-        ' The cash ticket reads ISSOR through AppSettingsReader, from the settings of the process (the
-        ' test runner's here), so the key is added to them.
-        Dim objConfigSystem = GetType(System.Configuration.ConfigurationManager).GetField("configSystem", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-        Dim objSettings = CType(CType(objConfigSystem.GetType().GetProperty("Configuration", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(objConfigSystem), System.Configuration.Configuration).GetSection("appSettings"), System.Configuration.AppSettingsSection).Settings
-        If objSettings("ISSOR") Is Nothing Then objSettings.Add("ISSOR", "False")
+        AddISSOR()
         modMDI.Start(file)
         gfrmMDIMain.Show()
         Application.DoEvents()
         gstrTransactionPwd = "t7"
         gblnShowOrderDetails = False
+    End Sub
+
+    ''' <summary>
+    ''' The cash ticket reads ISSOR through AppSettingsReader, from the settings of the process (the
+    ''' test runner's here), so the key is added to them.
+    ''' </summary>
+    Friend Shared Sub AddISSOR()
+        Dim objConfigSystem = GetType(System.Configuration.ConfigurationManager).GetField("configSystem", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Dim objSettings = CType(CType(objConfigSystem.GetType().GetProperty("Configuration", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(objConfigSystem), System.Configuration.Configuration).GetSection("appSettings"), System.Configuration.AppSettingsSection).Settings
+        If objSettings("ISSOR") Is Nothing Then objSettings.Add("ISSOR", "False")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -20,9 +20,10 @@ Partial Public Class frmMDI
         mnuMain.Items.Add(lmnuOrders)
     End Sub
 
-    ' The floating order window only hides when closed; where it was left is saved as the main window closes.
+    ' The floating order and scrip add windows only hide when closed; where they were left is saved as the main window closes.
     Private Sub frmMDI_FormClosedOrders(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
         If mfrmFloatingOrder IsNot Nothing Then mfrmFloatingOrder.SaveWinSizenLoc()
+        If mfrmScripAdd IsNot Nothing Then mfrmScripAdd.saveSizeNLocation()
     End Sub
 
     ''' <summary>Shows the floating order window with a new order of the given side.</summary>

@@ -166,10 +166,10 @@ Public Class frmScripAdd
 
         If gblnLDBSelf OrElse gblnLDBAll Then
             objtblwinSettings = UserWindowSettingsSQL.GetWindowsLocationAndSize( _
-            gobjUserScreenFieldsConn, gobjUtilityLoginDetails.UserId, Me.Name)
+            gobjUserScreenFieldsConn, gobjUtilityLoginDetails.UserId, "FRMSCRIPTADD")
         Else
             objtblwinSettings = UserWindowSettings.GetWindowsLocationAndSize( _
-            gobjSQLLiteUserScreenFieldsCon, gobjUtilityLoginDetails.UserId, Me.Name)
+            gobjSQLLiteUserScreenFieldsCon, gobjUtilityLoginDetails.UserId, "FRMSCRIPTADD")
         End If
 
         If objtblwinSettings IsNot Nothing AndAlso objtblwinSettings.ContainsKey("FRMSCRIPTADD") Then

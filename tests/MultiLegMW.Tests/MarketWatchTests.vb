@@ -23,7 +23,9 @@ Public Class MarketWatchTests
             FrontEnd.WaitFor(Function() grid.MWData_2D_Array(0)(2).Value = "100.25", Sub() dc.Feed(1100001, 10025, 10050))
             FrontEnd.WaitFor(Function() grid.MWData_2D_Array(0)(8).Value = "1.5000", Sub() dc.Feed(1100002, 10100, 10175))
             Assert.Equal("1.5000", grid.MWData_2D_Array(0)(8).Value)
-            FrontEnd.WaitFor(Function() grid.MWData_2D_Array(0)(8).Value = "1.7500", Sub() dc.Feed(1100002, 10100, 10200))
+            ' Fed once: the same tick again would leave the cell unchanged rather than up.
+            dc.Feed(1100002, 10100, 10200)
+            FrontEnd.WaitFor(Function() grid.MWData_2D_Array(0)(8).Value = "1.7500")
             Assert.Equal("1.7500", grid.MWData_2D_Array(0)(8).Value)
             Assert.Equal(Constant.GridConstants.CellState.Up, grid.MWData_2D_Array(0)(8).State)
         End Using

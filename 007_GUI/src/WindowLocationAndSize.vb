@@ -7,9 +7,6 @@ Public Class WindowLocationAndSize
     ''' </summary>
     Private mblnStateChanged As Boolean = False
 
-    Public Sub New()
-    End Sub
-
     Public Sub New(ByVal name As String, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer)
         mstrName = name
         mobjLocation = New Point(x, y)

@@ -100,13 +100,6 @@ namespace AxSTOCKCHARTXLib
                 EnumPriceStyle?.Invoke(this, new _DStockChartXEvents_EnumPriceStyleEvent(lobjStyle, lobjStyle.ToString()));
         }
 
-        public void ClearValues()
-        {
-            mobjBars.Clear();
-            mintFirstVisible = 0;
-            mintLastVisible = -1;
-        }
-
         public void AppendBar(DateTime pdtmDate, double pdblOpen, double pdblHigh, double pdblLow, double pdblClose, double pdblVolume)
         {
             bool lblnAtEnd = mintLastVisible == mobjBars.Count - 1;

@@ -10,8 +10,8 @@ namespace BSEINXDirectController
     ///   Header: Int32 MessageType, Int32 Reserved, Int32 Reserved, UInt16 Reserved,
     ///           Int16 Hour, Int16 Minute, Int16 Second, Int16 Millisecond,
     ///           Int16 Reserved, Int16 Reserved, Int16 NoOfRecs.
-    /// Each decoder class writes down its record layout beside its MessageProcess, and its
-    /// GetBytes writes the same layout.
+    /// Each decoder class writes down its record layout beside its MessageProcess; the feed
+    /// stand-in's encoders (stubs/ExchangeFeed/BroadcastPackets.cs) write the same layout.
     /// </summary>
     public static class BroadcastLayout
     {
@@ -26,29 +26,6 @@ namespace BSEINXDirectController
         public const Int16 PRICE_POINTS = 5;
         /// <summary>Width of the index name field (ASCII, padded with NULs).</summary>
         public const int INDEX_ID_LENGTH = 12;
-
-        public static byte[] Pack(Int32 pintMessageType, DateTime pdtTime, int pintNoOfRecs, Action<BinaryWriter> pobjWriteRecords)
-        {
-            MemoryStream lobjStream = new MemoryStream();
-            BinaryWriter lobjWriter = new BinaryWriter(lobjStream);
-            lobjWriter.Write(pintMessageType);
-            lobjWriter.Write(0);
-            lobjWriter.Write(0);
-            lobjWriter.Write((UInt16)0);
-            lobjWriter.Write((Int16)pdtTime.Hour);
-            lobjWriter.Write((Int16)pdtTime.Minute);
-            lobjWriter.Write((Int16)pdtTime.Second);
-            lobjWriter.Write((Int16)pdtTime.Millisecond);
-            lobjWriter.Write((Int16)0);
-            lobjWriter.Write((Int16)0);
-            lobjWriter.Write((Int16)pintNoOfRecs);
-            if (pobjWriteRecords != null)
-            {
-                pobjWriteRecords(lobjWriter);
-            }
-            lobjWriter.Flush();
-            return lobjStream.ToArray();
-        }
 
         internal static BroadcastHeader ReadHeader(BinaryReader pobjReader)
         {

@@ -93,57 +93,6 @@ namespace BSEINXDirectController
                 Global.WriteToLogFile("Error In " + GetType().Name + " MessageProcess : " + ex.Message);
             }
         }
-
-        /// <summary>
-        /// One packet of the layout above; pintMessageType is MARKET_PICTURE_BCAST or
-        /// MARKET_PICTURE_SPREAD_BCAST. Missing price points go out as zero levels.
-        /// </summary>
-        public static byte[] GetBytes(Int32 pintMessageType, DateTime pdtTime, params SubStructure[] pobjRecords)
-        {
-            return BroadcastLayout.Pack(pintMessageType, pdtTime, pobjRecords.Length, delegate(BinaryWriter lobjWriter)
-            {
-                foreach (SubStructure lobjRecord in pobjRecords)
-                {
-                    lobjWriter.Write(lobjRecord.InstrumentCode);
-                    lobjWriter.Write(lobjRecord.NoofTrades);
-                    lobjWriter.Write(lobjRecord.Volume);
-                    lobjWriter.Write(lobjRecord.Value);
-                    lobjWriter.Write((byte)lobjRecord.TradeValueFlag);
-                    lobjWriter.Write((byte)lobjRecord.Trend);
-                    lobjWriter.Write((byte)lobjRecord.LTP_Hour);
-                    lobjWriter.Write((byte)lobjRecord.LTP_Miniute);
-                    lobjWriter.Write((byte)lobjRecord.LTP_Second);
-                    lobjWriter.Write(lobjRecord.LastTradeQty);
-                    lobjWriter.Write(lobjRecord.LTP);
-                    lobjWriter.Write(lobjRecord.OpenRate);
-                    lobjWriter.Write(lobjRecord.PreviousCloseRate);
-                    lobjWriter.Write(lobjRecord.HighRate);
-                    lobjWriter.Write(lobjRecord.LowRate);
-                    lobjWriter.Write(lobjRecord.Indicative_Equilbrium_Price);
-                    lobjWriter.Write(lobjRecord.Indicative_Equilbrium_Qty);
-                    lobjWriter.Write(lobjRecord.TotalBidQty);
-                    lobjWriter.Write(lobjRecord.TotalOfferQty);
-                    lobjWriter.Write(lobjRecord.LowerCircuitLimit);
-                    lobjWriter.Write(lobjRecord.UpperCircuitLimit);
-                    lobjWriter.Write(lobjRecord.WeightedAverage);
-                    lobjWriter.Write(lobjRecord.OpenInterestQty);
-                    lobjWriter.Write((Int16)lobjRecord.DecimalLocator);
-                    WritePricePoints(lobjWriter, lobjRecord.BuyPricePoints);
-                    WritePricePoints(lobjWriter, lobjRecord.SellPricePoints);
-                }
-            });
-        }
-
-        private static void WritePricePoints(BinaryWriter pobjWriter, PricePoint[] pobjPricePoints)
-        {
-            for (int i = 0; i < BroadcastLayout.PRICE_POINTS; i++)
-            {
-                PricePoint lobjPricePoint = (pobjPricePoints != null && i < pobjPricePoints.Length && pobjPricePoints[i] != null) ? pobjPricePoints[i] : new PricePoint();
-                pobjWriter.Write(lobjPricePoint.BestBidRate);
-                pobjWriter.Write(lobjPricePoint.TotalBidQty);
-                pobjWriter.Write(lobjPricePoint.NoOfBid);
-            }
-        }
     }
 
     /// <summary>

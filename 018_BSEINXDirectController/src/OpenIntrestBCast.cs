@@ -48,17 +48,5 @@ namespace BSEINXDirectController
                 Global.WriteToLogFile("Error In OpenIntrestBCast MessageProcess : " + ex.Message);
             }
         }
-
-        public static byte[] GetBytes(DateTime pdtTime, params OpenInterestDetail[] pobjRecords)
-        {
-            return BroadcastLayout.Pack(BroadcastLayout.OPEN_INTEREST_BCAST, pdtTime, pobjRecords.Length, delegate(BinaryWriter lobjWriter)
-            {
-                foreach (OpenInterestDetail lobjDetail in pobjRecords)
-                {
-                    lobjWriter.Write(lobjDetail.InstrumentId);
-                    lobjWriter.Write(lobjDetail.OpenInterestQty);
-                }
-            });
-        }
     }
 }

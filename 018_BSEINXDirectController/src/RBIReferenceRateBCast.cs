@@ -45,17 +45,5 @@ namespace BSEINXDirectController
                 Global.WriteToLogFile("Error In RBIReferenceRateBCast MessageProcess : " + ex.Message);
             }
         }
-
-        public static byte[] GetBytes(DateTime pdtTime, params SubStructure[] pobjRecords)
-        {
-            return BroadcastLayout.Pack(BroadcastLayout.RBI_REFERENCE_RATE_BCAST, pdtTime, pobjRecords.Length, delegate(BinaryWriter lobjWriter)
-            {
-                foreach (SubStructure lobjRecord in pobjRecords)
-                {
-                    lobjWriter.Write(lobjRecord.UnderlyingAssetID);
-                    lobjWriter.Write(lobjRecord.RBIRate);
-                }
-            });
-        }
     }
 }

@@ -54,24 +54,5 @@ namespace BSEINXDirectController
                 Global.WriteToLogFile("Error In SensexBCast MessageProcess : " + ex.Message);
             }
         }
-
-        public static byte[] GetBytes(DateTime pdtTime, params SubStructure[] pobjRecords)
-        {
-            return BroadcastLayout.Pack(BroadcastLayout.INDEX_BCAST, pdtTime, pobjRecords.Length, delegate(BinaryWriter lobjWriter)
-            {
-                foreach (SubStructure lobjRecord in pobjRecords)
-                {
-                    lobjWriter.Write(lobjRecord.IndexCode);
-                    lobjWriter.Write(lobjRecord.IndexHigh);
-                    lobjWriter.Write(lobjRecord.IndexLow);
-                    lobjWriter.Write(lobjRecord.IndexOpen);
-                    lobjWriter.Write(lobjRecord.IndexClose);
-                    lobjWriter.Write(lobjRecord.IndexValue);
-                    byte[] lobjIndexId = new byte[BroadcastLayout.INDEX_ID_LENGTH];
-                    Encoding.ASCII.GetBytes(lobjRecord.IndexId ?? "", 0, Math.Min((lobjRecord.IndexId ?? "").Length, BroadcastLayout.INDEX_ID_LENGTH), lobjIndexId, 0);
-                    lobjWriter.Write(lobjIndexId);
-                }
-            });
-        }
     }
 }

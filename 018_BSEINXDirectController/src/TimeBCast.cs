@@ -36,10 +36,5 @@ namespace BSEINXDirectController
                 Global.WriteToLogFile("Error In TimeBCast MessageProcess : " + ex.Message);
             }
         }
-
-        public static byte[] GetBytes(DateTime pdtTime)
-        {
-            return BroadcastLayout.Pack(BroadcastLayout.TIME_BCAST, pdtTime, 0, null);
-        }
     }
 }

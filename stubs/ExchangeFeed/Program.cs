@@ -1,6 +1,6 @@
 // Stand-in for the exchange's UDP multicast broadcast that BSEINXDirectController decodes.
 // It reads a text file of ticks and multicasts each tick as one packet in the byte layout that
-// 018_BSEINXDirectController defines (BroadcastLayout and each decoder's GetBytes), stamped with
+// 018_BSEINXDirectController defines (written by BroadcastPackets beside this file), stamped with
 // the current time. A tick line is a kind followed by Field=Value pairs named as the record's
 // fields in 005 (DirectMarketPictureBCastBase.SubStructure, ...); a char field given a number
 // holds that number (LTP_Hour=9), otherwise the letter (TradeValueFlag=c):
@@ -62,17 +62,17 @@ namespace ExchangeFeed
             switch (pstrTick[0].ToUpper())
             {
                 case "TIME":
-                    return TimeBCast.GetBytes(ldtNow);
+                    return BroadcastPackets.Time(ldtNow);
                 case "MBP":
-                    return DirectMarketPictureBCast.GetBytes(BroadcastLayout.MARKET_PICTURE_BCAST, ldtNow, Fill(new DirectMarketPictureBCastBase.SubStructure(), pstrTick));
+                    return BroadcastPackets.MarketPicture(BroadcastLayout.MARKET_PICTURE_BCAST, ldtNow, Fill(new DirectMarketPictureBCastBase.SubStructure(), pstrTick));
                 case "SPREAD":
-                    return DirectMarketPictureBCast.GetBytes(BroadcastLayout.MARKET_PICTURE_SPREAD_BCAST, ldtNow, Fill(new DirectMarketPictureBCastBase.SubStructure(), pstrTick));
+                    return BroadcastPackets.MarketPicture(BroadcastLayout.MARKET_PICTURE_SPREAD_BCAST, ldtNow, Fill(new DirectMarketPictureBCastBase.SubStructure(), pstrTick));
                 case "OI":
-                    return OpenIntrestBCast.GetBytes(ldtNow, Fill(new OpenIntrestBCastBase.OpenInterestDetail(), pstrTick));
+                    return BroadcastPackets.OpenInterest(ldtNow, Fill(new OpenIntrestBCastBase.OpenInterestDetail(), pstrTick));
                 case "RBI":
-                    return RBIReferenceRateBCast.GetBytes(ldtNow, Fill(new RBIReferenceRateBase.SubStructure(), pstrTick));
+                    return BroadcastPackets.RBIReferenceRate(ldtNow, Fill(new RBIReferenceRateBase.SubStructure(), pstrTick));
                 case "INDEX":
-                    return SensexBCast.GetBytes(ldtNow, Fill(new SensexBCastBase.SubStructure(), pstrTick));
+                    return BroadcastPackets.Index(ldtNow, Fill(new SensexBCastBase.SubStructure(), pstrTick));
             }
             throw new FormatException("Unknown tick kind: " + pstrTick[0]);
         }

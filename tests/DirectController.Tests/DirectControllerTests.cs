@@ -4,6 +4,7 @@ using System.Linq;
 using System.Net;
 using BSEINXDirectController;
 using DirectMessageController;
+using ExchangeFeed;
 using Xunit;
 
 namespace DirectController.Tests
@@ -42,17 +43,17 @@ namespace DirectController.Tests
 
         private static byte[] Mbp(int pintLtp, params long[] plngCodes)
         {
-            return DirectMarketPictureBCast.GetBytes(BroadcastLayout.MARKET_PICTURE_BCAST, Tick, plngCodes.Select(c => Picture(c, pintLtp)).ToArray());
+            return BroadcastPackets.MarketPicture(BroadcastLayout.MARKET_PICTURE_BCAST, Tick, plngCodes.Select(c => Picture(c, pintLtp)).ToArray());
         }
 
         private static byte[] Spread(int pintLtp, params long[] plngCodes)
         {
-            return DirectMarketPictureBCast.GetBytes(BroadcastLayout.MARKET_PICTURE_SPREAD_BCAST, Tick, plngCodes.Select(c => Picture(c, pintLtp)).ToArray());
+            return BroadcastPackets.MarketPicture(BroadcastLayout.MARKET_PICTURE_SPREAD_BCAST, Tick, plngCodes.Select(c => Picture(c, pintLtp)).ToArray());
         }
 
         private static byte[] Index(params int[] pintCodes)
         {
-            return SensexBCast.GetBytes(Tick, pintCodes.Select(c => new SensexBCastBase.SubStructure { IndexCode = c, IndexId = "INDEX" + c, IndexValue = 2050075, IndexOpen = 2010000, IndexHigh = 2060000, IndexLow = 2005000, IndexClose = 2000000 }).ToArray());
+            return BroadcastPackets.Index(Tick, pintCodes.Select(c => new SensexBCastBase.SubStructure { IndexCode = c, IndexId = "INDEX" + c, IndexValue = 2050075, IndexOpen = 2010000, IndexHigh = 2060000, IndexLow = 2005000, IndexClose = 2000000 }).ToArray());
         }
 
         /// <summary>A line with this id whose fields hold the given values (field number, value, ...).</summary>
@@ -125,7 +126,7 @@ namespace DirectController.Tests
             {
                 lobjWatch.Send("OPEN|user|OI-WATCH|1|111^5^3^1101^0");
                 lobjClient.Send("OPENMBP|user|OI-MBP|111^5^3^1101^0");
-                byte[] lobjOpenInterest = OpenIntrestBCast.GetBytes(Tick, new OpenIntrestBCastBase.OpenInterestDetail { InstrumentId = 1101, OpenInterestQty = 1250 });
+                byte[] lobjOpenInterest = BroadcastPackets.OpenInterest(Tick, new OpenIntrestBCastBase.OpenInterestDetail { InstrumentId = 1101, OpenInterestQty = 1250 });
                 Assert.Contains("70||5|3|111|1250|", lobjClient.WaitFor(Line("70", 4, "111"), () => mobjFeed.Feed(lobjOpenInterest)));
 
                 List<string> lobjLines = lobjWatch.WaitFor(Line("61", 6, "1101", 8, "600"), () => { mobjFeed.Feed(lobjOpenInterest); mobjFeed.Feed(Mbp(60000, 1101)); });
@@ -141,8 +142,8 @@ namespace DirectController.Tests
             {
                 Action lobjFeedBoth = () =>
                 {
-                    mobjFeed.Feed(RBIReferenceRateBCast.GetBytes(Tick, new RBIReferenceRateBase.SubStructure { UnderlyingAssetID = 600, RBIRate = 835000 }));
-                    mobjFeed.Feed(TimeBCast.GetBytes(Tick));
+                    mobjFeed.Feed(BroadcastPackets.RBIReferenceRate(Tick, new RBIReferenceRateBase.SubStructure { UnderlyingAssetID = 600, RBIRate = 835000 }));
+                    mobjFeed.Feed(BroadcastPackets.Time(Tick));
                 };
                 foreach (FeedClient lobjClient in new[] { lobjFirst, lobjSecond })
                 {
@@ -188,7 +189,7 @@ namespace DirectController.Tests
 
                 lobjClient.Send("Disconnect|user|DISC-A");
                 lobjClient.Drain(300);
-                Action lobjFeedBoth = () => { mobjFeed.Feed(Mbp(70000, 1201)); mobjFeed.Feed(TimeBCast.GetBytes(Tick)); };
+                Action lobjFeedBoth = () => { mobjFeed.Feed(Mbp(70000, 1201)); mobjFeed.Feed(BroadcastPackets.Time(Tick)); };
                 lobjOther.WaitFor(Line("74"), lobjFeedBoth);
                 Assert.Empty(lobjClient.Drain(300));
             }
@@ -222,7 +223,7 @@ namespace DirectController.Tests
             lobjRecord.LTP_Miniute = (char)30;
             lobjRecord.LTP_Second = (char)6;
 
-            new DirectMarketPictureSpreadBCast(lobjController).MessageProcess(DirectMarketPictureBCast.GetBytes(BroadcastLayout.MARKET_PICTURE_SPREAD_BCAST, Tick, lobjRecord));
+            new DirectMarketPictureSpreadBCast(lobjController).MessageProcess(BroadcastPackets.MarketPicture(BroadcastLayout.MARKET_PICTURE_SPREAD_BCAST, Tick, lobjRecord));
 
             MyEventArgs lobjArgs = Assert.Single(lobjDecoded);
             Assert.Equal("DirectMarketPictureSpreadBCast", lobjArgs.objMessageType.Name);

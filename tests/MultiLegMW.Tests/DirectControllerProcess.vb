@@ -57,7 +57,7 @@ Public Class DirectControllerProcess
         Dim picture As New DirectMarketPictureBCastBase.SubStructure With {.InstrumentCode = code, .DecimalLocator = 2, .LTP = buy, .Volume = 10, .PreviousCloseRate = buy, .NoOfPricePoints = 1}
         picture.BuyPricePoints(0) = New DirectMarketPictureBCastBase.PricePoint With {.BestBidRate = buy, .TotalBidQty = 5, .NoOfBid = 1}
         picture.SellPricePoints(0) = New DirectMarketPictureBCastBase.PricePoint With {.BestBidRate = sell, .TotalBidQty = 5, .NoOfBid = 1}
-        Dim packet = DirectMarketPictureBCast.GetBytes(BroadcastLayout.MARKET_PICTURE_BCAST, New DateTime(2026, 1, 2, 9, 15, 0), picture)
+        Dim packet = ExchangeFeed.BroadcastPackets.MarketPicture(BroadcastLayout.MARKET_PICTURE_BCAST, New DateTime(2026, 1, 2, 9, 15, 0), picture)
         mobjFeed.Send(packet, packet.Length, New IPEndPoint(IPAddress.Loopback, mintUdpPort))
     End Sub
 

@@ -1,5 +1,4 @@
 Imports System.Net
-Imports System.Net.Sockets
 Imports System.Threading
 Imports DataForStocks
 Imports RecordSplitter
@@ -9,11 +8,7 @@ Imports Xunit
 Public Class DataForStocksTests
 
     Private Shared Function FreeLoopbackURL() As String
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
-        listener.Stop()
-        Return "http://127.0.0.1:" & port & "/"
+        Return "http://127.0.0.1:" & FreePort() & "/"
     End Function
 
     <Fact>

@@ -6,51 +6,20 @@ Imports BSEINXDirectController
 Imports DirectMessageController
 
 ''' <summary>
-''' DirectController.exe run from a folder of its own on free loopback ports, fed market pictures
-''' in BSEINXDirectController's layout straight to its UDP port.
+''' DirectController.exe started (TestHelpers) on free loopback ports, fed market pictures in
+''' BSEINXDirectController's layout straight to its UDP port.
 ''' </summary>
 Public Class DirectControllerProcess
     Implements IDisposable
 
-    Public ReadOnly TcpPort As Integer
-    Private ReadOnly mintUdpPort As Integer
-    Private ReadOnly mstrFolder As String = Path.Combine(Path.GetTempPath(), "MultiLegMW.Tests." & Guid.NewGuid().ToString("N"))
-    Private ReadOnly mobjProcess As Process
+    Public ReadOnly TcpPort As Integer = FreePort()
+    Private ReadOnly mintUdpPort As Integer = FreePort(SocketType.Dgram, ProtocolType.Udp)
+    Private ReadOnly mobjProcess As Process = StartDirectController(DirectControllerConfig(TcpPort, "239.255.0.1", mintUdpPort))
     Private ReadOnly mobjFeed As New UdpClient()
 
     Public Sub New()
-        TcpPort = FreePort(SocketType.Stream, ProtocolType.Tcp)
-        mintUdpPort = FreePort(SocketType.Dgram, ProtocolType.Udp)
-        Dim bin = Path.GetDirectoryName(GetType(DirectControllerProcess).Assembly.Location)
-        Directory.CreateDirectory(mstrFolder)
-        For Each file In {"DirectController.exe", "BSEINXDirectController.dll", "DirectMessageController.dll"}
-            IO.File.Copy(Path.Combine(bin, file), Path.Combine(mstrFolder, file))
-        Next
-        IO.File.WriteAllText(Path.Combine(mstrFolder, "DirectController.exe.config"),
-            "<configuration><appSettings>" &
-            "<add key=""ClientListenIP"" value=""127.0.0.1""/><add key=""ClientListenPort"" value=""" & TcpPort & """/>" &
-            "<add key=""IsBSEINX"" value=""true""/><add key=""BSEINXMultiCastIP"" value=""239.255.0.1""/>" &
-            "<add key=""BSEINXMultiCastInterfaceIP"" value=""127.0.0.1""/><add key=""BSEINXMultiCastPort"" value=""" & mintUdpPort & """/>" &
-            "</appSettings></configuration>")
-        mobjProcess = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(mstrFolder, "DirectController.exe") & """") With {.WorkingDirectory = mstrFolder, .UseShellExecute = False})
-        Dim deadline = DateTime.Now.AddSeconds(15)
-        Do
-            Try
-                Using probe As New TcpClient("127.0.0.1", TcpPort)
-                End Using
-                Exit Do
-            Catch ex As SocketException When DateTime.Now < deadline
-                Threading.Thread.Sleep(100)
-            End Try
-        Loop
+        ConnectWhenListening(TcpPort).Close()
     End Sub
-
-    Private Shared Function FreePort(ByVal type As SocketType, ByVal protocol As ProtocolType) As Integer
-        Using socket As New Socket(AddressFamily.InterNetwork, type, protocol)
-            socket.Bind(New IPEndPoint(IPAddress.Loopback, 0))
-            Return CType(socket.LocalEndPoint, IPEndPoint).Port
-        End Using
-    End Function
 
     ''' <summary>A market picture of one contract: best buy and sell rates in hundredths.</summary>
     Public Sub Feed(ByVal code As Long, ByVal buy As Integer, ByVal sell As Integer)
@@ -66,7 +35,7 @@ Public Class DirectControllerProcess
         If Not mobjProcess.HasExited Then mobjProcess.Kill()
         mobjProcess.WaitForExit(5000)
         Try
-            Directory.Delete(mstrFolder, True)
+            Directory.Delete(mobjProcess.StartInfo.WorkingDirectory, True)
         Catch ex As IOException
         End Try
     End Sub

@@ -10,7 +10,7 @@ Public Class FormulaBuilderTests
     Private Shared Function Save(ByVal builder As Form, ByVal name As String, ByVal formula As String) As List(Of String)
         builder.Controls.Find("txtFormulaName", True)(0).Text = name
         builder.Controls.Find("txtFormula", True)(0).Text = formula
-        Return Dialogs.Answer(Sub() CType(builder.Controls.Find("btnSave", True)(0), Button).PerformClick())
+        Return MessagesShownBy(Sub() CType(builder.Controls.Find("btnSave", True)(0), Button).PerformClick())
     End Function
 
     <Fact>

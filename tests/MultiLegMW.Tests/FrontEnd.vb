@@ -23,10 +23,7 @@ Public Class FrontEnd
             mobjListener.Start()
             directControllerPort = CType(mobjListener.LocalEndpoint, IPEndPoint).Port
         End If
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim url = "http://127.0.0.1:" & CType(listener.LocalEndpoint, IPEndPoint).Port & "/"
-        listener.Stop()
+        Dim url = "http://127.0.0.1:" & FreePort() & "/"
         Server = New Server(url)
         Server.Start()
         Server.MarketWatches(1) = New Server.MarketWatch With {.Id = 1, .Name = "Spreads", .Legs = "Near^5^3,Far^5^3"}

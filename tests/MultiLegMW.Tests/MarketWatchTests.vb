@@ -47,7 +47,7 @@ Public Class MarketWatchTests
                     .OptionType = "XX" : .DisplayStrikePrice = "0"
                 End With
             Next
-            Assert.Empty(Dialogs.Answer(Sub() GetType(Form).GetMethod("ProcessCmdKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(scripAdd, {New Message(), Keys.Enter})))
+            Assert.Empty(MessagesShownBy(Sub() GetType(Form).GetMethod("ProcessCmdKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(scripAdd, {New Message(), Keys.Enter})))
 
             Dim grid = form.MarketWatchControl
             Assert.Equal(2, grid.MaxRow)
@@ -78,7 +78,7 @@ Public Class MarketWatchTests
             fe.Feed(FrontEnd.Tick("1100002", "101", "101.75"), Function() grid.MWData_2D_Array(0)(7).Value = "101.75")
 
             grid.OnItemClicked(0, 7)
-            Assert.Empty(Dialogs.Answer(Sub() grid.ContextMenuStrip.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "&Buy").PerformClick()))
+            Assert.Empty(MessagesShownBy(Sub() grid.ContextMenuStrip.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "&Buy").PerformClick()))
             Dim ticket = Application.OpenForms.OfType(Of frmFloatingOrder)().Single().Controls(0).Controls(0)
             Dim member = Function(name As String) ticket.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(ticket)
             Assert.Equal("SILVER", CType(member("ctlContractSelector"), ContractSelector.ContractSelector).Symbol)
@@ -100,7 +100,7 @@ Public Class MarketWatchTests
             Dim panel = Application.OpenForms.OfType(Of frmFastOrderEntryPanel)().Single()
             panel.Controls.Find("ctlBackOfficeId", True)(0).Controls(0).Text = "C1"
             panel.Controls.Find("txtVolume", True)(0).Text = "2"
-            Assert.Empty(Dialogs.Answer(Sub() CType(panel.Controls.Find("btnSend", True)(0), Button).PerformClick()))
+            Assert.Empty(MessagesShownBy(Sub() CType(panel.Controls.Find("btnSend", True)(0), Button).PerformClick()))
             FrontEnd.WaitFor(Function() fe.Server.Orders.Count = 1)
             FrontEnd.WaitFor(Function() False, seconds:=0.5)
             Dim order = fe.Server.Orders.Values.Single()

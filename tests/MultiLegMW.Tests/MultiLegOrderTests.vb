@@ -29,7 +29,7 @@ Public Class MultiLegOrderTests
             Dim panel = gfrmMDIMain.OpenMultiLegOrderEntry()
             AddLeg(panel, "GOLD")
             Assert.Equal("OPENMBP|9|K9|1100001^5^3^1100001^0", fe.ReadLine())
-            Assert.Equal({"Minimum Two Leg Required."}, Dialogs.Answer(Sub() Find(Of Button)(panel, "btnSubmit").PerformClick()).ToArray())
+            Assert.Equal({"Minimum Two Leg Required."}, MessagesShownBy(Sub() Find(Of Button)(panel, "btnSubmit").PerformClick()).ToArray())
 
             AddLeg(panel, "SILVER")
             fe.ReadLine()
@@ -45,7 +45,7 @@ Public Class MultiLegOrderTests
             legs(1).txtqty.Text = "3" : legs(1).txtrate.Text = "101.25"
             Find(Of CheckBox)(panel, "chkProClient").Checked = True
             panel.Controls.Find("ctlbackofficeid", True)(0).Controls.OfType(Of TextBox)().First().Text = "C1"
-            Assert.Empty(Dialogs.Answer(Sub() Find(Of Button)(panel, "btnSubmit").PerformClick()))
+            Assert.Empty(MessagesShownBy(Sub() Find(Of Button)(panel, "btnSubmit").PerformClick()))
             FrontEnd.WaitFor(Function() fe.Server.MultiLegOrders.Count = 1)
             ' The reply reaches the window (on a pool thread) before the front end closes.
             FrontEnd.WaitFor(Function() False, seconds:=0.5)

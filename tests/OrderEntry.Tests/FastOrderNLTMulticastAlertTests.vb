@@ -12,45 +12,6 @@ Public Class FastOrderNLTMulticastAlertTests
 #Region " Helpers "
     Private Shared ReadOnly mstrBin As String = Path.GetDirectoryName(GetType(FastOrderNLTMulticastAlertTests).Assembly.Location)
 
-    Private Shared Function FreePort(ByVal penmType As SocketType, ByVal penmProtocol As ProtocolType) As Integer
-        Using lobjSocket As New Socket(AddressFamily.InterNetwork, penmType, penmProtocol)
-            lobjSocket.Bind(New IPEndPoint(IPAddress.Loopback, 0))
-            Return CType(lobjSocket.LocalEndPoint, IPEndPoint).Port
-        End Using
-    End Function
-
-    Private Shared Function NewFolder() As String
-        Dim lstrFolder = Path.Combine(Path.GetTempPath(), "OrderEntry.Tests." & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(lstrFolder)
-        Return lstrFolder
-    End Function
-
-    Private Shared Function DirectControllerConfig(ByVal pintTcpPort As Integer, ByVal pstrGroup As String, ByVal pintUdpPort As Integer) As String
-        Return "<configuration><appSettings>" &
-            "<add key=""ClientListenIP"" value=""127.0.0.1"" /><add key=""ClientListenPort"" value=""" & pintTcpPort & """ />" &
-            "<add key=""IsBSEINX"" value=""True"" /><add key=""BSEINXMultiCastIP"" value=""" & pstrGroup & """ />" &
-            "<add key=""BSEINXMultiCastInterfaceIP"" value=""127.0.0.1"" /><add key=""BSEINXMultiCastPort"" value=""" & pintUdpPort & """ />" &
-            "</appSettings></configuration>"
-    End Function
-
-    Private Shared Function Run(ByVal pstrExe As String, ByVal pstrArgs As String, ByVal pstrFolder As String) As Process
-        Dim lobjStart As New ProcessStartInfo("mono", """" & pstrExe & """ " & pstrArgs)
-        lobjStart.WorkingDirectory = pstrFolder
-        lobjStart.UseShellExecute = False
-        lobjStart.RedirectStandardOutput = True
-        Return Process.Start(lobjStart)
-    End Function
-
-    ''' <summary>DirectController run from a folder of its own with the given config file.</summary>
-    Private Shared Function StartDirectController(ByVal pstrConfig As String) As Process
-        Dim lstrFolder = NewFolder()
-        For Each lstrFile In {"DirectController.exe", "BSEINXDirectController.dll", "DirectMessageController.dll"}
-            File.Copy(Path.Combine(mstrBin, lstrFile), Path.Combine(lstrFolder, lstrFile))
-        Next
-        File.WriteAllText(Path.Combine(lstrFolder, "DirectController.exe.config"), pstrConfig)
-        Return Run(Path.Combine(lstrFolder, "DirectController.exe"), "", lstrFolder)
-    End Function
-
     ''' <summary>The exchange feed stand-in multicasting one MBP tick (LTP 105.50 on instrument 1001) every 100 ms.</summary>
     Private Shared Function StartFeed(ByVal pstrGroup As String, ByVal pintUdpPort As Integer) As Process
         Dim lstrFolder = NewFolder()
@@ -58,51 +19,11 @@ Public Class FastOrderNLTMulticastAlertTests
         Return Run(Path.Combine(mstrBin, "ExchangeFeed.exe"), "ticks.txt " & pstrGroup & " " & pintUdpPort & " 127.0.0.1 100", lstrFolder)
     End Function
 
-    Private Shared Function ConnectWhenListening(ByVal pintPort As Integer) As TcpClient
-        Dim ldtEnd = DateTime.Now.AddSeconds(15)
-        Do
-            Try
-                Return New TcpClient("127.0.0.1", pintPort)
-            Catch ex As SocketException
-                If DateTime.Now > ldtEnd Then Throw
-                Threading.Thread.Sleep(100)
-            End Try
-        Loop
-    End Function
-
     Private Shared Sub StopAll(ByVal ParamArray pobjProcesses() As Process)
         For Each lobjProcess In pobjProcesses
             If lobjProcess IsNot Nothing AndAlso Not lobjProcess.HasExited Then lobjProcess.Kill()
         Next
     End Sub
-
-    ''' <summary>
-    ''' Runs the action and closes each message box it shows, returning their texts; an NLT square-off
-    ''' window it opens is handed to pobjNLT once.
-    ''' </summary>
-    Private Shared Function MessagesShownBy(ByVal pobjAction As Action, Optional ByVal pobjNLT As Action(Of frmNLTSquareOff) = Nothing) As List(Of String)
-        Dim lobjTexts As New List(Of String), lobjSeen As New List(Of Form)
-        Using lobjTimer As New Timer()
-            lobjTimer.Interval = 100
-            AddHandler lobjTimer.Tick, Sub()
-                                           For Each lfrmBox As Form In Application.OpenForms
-                                               Dim lobjField = lfrmBox.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                               If lobjField IsNot Nothing Then
-                                                   lobjTexts.Add(CStr(lobjField.GetValue(lfrmBox)))
-                                                   lfrmBox.Close()
-                                                   Exit For
-                                               ElseIf pobjNLT IsNot Nothing AndAlso TypeOf lfrmBox Is frmNLTSquareOff AndAlso lfrmBox.Visible AndAlso Not lobjSeen.Contains(lfrmBox) Then
-                                                   lobjSeen.Add(lfrmBox)
-                                                   pobjNLT(DirectCast(lfrmBox, frmNLTSquareOff))
-                                                   Exit For
-                                               End If
-                                           Next
-                                       End Sub
-            lobjTimer.Start()
-            pobjAction()
-        End Using
-        Return lobjTexts
-    End Function
 
     Private Shared Function Find(Of T As Control)(ByVal pfrmForm As Form, ByVal pstrName As String) As T
         Return DirectCast(pfrmForm.Controls.Find(pstrName, True)(0), T)

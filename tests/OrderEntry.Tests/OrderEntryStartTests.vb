@@ -20,17 +20,9 @@ Public Class OrderEntryStartTests
         Return file
     End Function
 
-    Private Shared Function ClosedPort() As Integer
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
-        listener.Stop()
-        Return port
-    End Function
-
     <Fact>
     Public Sub StartsWithDirectControllerDownShowingItsMenuTitledForTheUser()
-        Dim port = ClosedPort()
+        Dim port = FreePort()
         modMDI.Start(SettingsFile(port))
         Try
             gfrmMDIMain.Show()
@@ -70,7 +62,7 @@ Public Class OrderEntryStartTests
 
     <Fact>
     Public Sub OrderSentMessageShowsInTheBroadcastLine()
-        modMDI.Start(SettingsFile(ClosedPort()))
+        modMDI.Start(SettingsFile(FreePort()))
         Try
             gfrmMDIMain.Show()
             gfrmMDIMain.OrderSentShowBroadCastMsg("Order rejected: price out of range", "2")

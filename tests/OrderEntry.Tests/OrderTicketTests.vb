@@ -17,15 +17,12 @@ Public Class OrderTicketTests
     Implements IDisposable
 
     Private ReadOnly mobjServer As ServletServer.Server
-    ' The texts of the message boxes the program showed; each is closed (OK) as it appears.
-    Private ReadOnly mlstMessages As New List(Of String)
-    Private WithEvents mtmrMessages As New Timer With {.Interval = 100, .Enabled = True}
+    ' The message boxes the program shows are closed (OK) as they appear; mlstMessages keeps their texts.
+    Private ReadOnly mobjMessageBoxes As New MessageBoxCatcher()
+    Private ReadOnly mlstMessages As List(Of String) = mobjMessageBoxes.Texts
 
     Public Sub New()
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
-        listener.Stop()
+        Dim port = FreePort()
         Dim url = "http://127.0.0.1:" & port & "/"
         mobjServer = New ServletServer.Server(url)
         mobjServer.Start()
@@ -57,19 +54,12 @@ Public Class OrderTicketTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Pump(500)   ' the replies of the servlet server arrive on other threads
-        mtmrMessages.Dispose()
+        mobjMessageBoxes.Dispose()
         For Each objForm In Application.OpenForms.OfType(Of frmFloatingOrder).ToList()
             objForm.Dispose()
         Next
         gfrmMDIMain.Close()
         mobjServer.Stop()
-    End Sub
-
-    Private Sub CloseMessageBoxes() Handles mtmrMessages.Tick
-        For Each objForm In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
-            mlstMessages.Add(CStr(objForm.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(objForm)))
-            objForm.Close()
-        Next
     End Sub
 
     Private Shared Sub Pump(ByVal pintMilliseconds As Integer)

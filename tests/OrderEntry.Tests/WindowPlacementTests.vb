@@ -13,10 +13,7 @@ Imports Xunit
 Public Class WindowPlacementTests
 
     Private Shared Sub StartFrontEnd()
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
-        listener.Stop()
+        Dim port = FreePort()
         Dim file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".config")
         IO.File.WriteAllText(file,
             "<configuration><appSettings>" &

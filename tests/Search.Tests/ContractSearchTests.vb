@@ -1,5 +1,3 @@
-Imports System.Net
-Imports System.Net.Sockets
 Imports System.Reflection
 Imports DataForStocks
 Imports Search
@@ -14,35 +12,11 @@ Public Class ContractSearchTests
     End Function
 
     Private Shared Function StartServer() As Server
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim url = "http://127.0.0.1:" & CType(listener.LocalEndpoint, IPEndPoint).Port & "/"
-        listener.Stop()
+        Dim url = "http://127.0.0.1:" & FreePort() & "/"
         Dim server As New Server(url)
         server.Start()
         GetDataForStocks.GetInstance.ConnectionParameters.ServletServerURL = url
         Return server
-    End Function
-
-    ''' <summary>Closes the message box the click opens and returns its text.</summary>
-    Private Shared Function MessageOf(ByVal pobjClick As Action) As String
-        Dim strMessage As String = Nothing
-        Dim objTimer As New Timer With {.Interval = 100}
-        AddHandler objTimer.Tick, Sub()
-                                      For Each objForm As Form In Application.OpenForms
-                                          Dim objText = objForm.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-                                          If objText IsNot Nothing Then
-                                              strMessage = CStr(objText.GetValue(objForm))
-                                              objTimer.Stop()
-                                              objForm.Close()
-                                              Exit For
-                                          End If
-                                      Next
-                                  End Sub
-        objTimer.Start()
-        pobjClick()
-        objTimer.Dispose()
-        Return strMessage
     End Function
 
     <Fact>
@@ -84,13 +58,13 @@ Public Class ContractSearchTests
         Try
             objForm.Show()
             Ctl(Of GUI.AutoCompleteTextBox)(objForm, "txtSymbol").Text = ""
-            Assert.Equal("Please enter the Symbol", MessageOf(Sub() Ctl(Of Button)(objForm, "btnFind").PerformClick()))
+            Assert.Equal({"Please enter the Symbol"}, MessagesShownBy(Sub() Ctl(Of Button)(objForm, "btnFind").PerformClick()))
             Assert.Empty(server.Received)
 
             ' A search the server finds nothing for shows the server's message and lists nothing.
             Ctl(Of GUI.AutoCompleteTextBox)(objForm, "txtSymbol").Text = "ABCITP"
             Ctl(Of TextBox)(objForm, "txtOptionType").Text = "CE"
-            Assert.Equal("No contract found", MessageOf(Sub() Ctl(Of Button)(objForm, "btnFind").PerformClick()))
+            Assert.Equal({"No contract found"}, MessagesShownBy(Sub() Ctl(Of Button)(objForm, "btnFind").PerformClick()))
             Assert.Equal("CE", server.Received.Single()("OptionType"))
             Assert.Empty(Ctl(Of ListView)(objForm, "lstContract").Items)
         Finally

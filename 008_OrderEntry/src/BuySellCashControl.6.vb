@@ -10,17 +10,6 @@ Partial Public Class BuySellCashControl
     Implements IBuySellControl
 
 
-    ' Win32 SetFocus is not to be had off Windows (EntryPointNotFoundException or
-    ' DllNotFoundException): focus then stays where it is and the caller goes on.
-    Private Function Putfocus(ByVal hwnd As IntPtr) As IntPtr
-        Try
-            Return SetFocus(hwnd)
-        Catch ex As EntryPointNotFoundException
-        Catch ex As DllNotFoundException
-        End Try
-        Return IntPtr.Zero
-    End Function
-
 #Region "Exchange Selected Event Handlers"
 
     Private Sub cboExchange_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboExchange.SelectedIndexChanged

@@ -181,12 +181,6 @@ Partial Public Class BuySellCashControl
 
     Public Event QuantityChanged As IBuySellControl.QuantityChangedEventHandler Implements IBuySellControl.QuantityChanged
 
-    ''' <summary>
-    ''' Win32 SetFocus under another name. It returns the handle that held focus before, or zero on
-    ''' failure. The Ansi marking has no effect because only a handle is passed.
-    ''' </summary>
-    Private Declare Ansi Function SetFocus Lib "user32" (ByVal hwnd As IntPtr) As IntPtr
-
     Private Shared lstrIVRS_UserLoginId As String = ""
     ''' <summary>
     ''' These Shared values are common to every ticket in the process, so the previous order's back

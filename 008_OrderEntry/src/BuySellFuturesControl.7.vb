@@ -5,11 +5,6 @@ Partial Public Class BuySellFuturesControl
     Inherits BuySellControlBase
     Implements IBuySellControl
 
-    ''' <summary>
-    ''' Win32 SetFocus moves focus by window handle, across forms, outside WinForms focus handling.
-    ''' </summary>
-    Private Declare Ansi Function SetFocus Lib "user32" (ByVal hwnd As IntPtr) As IntPtr
-
     Private Sub cboGoodTillCancel_SelectedValueChanged(sender As Object, e As System.EventArgs) Handles cboGoodTillCancel.SelectedValueChanged
         Dim dtExpiryDate As System.DateTime
         Dim strLTPDate As String

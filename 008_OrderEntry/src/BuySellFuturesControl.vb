@@ -147,20 +147,6 @@ Partial Public Class BuySellFuturesControl
     Private mstrCurrentKey As String
 
 #Region "Hide VB Focus Lines"
-    ''' <summary>
-    ''' Binds to the Win32 SetFocus call; it takes a window handle and returns the handle that
-    ''' had focus before.
-    ''' </summary>
-    ' Win32 SetFocus is not to be had off Windows (EntryPointNotFoundException or
-    ' DllNotFoundException): focus then stays where it is and the caller goes on.
-    Private Function Putfocus(ByVal hwnd As IntPtr) As IntPtr
-        Try
-            Return SetFocus(hwnd)
-        Catch ex As EntryPointNotFoundException
-        Catch ex As DllNotFoundException
-        End Try
-        Return IntPtr.Zero
-    End Function
     Private mblnLoadedFirst As Boolean = True
 #End Region
 

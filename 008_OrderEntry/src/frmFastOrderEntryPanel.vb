@@ -72,11 +72,6 @@ Partial Public Class frmFastOrderEntryPanel
     Public Property IsEquityOrder As Boolean
 
 #Region "Variables | Objects"
-    ''' <summary>
-    ''' Win32 SetFocus under the name Putfocus. It takes a window handle and returns the handle that
-    ''' previously had focus, or zero on failure.
-    ''' </summary>
-    Private Declare Function Putfocus Lib "user32" Alias "SetFocus" (ByVal hwnd As IntPtr) As IntPtr
     Private mobjMessageArrivedDelegate As ResponseReturned
 #End Region
 End Class

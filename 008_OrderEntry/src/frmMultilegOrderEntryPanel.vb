@@ -50,10 +50,6 @@ Public Class frmMultilegOrderEntryPanel
     Private Const DISPLACEMENT_SERVLETCALL As Integer = 0
     Private mobjMessageArrivedDelegate As HTTPRequestHelper.HTTPHelper.ResponseReturned
     Public Const NO_OF_PARAMETERS As Integer = 40
-    ''' <summary>
-    ''' user32 SetFocus, used to hand focus to another window when this one hides.
-    ''' </summary>
-    Private Declare Function PutFocus Lib "user32" Alias "SetFocus" (ByVal hwnd As IntPtr) As IntPtr
     Private Shared mobjTokenColl_For_OPENMBP As New ArrayList
 #Region "Enum for the FNO Buy Sell Parameters"
     ''' <summary>

@@ -4,8 +4,6 @@ Public Class frmScripAdd
     Private mCurrFormLocation As Point
     Private mblnIsEvntRaised As Boolean = False
 
-    Private Declare Ansi Function Putfocus Lib "user32" Alias "SetFocus" (ByVal hwnd As IntPtr) As IntPtr
-
 #Region "Diffent Events raised from scrip Add"
     Public Event ValidationFinished()
     Public Event AddRow(ByVal pstrMessage As String)

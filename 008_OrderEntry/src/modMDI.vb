@@ -87,6 +87,21 @@ Public Module modMDI
     Public glngDefaultProtectionPercentage As Decimal
 #End Region
 
+    Private Declare Function SetFocus Lib "user32" (ByVal hwnd As IntPtr) As IntPtr
+
+    ''' <summary>
+    ''' Win32 SetFocus, for every screen of the front end. Off Windows (EntryPointNotFoundException or
+    ''' DllNotFoundException) focus stays where it is and the caller goes on.
+    ''' </summary>
+    Public Function Putfocus(ByVal hwnd As IntPtr) As IntPtr
+        Try
+            Return SetFocus(hwnd)
+        Catch ex As EntryPointNotFoundException
+        Catch ex As DllNotFoundException
+        End Try
+        Return IntPtr.Zero
+    End Function
+
     Public Enum MBPMessageCalledFrom
         MultiLegOrderEntry
     End Enum

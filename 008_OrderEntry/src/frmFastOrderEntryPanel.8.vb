@@ -199,12 +199,13 @@ Partial Public Class frmFastOrderEntryPanel
                 End If
             End If
         Catch ex As System.Exception
-            Logger.WriteLog("Error in SetFormDetails from in CMPForm ")
+            Logger.WriteLog("Error in SetFormDetails of frmFastOrderEntryPanel")
         End Try
 
     End Sub
 
     Private Sub frmFastOrderEntryPanel_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
+        SetFormDetails()
 
         ' Removing the handler before adding it keeps a repeated Load from stacking subscriptions.
         ' Removing a handler that was never attached does nothing.

@@ -114,6 +114,10 @@ Public Class frmMultilegOrderEntryPanel
             pnlLable.Controls(lintCount).Font = New Font(pnlLable.Font.FontFamily.Name, 8, FontStyle.Bold)
         Next
         FillClientTypes()
+        If GUI.FormDetails.WindowsLocationAndSize IsNot Nothing AndAlso GUI.FormDetails.WindowsLocationAndSize.ContainsKey(UCase(Me.Name.Trim)) Then
+            Me.StartPosition = FormStartPosition.Manual
+            Me.Location = CType(GUI.FormDetails.WindowsLocationAndSize(UCase(Me.Name.Trim)), GUI.WindowLocationAndSize).Location
+        End If
     End Sub
     Private Sub FillClientTypes()
         ' Builds the client-type list for the four Pro and institutional combinations. A blank

@@ -135,6 +135,10 @@ Public Module modMDI
         gobjUtilityLoginDetails.LoginKeyValue = Setting(lobjSettings, "LoginKey")
         gobjUtilityLoginDetails.UserType = Setting(lobjSettings, "UserType")
         gstrUserTransactionPwd = Setting(lobjSettings, "TransactionPassword")
+        ' The user's window placements, which the screens that keep them take as they load.
+        GUI.FormDetails.WindowsLocationAndSize = If(gblnLDBSelf OrElse gblnLDBAll, UserWindowSettingsSQL.GetWindowsLocationAndSize(gobjUserScreenFieldsConn, gobjUtilityLoginDetails.UserId), _
+            UserWindowSettings.GetWindowsLocationAndSize(gobjSQLLiteUserScreenFieldsCon, gobjUtilityLoginDetails.UserId))
+        GUI.FormDetails.SaveWindowsLocationAndSize = True
 
         gobjUtilityEMS = UtilityEMS.GetInstance
         InitializeEMS(Setting(lobjSettings, "ExchangeMarketSegments"))

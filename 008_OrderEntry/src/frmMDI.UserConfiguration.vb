@@ -16,6 +16,8 @@ Partial Class frmMDI
         Dim lfrmList As UserConfiguration.ListUserConfiguration = CType(sender, UserConfiguration.ListUserConfiguration)
         Dim lfrmDetails As New frmUserConfigurationDetails()
         lfrmDetails.ListUserConfiguration = lfrmList
+        ' Under Mono the trading rights load before their form does: they are handed the form first.
+        lfrmDetails.ctlUserConfigurationDetails.GetParentForm = lfrmDetails
         lfrmDetails.ctlUserConfigurationDetails.LoginId = lfrmList.SelectedLoginId
         lfrmDetails.ctlUserConfigurationDetails.BackofficeId = gobjUtilityLoginDetails.UserBackOfficeId
         lfrmDetails.MdiParent = Me

@@ -2,8 +2,8 @@ Imports System.IO
 Imports Infrastructure
 
 ''' <summary>
-''' User alerts: one UserAlertThread for each alert of the user in the alerts file, each handed every
-''' line DirectController sends; the main window shows each hit in the broadcast line.
+''' User alerts: one UserAlertThread for each alert of the user in the alerts file, each handed the
+''' market picture and index lines DirectController sends; the main window shows each hit in the broadcast line.
 ''' </summary>
 Partial Public Class frmMDI
 
@@ -16,7 +16,7 @@ Partial Public Class frmMDI
     ''' Reads the user's alerts from the file, one condition a line:
     ''' UserId|Token|ExchangeId|MarketId|Symbol|Count|Interval|Remarks|AlertID|PriceType|Type|ValueType|Value
     ''' (Value scaled by 10000; lines alike in their first eight fields make one alert). Opens the
-    ''' market depth of each alert's script and hands every feed line to the alerts.
+    ''' market depth of each alert's script and hands its market picture and index lines to the alerts.
     ''' </summary>
     Public Sub StartUserAlerts(ByVal pstrAlertsFile As String, ByVal plngUserId As Long)
         Dim lobjAlerts As New Dictionary(Of String, UserAlert)
@@ -58,9 +58,10 @@ Partial Public Class frmMDI
         End If
     End Sub
 
-    ''' <summary>Hands a feed line to each alert with the line's key (token^exchange^market).</summary>
+    ''' <summary>Hands a market picture or index line to each alert with the line's key (token^exchange^market).</summary>
     Private Sub CheckUserAlerts(ByVal pstrMessage As String)
         Dim lstrFields() As String = pstrMessage.Split("|"c)
+        If lstrFields(0) <> Constants.MessageIdentifiers.MESSAGE_MARKET_BY_PRICE_TEXT AndAlso lstrFields(0) <> Constants.MessageIdentifiers.MESSAGE_Concise_Index Then Exit Sub
         Dim lstrKey As String = ""
         If lstrFields.Length > 4 Then lstrKey = lstrFields(4) & "^" & lstrFields(2) & "^" & lstrFields(3)
         For Each lobjThread As UserAlertThread In mobjUserAlertThreads

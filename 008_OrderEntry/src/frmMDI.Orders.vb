@@ -39,12 +39,25 @@ Partial Public Class frmMDI
     End Function
 
     ''' <summary>
-    ''' The orders for a script key (id^exchange^market) of the contract master: one order, a sell
-    ''' when pintOrderCount is 2, else a buy.
+    ''' The orders for a script key (id^exchange^market) of the contract master: one order (a cash
+    ''' order for a security, a derivatives order for a contract), a sell when pintOrderCount is 2,
+    ''' else a buy.
     ''' </summary>
     Public Function GetCurrentlySelectedScript(ByVal pstrKey As String, ByVal pintOrderCount As Integer, ByVal pintLegId As Integer, ByVal pblnBulk As Boolean, ByVal pstrMWKey As String, ByVal pblnFromMW As Boolean) As ArrayList
         Dim lstrKey() As String = pstrKey.Split("^"c)
-        Dim lobjContract As ContractBase = TryCast(gobjUtilityScript.GetScript(CInt(lstrKey(1)), CLng(lstrKey(0)), CInt(lstrKey(2))), ContractBase)
+        Dim lobjScript As SecurityBase = TryCast(gobjUtilityScript.GetScript(CInt(lstrKey(1)), CLng(lstrKey(0)), CInt(lstrKey(2))), SecurityBase)
+        Dim lobjContract As ContractBase = TryCast(lobjScript, ContractBase)
+        If lobjContract Is Nothing AndAlso lobjScript IsNot Nothing Then
+            Dim lobjCashOrder As New CashOrderInfo()
+            lobjCashOrder.Exchange = lstrKey(1)
+            lobjCashOrder.Market = lstrKey(2)
+            lobjCashOrder.Token = lobjScript.Token
+            lobjCashOrder.SecurityInfo = lobjScript
+            lobjCashOrder.Symbol = lobjScript.Symbol
+            lobjCashOrder.Series = lobjScript.Series
+            lobjCashOrder.BuySellIndicator = If(pintOrderCount = 2, Constants.General.SELL, Constants.General.BUY)
+            Return New ArrayList() From {lobjCashOrder}
+        End If
         If lobjContract Is Nothing Then Return Nothing
         Dim lobjOrder As New DerivativesOrderInfo()
         lobjOrder.Exchange = lstrKey(1)

@@ -5,6 +5,7 @@
 // the token, exchange and market and no prices (it is not fed by the exchange).
 using System;
 using System.Collections.Generic;
+using System.Configuration;
 using System.Linq;
 using System.Net;
 
@@ -25,7 +26,7 @@ namespace ServletServer
 
         public class SavedFormula { public int Id; public string Name, Formula, RawFormula, BackOfficeId; public int NoOfLegs, RowState; }
 
-        /// <summary>The watches by id; a watch asked for that isn't here is made with two legs.</summary>
+        /// <summary>The watches by id; a watch asked for that isn't here is made with the legs of MarketWatchLegs in the settings file.</summary>
         public readonly Dictionary<int, MarketWatch> MarketWatches = new Dictionary<int, MarketWatch>();
         public readonly List<SavedFormula> Formulas = new List<SavedFormula>();
         private int mintNextId = 1;
@@ -41,7 +42,7 @@ namespace ServletServer
             lock (MarketWatches)
             {
                 if (!MarketWatches.TryGetValue(intId, out var watch))
-                    MarketWatches[intId] = watch = new MarketWatch { Id = intId, Name = "Arbitrage " + intId, Legs = "Near^5^3,Far^5^3" };
+                    MarketWatches[intId] = watch = new MarketWatch { Id = intId, Name = "Arbitrage " + intId, Legs = ConfigurationManager.AppSettings["MarketWatchLegs"] ?? "Near^5^3,Far^5^3" };
                 return watch;
             }
         }

@@ -56,4 +56,32 @@ Public Class MultiLegOrderTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TheWindowMovedAndClosedOpensWhereItWasLeftAfterANewStart()
+        ' The user's store (UserScreenFields.db beside the program) in a file of the test's own.
+        Dim programStore = gobjSQLLiteUserScreenFieldsCon
+        Dim store = IO.Path.GetTempFileName()
+        gobjSQLLiteUserScreenFieldsCon = New Microsoft.Data.Sqlite.SqliteConnection("Data Source=" & store)
+        Dim panels As New List(Of Form)
+        Try
+            Dim left As Drawing.Point
+            Using fe As New FrontEnd
+                panels.Add(gfrmMDIMain.OpenMultiLegOrderEntry())
+                left = panels(0).Location + New Drawing.Size(41, 29)
+                panels(0).Location = left
+                panels(0).Close()
+            End Using
+            Using fe As New FrontEnd
+                panels.Add(gfrmMDIMain.OpenMultiLegOrderEntry())
+                Assert.Equal(left, panels(1).Location)
+            End Using
+        Finally
+            panels.ForEach(Sub(p) p.Dispose())
+            gobjSQLLiteUserScreenFieldsCon.Dispose()
+            gobjSQLLiteUserScreenFieldsCon = programStore
+            Microsoft.Data.Sqlite.SqliteConnection.ClearAllPools()
+            IO.File.Delete(store)
+        End Try
+    End Sub
+
 End Class

@@ -188,6 +188,28 @@ Public Class FastOrderNLTMulticastAlertTests
     End Sub
 
     <Fact>
+    Public Sub FastBuyOnAnEquityRowOfTheMarketWatchSendsACashOrder()
+        Dim lobjServer = StartWithServletServer()
+        Try
+            lobjServer.MarketWatches(1) = New ServletServer.Server.MarketWatch With {.Id = 1, .Name = "Cash", .Legs = "BSE^1^1"}
+            lobjServer.MarketWatches(1).Rows.Add(New List(Of ServletServer.Server.MarketWatchLeg) From {New ServletServer.Server.MarketWatchLeg With {.Id = 1, .RowState = 1, .Key = "500325^1^1"}})
+            ChartFromMainWindowTests.ClickMenu("Market &Watch", "&Multi-leg Market Watch")
+            gfrmActiveMarketWatch.MarketWatchControl.OnItemClicked(0, 0)
+            ChartFromMainWindowTests.ClickMenu("&Orders", "&Fast Buy")
+            Dim lfrmPanel = gfrmMDIMain.OwnedForms.OfType(Of frmFastOrderEntryPanel)().Single()
+            lfrmPanel.Controls.Find("ctlBackOfficeId", True)(0).Controls(0).Text = "C1"
+            Find(Of TextBox)(lfrmPanel, "txtVolume").Text = "10"
+            Find(Of TextBox)(lfrmPanel, "txtPrice").Text = "2500"
+            Assert.Empty(MessagesShownBy(Sub() Find(Of Button)(lfrmPanel, "btnSend").PerformClick()))
+            Dim lobjCash = Received(lobjServer, 2)
+            Assert.Equal({"AddOrder", "RELIANCE", "A", "1", "10", "C1"}, {lobjCash.Servlet, lobjCash("OESymbol"), lobjCash("OESeries"), lobjCash("OEBuySellIndicator"), lobjCash("OEVolume"), lobjCash("UserBackOfficeId")})
+        Finally
+            lobjServer.Stop()
+            gfrmMDIMain.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub FastOrderPanelRefusesAnEmptyQuantity()
         Dim lobjServer = StartWithServletServer()
         Try

@@ -26,6 +26,12 @@ Public Class UserConfigurationFromMainWindowTests
             Assert.NotNull(ChartFromMainWindowTests.Find(Of UserConfiguration.ContractMargin)(details))
             Assert.Equal("USER", ChartFromMainWindowTests.Find(Of ComboBox)(rights, "USER").Text)
             Assert.NotNull(ChartFromMainWindowTests.Find(Of TextBox)(rights, "ASHA"))
+            ' Usable at once: the login id, and an exchange chosen lists its markets.
+            Assert.True(rights.Controls.Find("txtUSLOGINID", True)(0).Enabled)
+            Dim exchange = CType(rights.Controls.Find("cboTRGExchange", True)(0), ComboBox)
+            Assert.True(exchange.Enabled)
+            exchange.SelectedItem = "IIBX"
+            Assert.Equal({"IIBX"}, CType(rights.Controls.Find("cboTRGMarket", True)(0), ComboBox).Items.Cast(Of Object)().Select(Function(o) o.ToString()))
             list.Close()
             Application.DoEvents()
             Assert.True(details.IsDisposed)

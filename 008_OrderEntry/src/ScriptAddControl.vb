@@ -51,11 +51,16 @@ Public Class ScriptAddControl
         ctlContractSelector.SetExchangeMarket(pstrExchangeId, pstrMarketId)
     End Sub
 
-    ''' <summary>The token of the security or contract the leg names; 0 when it names none.</summary>
+    ''' <summary>
+    ''' The token of the security or contract the leg names (an equity leg: the first security of the
+    ''' symbol typed, of any series); 0 when it names none.
+    ''' </summary>
     Public Function GetToken() As Long
         If mstrMarketId = Constants.General.MKT_EQUITY_VALUE Then
-            Dim lobjScript As Utilities.IScript = gobjUtilityScript.GetScript(CInt(mstrExchangeId), CInt(mstrMarketId), txtSymbol.Text, "")
-            Return If(lobjScript Is Nothing, 0, lobjScript.Token)
+            For Each lobjScript As Utilities.IScript In gobjUtilityScript.GetScripts(CInt(mstrExchangeId), CInt(mstrMarketId))
+                If UCase(lobjScript.Symbol.Trim) = UCase(txtSymbol.Text.Trim) Then Return lobjScript.Token
+            Next
+            Return 0
         End If
         ctlContractSelector.PopulateCurrentToken()
         Return ctlContractSelector.CurrentToken

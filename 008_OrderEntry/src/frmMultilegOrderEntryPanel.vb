@@ -50,10 +50,6 @@ Public Class frmMultilegOrderEntryPanel
     Private Const DISPLACEMENT_SERVLETCALL As Integer = 0
     Private mobjMessageArrivedDelegate As HTTPRequestHelper.HTTPHelper.ResponseReturned
     Public Const NO_OF_PARAMETERS As Integer = 40
-    ''' <summary>
-    ''' user32 SetFocus, used to hand focus to another window when this one hides.
-    ''' </summary>
-    Private Declare Function PutFocus Lib "user32" Alias "SetFocus" (ByVal hwnd As IntPtr) As IntPtr
     Private Shared mobjTokenColl_For_OPENMBP As New ArrayList
 #Region "Enum for the FNO Buy Sell Parameters"
     ''' <summary>
@@ -118,6 +114,10 @@ Public Class frmMultilegOrderEntryPanel
             pnlLable.Controls(lintCount).Font = New Font(pnlLable.Font.FontFamily.Name, 8, FontStyle.Bold)
         Next
         FillClientTypes()
+        If GUI.FormDetails.WindowsLocationAndSize IsNot Nothing AndAlso GUI.FormDetails.WindowsLocationAndSize.ContainsKey(UCase(Me.Name.Trim)) Then
+            Me.StartPosition = FormStartPosition.Manual
+            Me.Location = CType(GUI.FormDetails.WindowsLocationAndSize(UCase(Me.Name.Trim)), GUI.WindowLocationAndSize).Location
+        End If
     End Sub
     Private Sub FillClientTypes()
         ' Builds the client-type list for the four Pro and institutional combinations. A blank

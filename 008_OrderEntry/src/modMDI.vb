@@ -87,6 +87,21 @@ Public Module modMDI
     Public glngDefaultProtectionPercentage As Decimal
 #End Region
 
+    Private Declare Function SetFocus Lib "user32" (ByVal hwnd As IntPtr) As IntPtr
+
+    ''' <summary>
+    ''' Win32 SetFocus, for every screen of the front end. Off Windows (EntryPointNotFoundException or
+    ''' DllNotFoundException) focus stays where it is and the caller goes on.
+    ''' </summary>
+    Public Function Putfocus(ByVal hwnd As IntPtr) As IntPtr
+        Try
+            Return SetFocus(hwnd)
+        Catch ex As EntryPointNotFoundException
+        Catch ex As DllNotFoundException
+        End Try
+        Return IntPtr.Zero
+    End Function
+
     Public Enum MBPMessageCalledFrom
         MultiLegOrderEntry
     End Enum
@@ -120,6 +135,10 @@ Public Module modMDI
         gobjUtilityLoginDetails.LoginKeyValue = Setting(lobjSettings, "LoginKey")
         gobjUtilityLoginDetails.UserType = Setting(lobjSettings, "UserType")
         gstrUserTransactionPwd = Setting(lobjSettings, "TransactionPassword")
+        ' The user's window placements, which the screens that keep them take as they load.
+        GUI.FormDetails.WindowsLocationAndSize = If(gblnLDBSelf OrElse gblnLDBAll, UserWindowSettingsSQL.GetWindowsLocationAndSize(gobjUserScreenFieldsConn, gobjUtilityLoginDetails.UserId), _
+            UserWindowSettings.GetWindowsLocationAndSize(gobjSQLLiteUserScreenFieldsCon, gobjUtilityLoginDetails.UserId))
+        GUI.FormDetails.SaveWindowsLocationAndSize = True
 
         gobjUtilityEMS = UtilityEMS.GetInstance
         InitializeEMS(Setting(lobjSettings, "ExchangeMarketSegments"))

@@ -11,14 +11,32 @@ Partial Public Class frmMDI
 
     Private Sub AddOrdersMenu(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Dim lmnuOrders As New ToolStripMenuItem("&Orders")
-        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Buy", Nothing, Sub() OpenOrderWindow(New CashOrderInfo() With {.Market = Constants.General.MKT_EQUITY}, Constants.General.BUY), Keys.F1))
-        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Sell", Nothing, Sub() OpenOrderWindow(New CashOrderInfo() With {.Market = Constants.General.MKT_EQUITY}, Constants.General.SELL), Keys.F2))
-        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Derivatives Buy", Nothing, Sub() OpenOrderWindow(New DerivativesOrderInfo() With {.Market = Constants.General.MKT_DERIVATIVE}, Constants.General.BUY), Keys.Shift Or Keys.F1))
-        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("D&erivatives Sell", Nothing, Sub() OpenOrderWindow(New DerivativesOrderInfo() With {.Market = Constants.General.MKT_DERIVATIVE}, Constants.General.SELL), Keys.Shift Or Keys.F2))
+        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Buy", Nothing, Sub() OpenOrderWindow(New CashOrderInfo() With {.Market = Constants.General.MKT_EQUITY}, Constants.General.BUY)))
+        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Sell", Nothing, Sub() OpenOrderWindow(New CashOrderInfo() With {.Market = Constants.General.MKT_EQUITY}, Constants.General.SELL)))
+        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Derivatives Buy", Nothing, Sub() OpenOrderWindow(NewDerivativesOrder(), Constants.General.BUY)))
+        lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("D&erivatives Sell", Nothing, Sub() OpenOrderWindow(NewDerivativesOrder(), Constants.General.SELL)))
         lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("&Fast Buy", Nothing, Sub() OpenFastOrderFromMarketWatch(Constants.General.BUY)))
         lmnuOrders.DropDownItems.Add(New ToolStripMenuItem("Fast Se&ll", Nothing, Sub() OpenFastOrderFromMarketWatch(Constants.General.SELL)))
+        ' The keys are set on the items: Mono's constructor that takes them drops them.
+        Dim larrKeys() As Keys = {Keys.F1, Keys.F2, Keys.Shift Or Keys.F1, Keys.Shift Or Keys.F2}
+        For lintItem As Integer = 0 To larrKeys.Length - 1
+            DirectCast(lmnuOrders.DropDownItems(lintItem), ToolStripMenuItem).ShortcutKeys = larrKeys(lintItem)
+        Next
         mnuMain.Items.Add(lmnuOrders)
     End Sub
+
+    ''' <summary>
+    ''' A new derivatives order on the first exchange the user trades in the derivative market, by
+    ''' the name the tickets' exchange box gives it (filling the box names exchange 1 IIBX).
+    ''' </summary>
+    Private Function NewDerivativesOrder() As DerivativesOrderInfo
+        Dim lobjOrder As New DerivativesOrderInfo()
+        gobjUtilityEMS.FillExchangeCombo(New ComboBox(), False)
+        Dim lstrExchanges() As String = gobjUtilityEMS.GetValidExchanges(CInt(Constants.General.MKT_DERIVATIVE_VALUE))
+        If lstrExchanges.Length > 0 Then lobjOrder.Exchange = lstrExchanges(0)
+        lobjOrder.Market = Constants.General.MKT_DERIVATIVE
+        Return lobjOrder
+    End Function
 
     ' The floating order and scrip add windows only hide when closed; where they were left is saved as the main window closes.
     Private Sub frmMDI_FormClosedOrders(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
@@ -60,10 +78,10 @@ Partial Public Class frmMDI
         Return New ArrayList() From {lobjOrder}
     End Function
 
-    ''' <summary>The last traded price of a script (LDB's price cache), 0 when none has come.</summary>
+    ''' <summary>The last traded price of a script in rupees (LDB's price cache holds it times 10000), 0 when none has come.</summary>
     Public Function getLTPForProtectionPercn(ByVal pstrToken As String, ByVal pstrExchange As String, ByVal pstrMarket As String, ByVal pstrLegId As String) As Double
         Dim lstrKey As String = pstrToken & "-" & gobjUtilityEMS.GetExchangeId(pstrExchange) & "-" & gobjUtilityEMS.GetMarketId(pstrMarket, "")
-        If LDB.CurrentMarketByPrice.mobjLTPDataHash.ContainsKey(lstrKey) Then Return CDbl(LDB.CurrentMarketByPrice.mobjLTPDataHash(lstrKey).LTP)
+        If LDB.CurrentMarketByPrice.mobjLTPDataHash.ContainsKey(lstrKey) Then Return CDbl(LDB.CurrentMarketByPrice.mobjLTPDataHash(lstrKey).LTP) / 10000
         Return 0
     End Function
 

@@ -18,9 +18,9 @@ Public Module UtilityValidateChar
 
     ''' <summary>
     ''' A price: a number from pdblMin to pdblMax with at most pintDecimals decimals (two by default).
-    ''' Blank passes only when pblnAllowBlank is set.
+    ''' Blank passes unless pblnAllowBlank is cleared.
     ''' </summary>
-    Public Function ValidatePrice(ByVal pstrValue As String, ByVal pdblMax As Double, ByVal pdblMin As Double, Optional ByVal pintDecimals As Integer = 2, Optional ByVal pblnAllowBlank As Boolean = False) As String
+    Public Function ValidatePrice(ByVal pstrValue As String, ByVal pdblMax As Double, ByVal pdblMin As Double, Optional ByVal pintDecimals As Integer = 2, Optional ByVal pblnAllowBlank As Boolean = True) As String
         Return ValidateNumber(pstrValue, pdblMax, pdblMin, pintDecimals, pblnAllowBlank, "Price")
     End Function
 
@@ -35,7 +35,8 @@ Public Module UtilityValidateChar
             Return "Invalid " & pstrWhat.ToLower & " : " & pstrValue
         End If
         Dim lintDot As Integer = pstrValue.IndexOf("."c)
-        If lintDot >= 0 AndAlso pstrValue.Length - lintDot - 1 > pintDecimals Then
+        ' A price's trailing zeros are not counted ("60135.0000" has no decimals); a volume's are.
+        If lintDot >= 0 AndAlso If(pstrWhat = "Price", pstrValue.TrimEnd("0"c), pstrValue).Length - lintDot - 1 > pintDecimals Then
             If pintDecimals = 0 Then Return pstrWhat & " cannot have decimals."
             Return pstrWhat & " cannot have more than " & pintDecimals & " decimals."
         End If

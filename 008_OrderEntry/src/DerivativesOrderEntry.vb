@@ -1374,6 +1374,7 @@ Public Class DerivativesOrderEntry
         Else
             lstrValues(FNOBuySellParameters.Delivery) = "N"
         End If
+        If BlockDeal = True Then lstrValues(FNOBuySellParameters.BlockDeal) = "Y" Else lstrValues(FNOBuySellParameters.BlockDeal) = "N"
         ' This runs after BackOfficeId was set, so a pro order always sends "BROKER" and
         ' client type "PRO". Its participant code is cleared further down.
         If ProClientIndicator Then

@@ -6,7 +6,8 @@ Imports Utilities.UtilitiesHelper
 
 ''' <summary>
 ''' The front end's globals and shared helpers, and its start. Each gbln, gint, glng and gstr
-''' setting is read at start from the appSettings key of the same name in the settings file.
+''' setting is read at start from the appSettings key of the same name in the settings file, but
+''' gstrTransactionPwd, the password once entered, which only frmLockTerminal sets.
 ''' </summary>
 Public Module modMDI
 
@@ -108,7 +109,7 @@ Public Module modMDI
         Dim lobjSettings As KeyValueConfigurationCollection = ConfigurationManager.OpenMappedExeConfiguration(lobjMap, ConfigurationUserLevel.None).AppSettings.Settings
 
         For Each lobjField As FieldInfo In GetType(modMDI).GetFields(BindingFlags.Public Or BindingFlags.Static)
-            If lobjSettings(lobjField.Name) IsNot Nothing AndAlso (lobjField.Name = "BROKER_ID" OrElse _
+            If lobjSettings(lobjField.Name) IsNot Nothing AndAlso lobjField.Name <> "gstrTransactionPwd" AndAlso (lobjField.Name = "BROKER_ID" OrElse _
                lobjField.Name.StartsWith("gbln") OrElse lobjField.Name.StartsWith("gint") OrElse lobjField.Name.StartsWith("glng") OrElse lobjField.Name.StartsWith("gstr")) Then
                 lobjField.SetValue(Nothing, Convert.ChangeType(lobjSettings(lobjField.Name).Value, lobjField.FieldType, Globalization.CultureInfo.InvariantCulture))
             End If
@@ -124,6 +125,9 @@ Public Module modMDI
         gobjUtilityEMS = UtilityEMS.GetInstance
         InitializeEMS(Setting(lobjSettings, "ExchangeMarketSegments"))
         gobjUtilityScript = UtilityScript.GetInstance
+        BuySellCashControl.SymbolEquityNse = gobjUtilityScript.GetScriptSymbols(Constants.General.EX_NSE_VALUE, Constants.General.MKT_EQUITY_VALUE, "", "", False, False)
+        BuySellCashControl.SymbolEquityBse = gobjUtilityScript.GetScriptSymbols(Constants.General.EX_BSE_VALUE, Constants.General.MKT_EQUITY_VALUE, "", "", False, False)
+        BuySellCashControl.SEGMENT_VALUES = Setting(lobjSettings, "SEGMENT_VALUES")
 
         gobjBusinessLogic = New BusinessLogic()
 

@@ -381,7 +381,7 @@ Partial Public Class BuySellCashControl
 
             mobjOrderEntry.Exchange = cboExchange.Text
             ' BSE takes its symbol from txtSymbol, and every other exchange from txtSymbolNse.
-            If mobjOrderEntry.Exchange = EX_BSE Then
+            If gobjUtilityEMS.GetExchangeId(mobjOrderEntry.Exchange) = EX_BSE_VALUE Then
                 mobjOrderEntry.Symbol = txtSymbol.Text.Trim
             Else
                 mobjOrderEntry.Symbol = txtSymbolNse.Text.Trim

@@ -150,7 +150,7 @@ Partial Public Class BuySellCashControl
     ''' </summary>
     Private Sub MapControlToProperties()
         mobjControls(3) = cboExchange
-        If cboExchange.Text = EX_BSE Then
+        If gobjUtilityEMS.GetExchangeId(cboExchange.Text) = EX_BSE_VALUE Then
             mobjControls(5) = txtSymbol
         Else
             mobjControls(5) = txtSymbolNse

@@ -7,7 +7,7 @@ Imports Utilities
 Public Class CashOrderInfo
     Inherits OrderInfo
 
-    Public Property SecurityInfo As SecurityBase
+    Public Property SecurityInfo As SecurityBase = New EmptySecurity()
     Public Property Symbol As String = ""
     Public Property Series As String = ""
     ' The first two characters of the security's token.
@@ -37,4 +37,9 @@ Public Class CashOrderInfo
         End If
         Return objSb.ToString()
     End Function
+
+    ''' <summary>The security of an order that names none yet: every member empty (Id 0).</summary>
+    Private Class EmptySecurity
+        Inherits SecurityBase
+    End Class
 End Class

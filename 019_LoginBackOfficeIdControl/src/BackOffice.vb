@@ -100,7 +100,7 @@ Public Class BackOffice
         RaiseEvent BackOfficeIdChanged()
     End Sub
 
-    Private Sub txtBackOfficeId_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles txtBackOfficeId.Validated
+    Private Sub txtBackOfficeId_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtBackOfficeId.TextChanged
         SelectSubUser()
     End Sub
 End Class

@@ -1,6 +1,7 @@
 ''' <summary>
 ''' The control family the forms are built from. Each Skip*Override flag opts a control out of the
-''' application-wide look; the designers set them and nothing else reads them yet.
+''' application-wide look; a panel, label or check box whose SkipBackColorOverride is False takes its
+''' parent's BackColor as it changes (a ticket's side colour).
 ''' </summary>
 Public Class cmpLabel
     Inherits Label
@@ -13,6 +14,11 @@ Public Class cmpLabel
 
     Public Sub New(ByVal container As IContainer)
         container.Add(Me)
+    End Sub
+
+    Protected Overrides Sub OnParentBackColorChanged(ByVal e As EventArgs)
+        If Not SkipBackColorOverride Then BackColor = Parent.BackColor
+        MyBase.OnParentBackColorChanged(e)
     End Sub
 End Class
 
@@ -38,6 +44,11 @@ Public Class cmpPanel
     Public Sub New(ByVal container As IContainer)
         container.Add(Me)
     End Sub
+
+    Protected Overrides Sub OnParentBackColorChanged(ByVal e As EventArgs)
+        If Not SkipBackColorOverride Then BackColor = Parent.BackColor
+        MyBase.OnParentBackColorChanged(e)
+    End Sub
 End Class
 
 Public Class cmpCheckbox
@@ -51,6 +62,11 @@ Public Class cmpCheckbox
 
     Public Sub New(ByVal container As IContainer)
         container.Add(Me)
+    End Sub
+
+    Protected Overrides Sub OnParentBackColorChanged(ByVal e As EventArgs)
+        If Not SkipBackColorOverride Then BackColor = Parent.BackColor
+        MyBase.OnParentBackColorChanged(e)
     End Sub
 End Class
 
@@ -127,7 +143,7 @@ Public Class cmpCombobox
 End Class
 
 ''' <summary>
-''' A combo box whose typed text is completed from Choices.
+''' A combo box whose typed text is completed from Choices (its items that are not blank).
 ''' </summary>
 Public Class AutoCompleteTextBox
     Inherits cmpCombobox
@@ -139,7 +155,11 @@ Public Class AutoCompleteTextBox
 
     Public Property Choices As String()
         Get
-            Return Items.Cast(Of Object).Select(Function(o) o.ToString()).ToArray()
+            Dim lstrChoices As New List(Of String)
+            For Each lobjItem As Object In Items
+                If lobjItem.ToString() <> "" Then lstrChoices.Add(lobjItem.ToString())
+            Next
+            Return lstrChoices.ToArray()
         End Get
         Set(ByVal value As String())
             Items.Clear()

@@ -193,7 +193,7 @@ Partial Public Class BuySellFuturesControl
             If mobjOrderEntry.UsedForBulkOrders Then
                 ctlContractSelector.Enabled = False
             Else
-                ctlContractSelector.Enabled = False
+                ctlContractSelector.Enabled = True
             End If
 
             ' The broker code entry is shown only when NLT orders are allowed.

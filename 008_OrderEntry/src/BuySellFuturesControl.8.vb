@@ -309,9 +309,8 @@ Partial Public Class BuySellFuturesControl
             End If
 
         End If
-        ' Index 0 needs at least one item, so every exchange and market this is called for
-        ' must have added one.
-        cboGoodTillCancel.SelectedIndex = 0
+        ' An exchange and market offered no validity (no exchange yet, NMCE) leave the list empty.
+        If cboGoodTillCancel.Items.Count > 0 Then cboGoodTillCancel.SelectedIndex = 0
     End Sub
     ''' <summary>
     ''' Each branch rebuilds the list. Exchanges other than BSE get a leading blank entry, and

@@ -1,7 +1,9 @@
 ''' <summary>
 ''' Picks a derivatives contract on the order tickets: instrument, symbol, expiry date, strike price
-''' and option type of the exchange and market set with SetExchangeMarket. A change of the expiry date
-''' raises ExpiryDateValueChanged (sender: the expiry box) unless DoNotFireAnyEvents is set.
+''' and option type of the exchange and market set with SetExchangeMarket. The instrument, symbol and
+''' expiry lists are those of the contract master's contracts for the entries before them, the option
+''' types those of the instrument. A change of the expiry date raises ExpiryDateValueChanged (sender:
+''' the expiry box) unless DoNotFireAnyEvents is set.
 ''' </summary>
 Partial Public Class ContractSelector
     Inherits GUI.cmpUserControl
@@ -10,7 +12,7 @@ Partial Public Class ContractSelector
 
     Private mpnlFields As New FlowLayoutPanel
     Private WithEvents cboInstrumentName As New GUI.cmpCombobox
-    Private WithEvents txtSymbol As New GUI.cmpTextbox
+    Private WithEvents txtSymbol As New GUI.cmpCombobox
     Private WithEvents cboExpiryDate As New GUI.cmpCombobox
     Private WithEvents cboStrikePrice As New GUI.cmpCombobox
     Private WithEvents cboOptionType As New GUI.cmpCombobox
@@ -32,12 +34,16 @@ Partial Public Class ContractSelector
     Public Sub New()
         mpnlFields.Dock = DockStyle.Fill
         mpnlFields.WrapContents = False
-        cboInstrumentName.Width = 80
-        txtSymbol.Width = 90
-        cboExpiryDate.Width = 100
-        cboStrikePrice.Width = 80
-        cboOptionType.Width = 50
+        ' The five boxes fit in 302 pixels, where the ticket's own controls start beside the selector.
+        cboInstrumentName.Width = 66
+        txtSymbol.Width = 64
+        cboExpiryDate.Width = 94
+        cboStrikePrice.Width = 40
+        cboOptionType.Width = 33
         mpnlFields.Controls.AddRange(New Control() {cboInstrumentName, txtSymbol, cboExpiryDate, cboStrikePrice, cboOptionType})
+        For Each lctlBox As Control In mpnlFields.Controls
+            lctlBox.Margin = New Padding(0, 3, 1, 3)
+        Next
         Me.Controls.Add(mpnlFields)
     End Sub
 
@@ -173,6 +179,16 @@ Partial Public Class ContractSelector
     Public Sub SetExchangeMarket(ByVal pstrExchangeId As String, ByVal pstrMarketId As String)
         mstrExchangeId = pstrExchangeId
         mstrMarketId = pstrMarketId
+        InstrumentNames = Utilities.UtilitiesHelper.UtilityScript.GetInstance.GetInstrumentNames(mstrExchangeId, mstrMarketId)
+    End Sub
+
+    Private Sub cboInstrumentName_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cboInstrumentName.TextChanged
+        Fill(txtSymbol, Utilities.UtilitiesHelper.UtilityScript.GetInstance.GetScriptSymbols(mstrExchangeId, mstrMarketId, InstrumentName, "", False, False))
+        Utilities.UtilitiesHelper.UtilityEMS.GetInstance.FillOptionTypesBasedOnExchange(cboOptionType, mstrExchangeId, InstrumentName)
+    End Sub
+
+    Private Sub txtSymbol_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtSymbol.TextChanged
+        ExpiryDates = Utilities.UtilitiesHelper.UtilityScript.GetInstance.GetExpiryDates(mstrExchangeId, mstrMarketId, Symbol, InstrumentName, False, False)
     End Sub
 
     ''' <summary>Sets CurrentToken to the token of the contract the fields name (0 when none).</summary>

@@ -145,6 +145,16 @@ Namespace UtilitiesHelper
             Return WithBlank(lobjSymbols, pblnAddBlankValue)
         End Function
 
+        ''' <summary>The instrument names of an exchange and market's contracts, sorted.</summary>
+        Public Function GetInstrumentNames(ByVal pstrExchangeId As String, ByVal pstrMarketId As String) As String()
+            Dim lstrNames As New List(Of String)
+            For Each lobjContract As ContractBase In GetContracts(pstrExchangeId, pstrMarketId)
+                If Not lstrNames.Contains(lobjContract.InstrumentName) Then lstrNames.Add(lobjContract.InstrumentName)
+            Next
+            lstrNames.Sort()
+            Return lstrNames.ToArray()
+        End Function
+
         ''' <summary>
         ''' The expiry days of a symbol's contracts (of one instrument when it is given), earliest
         ''' first.

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The control family the forms are built from. Each Skip*Override flag opts a control out of the
-''' application-wide look; a panel, label or check box whose SkipBackColorOverride is False takes its
-''' parent's BackColor as it changes (a ticket's side colour).
+''' application-wide look; a panel, label or check box whose SkipBackColorOverride (SkipForeColorOverride)
+''' is False takes its parent's BackColor (ForeColor) as it changes: a ticket's side colour, white text.
 ''' </summary>
 Public Class cmpLabel
     Inherits Label
@@ -19,6 +19,11 @@ Public Class cmpLabel
     Protected Overrides Sub OnParentBackColorChanged(ByVal e As EventArgs)
         If Not SkipBackColorOverride Then BackColor = Parent.BackColor
         MyBase.OnParentBackColorChanged(e)
+    End Sub
+
+    Protected Overrides Sub OnParentForeColorChanged(ByVal e As EventArgs)
+        If Not SkipForeColorOverride Then ForeColor = Parent.ForeColor
+        MyBase.OnParentForeColorChanged(e)
     End Sub
 End Class
 
@@ -49,6 +54,11 @@ Public Class cmpPanel
         If Not SkipBackColorOverride Then BackColor = Parent.BackColor
         MyBase.OnParentBackColorChanged(e)
     End Sub
+
+    Protected Overrides Sub OnParentForeColorChanged(ByVal e As EventArgs)
+        If Not SkipForeColorOverride Then ForeColor = Parent.ForeColor
+        MyBase.OnParentForeColorChanged(e)
+    End Sub
 End Class
 
 Public Class cmpCheckbox
@@ -67,6 +77,11 @@ Public Class cmpCheckbox
     Protected Overrides Sub OnParentBackColorChanged(ByVal e As EventArgs)
         If Not SkipBackColorOverride Then BackColor = Parent.BackColor
         MyBase.OnParentBackColorChanged(e)
+    End Sub
+
+    Protected Overrides Sub OnParentForeColorChanged(ByVal e As EventArgs)
+        If Not SkipForeColorOverride Then ForeColor = Parent.ForeColor
+        MyBase.OnParentForeColorChanged(e)
     End Sub
 End Class
 

@@ -20,6 +20,8 @@ Public Class OrderTicketTests
     ' The texts of the message boxes the program showed; each is closed (OK) as it appears.
     Private ReadOnly mlstMessages As New List(Of String)
     Private WithEvents mtmrMessages As New Timer With {.Interval = 100, .Enabled = True}
+    ' The entered password as the start left it, the settings file naming gstrTransactionPwd.
+    Private ReadOnly mstrTransactionPwdAtStart As String
 
     Public Sub New()
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
@@ -36,11 +38,14 @@ Public Class OrderTicketTests
             "<add key=""TransactionPassword"" value=""t7"" /><add key=""UserType"" value=""2"" /><add key=""gstrMyTitle"" value=""FE"" />" &
             "<add key=""ExchangeMarketSegments"" value=""2:1:1,2:2:2"" /><add key=""DirectControllerIP"" value=""127.0.0.1"" />" &
             "<add key=""DirectControllerPort"" value=""" & port & """ /><add key=""ServletServerURL"" value=""" & url & """ />" &
+            "<add key=""gstrTransactionPwd"" value=""t7"" /><add key=""SEGMENT_VALUES"" value=""1|Normal~2|Delivery"" />" &
             "</appSettings></configuration>")
         AddISSOR()
+        gstrTransactionPwd = ""   ' a new session
         modMDI.Start(file)
         gfrmMDIMain.Show()
         Application.DoEvents()
+        mstrTransactionPwdAtStart = gstrTransactionPwd
         gstrTransactionPwd = "t7"
         gblnShowOrderDetails = False
     End Sub
@@ -103,7 +108,8 @@ Public Class OrderTicketTests
     ''' <summary>Enters an NSE equity order for RELIANCE in the cash ticket.</summary>
     Private Shared Sub EnterCashOrder(ByVal ticket As Control, ByVal pstrQuantity As String)
         DirectCast(Field(ticket, "cboExchange"), ComboBox).SelectedItem = "NSE"
-        DirectCast(Field(ticket, "txtSymbolNse"), ComboBox).Text = "RELIANCE"
+        DirectCast(Field(ticket, "txtSymbolNse"), ComboBox).SelectedItem = "RELIANCE"
+        DirectCast(Field(ticket, "CmbSegment"), ComboBox).SelectedIndex = 1
         DirectCast(Field(ticket, "txtSeries"), TextBox).Text = "EQ"
         Field(ticket, "ctlBackOfficeId").SetTxtBackOfficeId = "C1001"
         DirectCast(Field(ticket, "txtVolume"), TextBox).Text = pstrQuantity
@@ -136,8 +142,8 @@ Public Class OrderTicketTests
         Assert.True(Save(ticket))
         Dim order = Orders(1).Single()
         Assert.Equal("AddOrder", order.Servlet)
-        Assert.Equal({"RELIANCE", "EQ", "10", "2500.50", "C1001", "1", "2885"},
-                     {order("OESymbol"), order("OESeries"), order("OEVolume"), order("OEPrice"), order("UserBackOfficeId"), order("OEBuySellIndicator"), order("OEToken")})
+        Assert.Equal({"RELIANCE", "EQ", "10", "2500.50", "C1001", "1", "2885", "2"},
+                     {order("OESymbol"), order("OESeries"), order("OEVolume"), order("OEPrice"), order("UserBackOfficeId"), order("OEBuySellIndicator"), order("OEToken"), order("OESegment")})
         Assert.False(Floating().Visible)
     End Sub
 
@@ -164,7 +170,7 @@ Public Class OrderTicketTests
     Public Sub DerivativesOrderLoadsTheContractOfTheChosenExpiry()
         Dim ticket = OpenTicket("&Derivatives Buy")
         Assert.IsType(Of BuySellFuturesControl)(ticket)
-        DirectCast(Field(ticket, "cboExchange"), ComboBox).SelectedItem = "NSE"
+        Assert.Equal("NSE", DirectCast(Field(ticket, "cboExchange"), ComboBox).Text)   ' the first exchange traded in the derivative market
         Dim selector = DirectCast(Field(ticket, "ctlContractSelector"), ContractSelector.ContractSelector)
         selector.InstrumentName = "FUTIDX"
         selector.Symbol = "NIFTY"
@@ -175,10 +181,34 @@ Public Class OrderTicketTests
         Field(ticket, "ctlBackOfficeId").SetTxtBackOfficeId = "C1001"
         DirectCast(Field(ticket, "txtVolume"), TextBox).Text = "50"
         DirectCast(Field(ticket, "txtPrice"), TextBox).Text = "12000"
-        DirectCast(Field(ticket, "txtTriggerPrice"), TextBox).Text = "0"   ' the derivatives ticket takes no blank trigger price
         Save(ticket)   ' (the derivatives order returns False once sent: the sending pass validates nothing)
         Dim order = Orders(1).Single()
         Assert.Equal({"AddOrder", "35002", "FUTIDX", "NIFTY", "50"}, {order.Servlet, order("OEToken"), order("OEInstrumentType"), order("OESymbol"), order("OEVolume")})
+    End Sub
+
+    <Fact>
+    Public Sub AStopLossDerivativesOrderStillNeedsItsTriggerPrice()
+        Dim ticket = TicketOf(gfrmMDIMain.OpenOrderWindow(gfrmMDIMain.GetCurrentlySelectedScript("35001^2^2", 1, 0, False, "35001^2^2", False)(0), "BUY"))
+        DirectCast(Field(ticket, "cboBookType"), ComboBox).SelectedItem = Constants.General.ORDER_TYPE_SL
+        Field(ticket, "ctlBackOfficeId").SetTxtBackOfficeId = "C1001"
+        DirectCast(Field(ticket, "txtVolume"), TextBox).Text = "50"
+        DirectCast(Field(ticket, "txtPrice"), TextBox).Text = "12000"
+        Assert.False(DirectCast(ticket, IBuySellControl).SaveOrder())
+        Pump(300)
+        Assert.Equal("Please enter TriggerPrice for StopLoss order.", mlstMessages.Single())
+    End Sub
+
+    ''' <summary>As a market watch row's Buy opens it: the contract's order at the row's price, shown with four decimals.</summary>
+    <Fact>
+    Public Sub ATicketOpenedAtAPriceSendsItUnchanged()
+        Dim objOrder = DirectCast(gfrmMDIMain.GetCurrentlySelectedScript("35001^2^2", 1, 0, False, "35001^2^2", True)(0), OrderInfo)
+        objOrder.Price = "12000"
+        Dim ticket = TicketOf(gfrmMDIMain.OpenOrderWindow(objOrder, "BUY"))
+        Assert.Equal("12000.0000", DirectCast(Field(ticket, "txtPrice"), TextBox).Text)
+        Field(ticket, "ctlBackOfficeId").SetTxtBackOfficeId = "C1001"
+        DirectCast(Field(ticket, "txtVolume"), TextBox).Text = "50"
+        Save(ticket)
+        Assert.Equal({"35001", "12000.0000"}, {Orders(1).Single()("OEToken"), Orders(1).Single()("OEPrice")})
     End Sub
 
     <Fact>
@@ -218,8 +248,8 @@ Public Class OrderTicketTests
     End Sub
 
     <Fact>
-    Public Sub TransactionPasswordIsAskedAndAWrongOneStopsTheOrder()
-        gstrTransactionPwd = ""
+    Public Sub TransactionPasswordIsAskedWhatTheSettingsHoldAndAWrongOneStopsTheOrder()
+        gstrTransactionPwd = mstrTransactionPwdAtStart
         Dim ticket = OpenTicket("&Buy")
         EnterCashOrder(ticket, "10")
         Dim lstrTyped As New Queue(Of String)({"wrong", Nothing})

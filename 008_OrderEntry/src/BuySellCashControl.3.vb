@@ -461,9 +461,9 @@ Partial Public Class BuySellCashControl
             Else
                 mobjOrderEntry.BlockDeal = False
             End If
-            ' The security is looked up only when missing, and by symbol and series rather
-            ' than token.
-            If mobjOrderEntry.SecurityInfo Is Nothing Then
+            ' The security is looked up only when missing (or the empty one a new order starts
+            ' with), and by symbol and series rather than token.
+            If mobjOrderEntry.SecurityInfo Is Nothing OrElse mobjOrderEntry.SecurityInfo.Id <= 0 Then
                 Dim objScriptSqlDetails As Utilities.SecurityBase
                 If _
                     gblnLDBAll _

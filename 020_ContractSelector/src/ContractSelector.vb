@@ -38,8 +38,8 @@ Partial Public Class ContractSelector
         cboInstrumentName.Width = 66
         txtSymbol.Width = 64
         cboExpiryDate.Width = 94
-        cboStrikePrice.Width = 40
-        cboOptionType.Width = 33
+        cboStrikePrice.Width = 37
+        cboOptionType.Width = 36
         mpnlFields.Controls.AddRange(New Control() {cboInstrumentName, txtSymbol, cboExpiryDate, cboStrikePrice, cboOptionType})
         For Each lctlBox As Control In mpnlFields.Controls
             lctlBox.Margin = New Padding(0, 3, 1, 3)
@@ -179,16 +179,16 @@ Partial Public Class ContractSelector
     Public Sub SetExchangeMarket(ByVal pstrExchangeId As String, ByVal pstrMarketId As String)
         mstrExchangeId = pstrExchangeId
         mstrMarketId = pstrMarketId
-        InstrumentNames = Utilities.UtilitiesHelper.UtilityScript.GetInstance.GetInstrumentNames(mstrExchangeId, mstrMarketId)
+        InstrumentNames = mobjUtilityScip.GetInstrumentNames(mstrExchangeId, mstrMarketId)
     End Sub
 
     Private Sub cboInstrumentName_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cboInstrumentName.TextChanged
-        Fill(txtSymbol, Utilities.UtilitiesHelper.UtilityScript.GetInstance.GetScriptSymbols(mstrExchangeId, mstrMarketId, InstrumentName, "", False, False))
+        Fill(txtSymbol, mobjUtilityScip.GetScriptSymbols(mstrExchangeId, mstrMarketId, InstrumentName, "", False, False))
         Utilities.UtilitiesHelper.UtilityEMS.GetInstance.FillOptionTypesBasedOnExchange(cboOptionType, mstrExchangeId, InstrumentName)
     End Sub
 
     Private Sub txtSymbol_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtSymbol.TextChanged
-        ExpiryDates = Utilities.UtilitiesHelper.UtilityScript.GetInstance.GetExpiryDates(mstrExchangeId, mstrMarketId, Symbol, InstrumentName, False, False)
+        ExpiryDates = mobjUtilityScip.GetExpiryDates(mstrExchangeId, mstrMarketId, Symbol, InstrumentName, False, False)
     End Sub
 
     ''' <summary>Sets CurrentToken to the token of the contract the fields name (0 when none).</summary>

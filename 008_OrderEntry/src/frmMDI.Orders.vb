@@ -64,29 +64,28 @@ Partial Public Class frmMDI
     Public Function GetCurrentlySelectedScript(ByVal pstrKey As String, ByVal pintOrderCount As Integer, ByVal pintLegId As Integer, ByVal pblnBulk As Boolean, ByVal pstrMWKey As String, ByVal pblnFromMW As Boolean) As ArrayList
         Dim lstrKey() As String = pstrKey.Split("^"c)
         Dim lobjScript As SecurityBase = TryCast(gobjUtilityScript.GetScript(CInt(lstrKey(1)), CLng(lstrKey(0)), CInt(lstrKey(2))), SecurityBase)
+        If lobjScript Is Nothing Then Return Nothing
         Dim lobjContract As ContractBase = TryCast(lobjScript, ContractBase)
-        If lobjContract Is Nothing AndAlso lobjScript IsNot Nothing Then
+        Dim lobjOrder As OrderInfo
+        If lobjContract Is Nothing Then
             Dim lobjCashOrder As New CashOrderInfo()
-            lobjCashOrder.Exchange = lstrKey(1)
-            lobjCashOrder.Market = lstrKey(2)
-            lobjCashOrder.Token = lobjScript.Token
             lobjCashOrder.SecurityInfo = lobjScript
             lobjCashOrder.Symbol = lobjScript.Symbol
             lobjCashOrder.Series = lobjScript.Series
-            lobjCashOrder.BuySellIndicator = If(pintOrderCount = 2, Constants.General.SELL, Constants.General.BUY)
-            Return New ArrayList() From {lobjCashOrder}
+            lobjOrder = lobjCashOrder
+        Else
+            Dim lobjDerivativesOrder As New DerivativesOrderInfo()
+            lobjDerivativesOrder.ContractInfo = lobjContract
+            lobjDerivativesOrder.InstrumentName = lobjContract.InstrumentName
+            lobjDerivativesOrder.Symbol = lobjContract.Symbol
+            lobjDerivativesOrder.ExpiryDate = lobjContract.DisplayExpiryDate
+            lobjDerivativesOrder.StrikePrice = If(lobjContract.StrikePrice = 0, "-1", lobjContract.DisplayStrikePrice.ToString())
+            lobjDerivativesOrder.OptionType = lobjContract.OptionType
+            lobjOrder = lobjDerivativesOrder
         End If
-        If lobjContract Is Nothing Then Return Nothing
-        Dim lobjOrder As New DerivativesOrderInfo()
         lobjOrder.Exchange = lstrKey(1)
         lobjOrder.Market = lstrKey(2)
-        lobjOrder.Token = lobjContract.Token
-        lobjOrder.ContractInfo = lobjContract
-        lobjOrder.InstrumentName = lobjContract.InstrumentName
-        lobjOrder.Symbol = lobjContract.Symbol
-        lobjOrder.ExpiryDate = lobjContract.DisplayExpiryDate
-        lobjOrder.StrikePrice = If(lobjContract.StrikePrice = 0, "-1", lobjContract.DisplayStrikePrice.ToString())
-        lobjOrder.OptionType = lobjContract.OptionType
+        lobjOrder.Token = lobjScript.Token
         lobjOrder.BuySellIndicator = If(pintOrderCount = 2, Constants.General.SELL, Constants.General.BUY)
         Return New ArrayList() From {lobjOrder}
     End Function

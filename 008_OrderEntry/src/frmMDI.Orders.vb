@@ -26,14 +26,17 @@ Partial Public Class frmMDI
     End Sub
 
     ''' <summary>
-    ''' A new derivatives order on the first exchange the user trades in the derivative market, by
-    ''' the name the tickets' exchange box gives it (filling the box names exchange 1 IIBX).
+    ''' A new derivatives order on the default exchange when the tickets always use it, else on the
+    ''' first exchange the user trades in the derivative market, by the name the tickets' exchange box
+    ''' gives it (filling the box names exchange 1 IIBX). The ticket lists the contracts of the
+    ''' exchange the order names.
     ''' </summary>
     Private Function NewDerivativesOrder() As DerivativesOrderInfo
         Dim lobjOrder As New DerivativesOrderInfo()
         gobjUtilityEMS.FillExchangeCombo(New ComboBox(), False)
         Dim lstrExchanges() As String = gobjUtilityEMS.GetValidExchanges(CInt(Constants.General.MKT_DERIVATIVE_VALUE))
         If lstrExchanges.Length > 0 Then lobjOrder.Exchange = lstrExchanges(0)
+        If BuySellFuturesControl.ALWAYS_USE_DEFAULT_EXCHANGE AndAlso BuySellFuturesControl.DEFAULT_EXCHANGE.Length > 0 Then lobjOrder.Exchange = BuySellFuturesControl.DEFAULT_EXCHANGE
         lobjOrder.Market = Constants.General.MKT_DERIVATIVE
         Return lobjOrder
     End Function

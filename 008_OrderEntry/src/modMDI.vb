@@ -147,6 +147,13 @@ Public Module modMDI
         BuySellCashControl.SymbolEquityNse = gobjUtilityScript.GetScriptSymbols(Constants.General.EX_NSE_VALUE, Constants.General.MKT_EQUITY_VALUE, "", "", False, False)
         BuySellCashControl.SymbolEquityBse = gobjUtilityScript.GetScriptSymbols(Constants.General.EX_BSE_VALUE, Constants.General.MKT_EQUITY_VALUE, "", "", False, False)
         BuySellCashControl.SEGMENT_VALUES = Setting(lobjSettings, "SEGMENT_VALUES")
+        ' The exchange every ticket opens a new order on, when the flag is set (False and empty when absent).
+        Boolean.TryParse(Setting(lobjSettings, "ALWAYS_USE_DEFAULT_EXCHANGE"), BuySellControl.ALWAYS_USE_DEFAULT_EXCHANGE)
+        BuySellControl.DEFAULT_EXCHANGE = Setting(lobjSettings, "DEFAULT_EXCHANGE")
+        BuySellCashControl.ALWAYS_USE_DEFAULT_EXCHANGE = BuySellControl.ALWAYS_USE_DEFAULT_EXCHANGE
+        BuySellCashControl.DEFAULT_EXCHANGE = BuySellControl.DEFAULT_EXCHANGE
+        BuySellFuturesControl.ALWAYS_USE_DEFAULT_EXCHANGE = BuySellControl.ALWAYS_USE_DEFAULT_EXCHANGE
+        BuySellFuturesControl.DEFAULT_EXCHANGE = BuySellControl.DEFAULT_EXCHANGE
 
         gobjBusinessLogic = New BusinessLogic()
 

@@ -23,28 +23,34 @@ Public Class OrderTicketTests
     ' The entered password as the start left it, the settings file naming gstrTransactionPwd.
     Private ReadOnly mstrTransactionPwdAtStart As String
 
+    ' The servlet server stand-in's port, which the settings also give as DirectController's.
+    Private ReadOnly mintPort As Integer = FreePort()
+
     Public Sub New()
-        Dim port = FreePort()
-        Dim url = "http://127.0.0.1:" & port & "/"
-        mobjServer = New ServletServer.Server(url)
+        mobjServer = New ServletServer.Server("http://127.0.0.1:" & mintPort & "/")
         mobjServer.Start()
+        AddISSOR()
+        gstrTransactionPwd = ""   ' a new session
+        StartFrontEnd("2:1:1,2:2:2", "")
+        mstrTransactionPwdAtStart = gstrTransactionPwd
+        gstrTransactionPwd = "t7"
+        gblnShowOrderDetails = False
+    End Sub
+
+    ''' <summary>Starts the front end from a settings file of the user's exchange, market and segment ids and the settings added.</summary>
+    Private Sub StartFrontEnd(ByVal pstrExchangeMarketSegments As String, ByVal pstrMoreSettings As String)
         Dim file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".config")
         IO.File.WriteAllText(file,
             "<configuration><appSettings>" &
             "<add key=""UserId"" value=""7"" /><add key=""LoginId"" value=""ASHA"" /><add key=""LoginKey"" value=""K7"" />" &
             "<add key=""TransactionPassword"" value=""t7"" /><add key=""UserType"" value=""2"" /><add key=""gstrMyTitle"" value=""FE"" />" &
-            "<add key=""ExchangeMarketSegments"" value=""2:1:1,2:2:2"" /><add key=""DirectControllerIP"" value=""127.0.0.1"" />" &
-            "<add key=""DirectControllerPort"" value=""" & port & """ /><add key=""ServletServerURL"" value=""" & url & """ />" &
+            "<add key=""ExchangeMarketSegments"" value=""" & pstrExchangeMarketSegments & """ /><add key=""DirectControllerIP"" value=""127.0.0.1"" />" &
+            "<add key=""DirectControllerPort"" value=""" & mintPort & """ /><add key=""ServletServerURL"" value=""http://127.0.0.1:" & mintPort & "/"" />" &
             "<add key=""gstrTransactionPwd"" value=""t7"" /><add key=""SEGMENT_VALUES"" value=""1|Normal~2|Delivery"" />" &
-            "</appSettings></configuration>")
-        AddISSOR()
-        gstrTransactionPwd = ""   ' a new session
+            pstrMoreSettings & "</appSettings></configuration>")
         modMDI.Start(file)
         gfrmMDIMain.Show()
         Application.DoEvents()
-        mstrTransactionPwdAtStart = gstrTransactionPwd
-        gstrTransactionPwd = "t7"
-        gblnShowOrderDetails = False
     End Sub
 
     ''' <summary>
@@ -174,6 +180,23 @@ Public Class OrderTicketTests
         Save(ticket)   ' (the derivatives order returns False once sent: the sending pass validates nothing)
         Dim order = Orders(1).Single()
         Assert.Equal({"AddOrder", "35002", "FUTIDX", "NIFTY", "50"}, {order.Servlet, order("OEToken"), order("OEInstrumentType"), order("OESymbol"), order("OEVolume")})
+    End Sub
+
+    ''' <summary>
+    ''' With the default exchange set, Derivatives Buy opens on it and lists its contracts, though the user trades
+    ''' the derivative market on IIBX first.
+    ''' </summary>
+    <Fact>
+    Public Sub TheDefaultExchangeOfTheSettingsOpensTheDerivativesTicketOnIt()
+        gfrmMDIMain.Close()
+        StartFrontEnd("1:2:2,2:2:2", "<add key=""ALWAYS_USE_DEFAULT_EXCHANGE"" value=""True"" /><add key=""DEFAULT_EXCHANGE"" value=""NSE"" />")
+        Dim ticket = OpenTicket("&Derivatives Buy")
+        Dim selector = DirectCast(Field(ticket, "ctlContractSelector"), ContractSelector.ContractSelector)
+        selector.InstrumentName = "FUTIDX"
+        selector.Symbol = "NIFTY"
+        selector.OptionType = "XX"
+        Assert.Equal("NSE", DirectCast(Field(ticket, "cboExchange"), ComboBox).Text)
+        Assert.Equal({"31-Jan-2030", "28-Feb-2030"}, selector.ExpiryDates)
     End Sub
 
     <Fact>

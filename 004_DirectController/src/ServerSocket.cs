@@ -69,7 +69,8 @@ public class ServerSocket
 
     public bool Connected(long lintIndex)
     {
-         clsgState state=  gobjList[lintIndex];
+         clsgState state;
+         lock (gobjList) gobjList.TryGetValue(lintIndex, out state);
          if (state != null)
          {
              return state.ServerSideClientSocket.Connected;
@@ -196,7 +197,7 @@ public class ServerSocket
                         if (((IPEndPoint)objClientSocket.RemoteEndPoint).Address.ToString() != LoadBalancerIP)
                         {
                             state.ServerSideClientSocket = objClientSocket;
-                            gobjList.Add(state.Unique_Index, state);
+                            lock (gobjList) gobjList.Add(state.Unique_Index, state);
                             if (objClientSocket.Connected)
                             {
                                 //Start recieving at the client
@@ -213,6 +214,10 @@ public class ServerSocket
                                     SocketDisconnect(state);
                                 }
                             }
+                        }
+                        else
+                        {
+                            objClientSocket.Close();
                         }
 
                     }
@@ -292,7 +297,8 @@ public class ServerSocket
         clsgState objClientSocket = null;
         try
         {
-            IEnumerator objClientEnumerator = gobjList.Values.GetEnumerator();
+            IEnumerator objClientEnumerator;
+            lock (gobjList) objClientEnumerator = new List<clsgState>(gobjList.Values).GetEnumerator();
             while (objClientEnumerator.MoveNext())
             {
                 objClientSocket = (clsgState)objClientEnumerator.Current;
@@ -323,7 +329,8 @@ public class ServerSocket
     }
     public void SendData(byte[] bData, long lintIndex)
     {
-        clsgState objClientSocket = gobjList[lintIndex];
+        clsgState objClientSocket;
+        lock (gobjList) gobjList.TryGetValue(lintIndex, out objClientSocket);
         if (objClientSocket != null)
         {
             try
@@ -349,6 +356,7 @@ public class ServerSocket
     public void SendData(byte[] bData, string pstrKey)
     {
         long lngIndex = -1;
+        lock (gobjList)
         foreach (KeyValuePair<long, clsgState> pair in gobjList)
         {
             if (pair.Value.sTag == pstrKey)
@@ -363,7 +371,8 @@ public class ServerSocket
             return;
         }
         
-        clsgState objClientSocket = gobjList[lngIndex];
+        clsgState objClientSocket;
+        lock (gobjList) gobjList.TryGetValue(lngIndex, out objClientSocket);
         if (objClientSocket != null)
         {
             try
@@ -461,7 +470,7 @@ public class ServerSocket
                 {
 
                 }
-                gobjList.Remove(state.Unique_Index);
+                lock (gobjList) gobjList.Remove(state.Unique_Index);
                 if (SocketDisconnect != null)
                 {
                     SocketDisconnect(state);
@@ -548,7 +557,8 @@ public class ServerSocket
     {
         if (gobjList.Count > 0)
         {
-            clsgState state = gobjList[lintItemindex];
+            clsgState state;
+            lock (gobjList) gobjList.TryGetValue(lintItemindex, out state);
             if (state != null)
             {
                 if (SocketDisconnecting != null)
@@ -556,7 +566,7 @@ public class ServerSocket
                     SocketDisconnecting(state);
                 }
                 
-                gobjList.Remove(state.Unique_Index);
+                lock (gobjList) gobjList.Remove(state.Unique_Index);
                 if (state.ServerSideClientSocket != null)
                 {
                     if (state.ServerSideClientSocket.Connected)
@@ -581,7 +591,8 @@ public class ServerSocket
         {
           
           
-            IEnumerator objClientEnumerator = gobjList.Values.GetEnumerator();
+            IEnumerator objClientEnumerator;
+            lock (gobjList) objClientEnumerator = new List<clsgState>(gobjList.Values).GetEnumerator();
             clsgState objClient;
             try
             {
@@ -605,7 +616,7 @@ public class ServerSocket
                 modMain.WriteToLogFile("Error while Disconnecting Server Side Client Sockets" + exp.Message);
             }
             
-            gobjList.Clear();
+            lock (gobjList) gobjList.Clear();
 
             if (gobjSocket != null)
             {

@@ -234,9 +234,9 @@ namespace DirectMessageController
         // decimals with ClosePrice 10000 gives 10550 - 10000 = 550, which is sent as 5.50.
         int NetChange = 0;
         if (this.DecimalLocator == 4)
-          NetChange = (int)(Convert.ToDouble(this.LastTradePrice) * 10000.0 - ClosePrice);
+          NetChange = (int)(Convert.ToDecimal(this.LastTradePrice) * 10000M - ClosePrice);
         else
-          NetChange = (int)(Convert.ToDouble(this.LastTradePrice) * 100 - ClosePrice);
+          NetChange = (int)(Convert.ToDecimal(this.LastTradePrice) * 100M - ClosePrice);
 
         // If nothing has traded today, the net change is forced to zero, so a stale last price
         // does not show up as a change.

@@ -179,10 +179,10 @@ namespace DirectMessageController
                 {
                     // The rate is rebuilt by multiplying the scaled LTP back up and taking away
                     // the scaled close. For example LTP "1.2345" gives 12345; with a close of
-                    // 12000 the change is 345. The value goes through double and is truncated by
-                    // the int cast. Parsing uses the current culture while the text was written by
+                    // 12000 the change is 345. The value goes through double and is rounded to the
+                    // nearest unit before the int cast. Parsing uses the current culture while the text was written by
                     // decimal.ToString, so both sides use the same culture.
-                    iNetChange = (Int32)((Convert.ToDouble(LastTradePrice) * 10000) - ClosePrice);
+                    iNetChange = (Int32)(Math.Round(Convert.ToDouble(LastTradePrice) * 10000) - ClosePrice);
                     // With no volume traded today there is no real last price, so the change is
                     // forced to 0.
                     if (VolumeTradedToday <= 0)
@@ -192,7 +192,7 @@ namespace DirectMessageController
                 }
                 else
                 {
-                    iNetChange = (Int32)((Convert.ToDouble(LastTradePrice) * Global.PriceDivisior) - ClosePrice);
+                    iNetChange = (Int32)(Math.Round(Convert.ToDouble(LastTradePrice) * Global.PriceDivisior) - ClosePrice);
                     if (VolumeTradedToday <= 0)
                     {
                         iNetChange = 0;

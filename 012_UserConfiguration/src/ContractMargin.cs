@@ -44,10 +44,10 @@ namespace UserConfiguration
                 else
                     cboUserProfilelevel.Enabled = true;
 
-                // Unconditional, so it overrides the "USER" entry picked in the loop above: the
-                // first profile level is always selected on load, even when the panel is hidden
-                // and the combo is disabled.
-                cboUserProfilelevel.SelectedIndex = 0;
+                // The first profile level is selected on load only when the panel is shown; a
+                // hidden panel keeps the "USER" entry picked in the loop above.
+                if (mblnProfileVisible)
+                    cboUserProfilelevel.SelectedIndex = 0;
                 this.cboCMMarginType.SelectedIndex = 0;
                 this.cboCMFIELD3.SelectedIndex = 0;
 

@@ -85,6 +85,10 @@ namespace DirectController.Tests
                 Assert.Single(lobjLines, Line("60", 4, "101", 8, "300.00"));
                 Assert.StartsWith("60|9:15:0.0|5|3|101|||1500|300.00||200.00|200.00|", lobjLines.Find(Line("60", 8, "300.00")));
                 Assert.StartsWith("61|9:15:0.0|5|3|101|0|1001|1500|300| |", lobjLines.Last());
+                // 128.14 * 100 lies just below 12814 as a double: the change from 100.00 is still 28.14.
+                lobjLines = lobjClient.WaitFor(Line("61", 4, "101", 8, "128.14"), () => mobjFeed.Feed(Mbp(12814, 1001)));
+                Assert.Contains(lobjLines, Line("60", 4, "101", 10, "28.14"));
+                Assert.StartsWith("61|9:15:0.0|5|3|101|0|1001|1500|128.14| |28.14|28.14|", lobjLines.Last());
 
                 lobjClient.Send("CLOSEMBP|user|MBP-A|101^5^3^1001^0");
                 lobjClient.Send("Remove|user|MBP-A|1|101^5^3^1001^0");

@@ -182,7 +182,7 @@ namespace DirectMessageController
                     // 12000 the change is 345. The value goes through double and is rounded to the
                     // nearest unit before the int cast. Parsing uses the current culture while the text was written by
                     // decimal.ToString, so both sides use the same culture.
-                    iNetChange = (Int32)(Math.Round(Convert.ToDouble(LastTradePrice) * 10000) - ClosePrice);
+                    iNetChange = (Int32)(Math.Round(Convert.ToDouble(LastTradePrice) * Global.CurrencyPriceDivisior) - ClosePrice);
                     // With no volume traded today there is no real last price, so the change is
                     // forced to 0.
                     if (VolumeTradedToday <= 0)

@@ -12,6 +12,7 @@ Public Class GlobalCollection
     ''' </summary>
     Private mobjScriptCollecction As System.Collections.Generic.Dictionary(Of String, Script)
     Private mobjTimer As System.Timers.Timer
+    Private ReadOnly mobjSyncRoot As New Object
     Private lintClearCollectionTime As Integer = 5
     Private lintTimerTick As Integer = 5
 
@@ -56,6 +57,7 @@ Public Class GlobalCollection
             ' Removing before adding keeps the timer at a single Elapsed subscription.
             RemoveHandler mobjTimer.Elapsed, AddressOf GCHandledOccure
             AddHandler mobjTimer.Elapsed, AddressOf GCHandledOccure
+            mobjTimer.Start()
         End If
 
     End Sub
@@ -68,6 +70,7 @@ Public Class GlobalCollection
     ''' InitializeCollection this does nothing.
     ''' </summary>
     Public Sub AddScript(ByVal pstrKey As String, ByVal pobjScript As IScript)
+        SyncLock mobjSyncRoot
         If (Not mobjScriptCollecction Is Nothing) Then
             If (Not mobjScriptCollecction.ContainsKey(pstrKey)) Then
                 Dim lobjLastAccess As New Script
@@ -76,9 +79,11 @@ Public Class GlobalCollection
                 mobjScriptCollecction.Add(pstrKey, lobjLastAccess)
             End If
         End If
+        End SyncLock
     End Sub
 
     Public Function GetScript(ByVal pstrKey As String) As IScript
+        SyncLock mobjSyncRoot
         If (Not mobjScriptCollecction Is Nothing) Then
             If (mobjScriptCollecction.ContainsKey(pstrKey)) Then
                 Dim lobjLastAccess As New Script
@@ -88,10 +93,12 @@ Public Class GlobalCollection
                 Return (lobjLastAccess.Script)
             End If
         End If
+        End SyncLock
         Return Nothing
     End Function
 
     Public Sub HandleGCInCollection()
+        SyncLock mobjSyncRoot
         If (Not mobjScriptCollecction Is Nothing) Then
             ' The loop runs over a ToList snapshot, so Remove inside it does not break the
             ' enumeration.
@@ -105,6 +112,7 @@ Public Class GlobalCollection
                 End If
             Next
         End If
+        End SyncLock
     End Sub
 
     Private Sub GCHandledOccure(ByVal sender As Object, ByVal e As ElapsedEventArgs)

@@ -67,7 +67,7 @@ Public Class Indices
         End Get
         Set(ByVal value As String)
             ' A blank or "0" label copies the current Name, so set Name before Label.
-            If (value.Trim.Length = 0 OrElse value = "0") Then
+            If (value Is Nothing OrElse value.Trim.Length = 0 OrElse value = "0") Then
                 mstrLabel = mstrName
             Else
                 mstrLabel = value

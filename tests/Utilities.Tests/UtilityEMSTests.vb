@@ -24,6 +24,7 @@ Public Class UtilityEMSTests
         Assert.Equal("3", lobjEMS.GetMarketId("Commodities"))
         Assert.Equal("COMMODITIES", lobjEMS.GetMarketString("3"))
         Assert.Equal("5", lobjEMS.GetSegmentId("COMMFUTURES"))
+        Assert.Equal("2", lobjEMS.GetSegmentId("FUTURES"))
         Assert.Equal("COMMFUTURES", lobjEMS.GetSegmentString("5"))
         Assert.Equal("0", lobjEMS.GetExchangeId("NOSUCH"))
         ' An exchange the tables leave out has no name.

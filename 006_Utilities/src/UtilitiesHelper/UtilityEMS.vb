@@ -601,7 +601,7 @@ Namespace UtilitiesHelper
 
             Try
                 For lintCounter = 0 To SEGMENTS.Length - 1
-                    If SEGMENTS(lintCounter).ToUpper.Equals(pstrSegment.Trim.ToUpper) AndAlso lintCounter <> 2 Then ' temp
+                    If SEGMENTS(lintCounter).ToUpper.Equals(pstrSegment.Trim.ToUpper) Then
                         lstrSegmentId = lintCounter
                         Exit For
                     End If

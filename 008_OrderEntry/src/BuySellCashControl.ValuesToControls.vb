@@ -333,7 +333,7 @@ Partial Public Class BuySellCashControl
                 If CmbSegment.Items.Count > 0 Then
                     ' When this changes the selection, the handler above re-sets chkDelivery. This
                     ' overrides the user-type delivery rules applied earlier in
-                    ' SetValuesToControl.
+                    ' SetValuesToControl, except the NRI rule.
                     CmbSegment.SelectedIndex = 0
                 End If
             Else
@@ -351,9 +351,9 @@ Partial Public Class BuySellCashControl
         ' frmUserStocks leave chkDelivery as it is; every other change goes through the rule
         ' below.
         If st.ToString.IndexOf("frmUserStocks") = -1 Then
-            ' Segment values 1 and 9 leave delivery unchecked and editable. Any other value forces
-            ' delivery on and locks it.
-            If Me.CmbSegment.SelectedValue = 1 OrElse Me.CmbSegment.SelectedValue = 9 Then
+            ' Segment values 1 and 9 leave delivery unchecked and editable, except for NRI users.
+            ' Any other case forces delivery on and locks it.
+            If (Me.CmbSegment.SelectedValue = 1 OrElse Me.CmbSegment.SelectedValue = 9) AndAlso Not IsNriUser() Then
                 Me.chkDelivery.Checked = False
                 Me.chkDelivery.Enabled = True
             Else
@@ -363,6 +363,11 @@ Partial Public Class BuySellCashControl
         End If
         st = Nothing
     End Sub
+
+    Private Function IsNriUser() As Boolean
+        Return mobjBusinessLogic IsNot Nothing AndAlso mobjBusinessLogic.LoginDetails IsNot Nothing AndAlso _
+            CDbl(mobjBusinessLogic.LoginDetails.UserType) = Constants.UserBean.USER_TYPE_NRI
+    End Function
 
 
     Private Sub ClearControls()

@@ -272,7 +272,7 @@ Partial Public Class BuySellCashControl
 
                     End If
                 ElseIf mobjBusinessLogic.EMS.GetExchangeId(mobjOrderEntry.Exchange) = EX_NSE_VALUE Then
-                    If mobjOrderEntry.SecurityInfo.Series.Trim().ToUpper() = "BE" Then
+                    If mobjOrderEntry.SecurityInfo IsNot Nothing AndAlso mobjOrderEntry.SecurityInfo.Series.Trim().ToUpper() = "BE" Then
                         If MessageBox_Show(Me.ParentForm, "Do you want to place an Order in 'BE' Group Scrip.", gstrMyTitle, "BE Group Scrip.", System.Windows.Forms.MessageBoxButtons.YesNo, System.Windows.Forms.MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then Return False
                     End If
                 End If

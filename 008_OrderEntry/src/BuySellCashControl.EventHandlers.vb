@@ -270,7 +270,7 @@ L1:     'Bringing control here to save code repeatition
                 e.Handled = True
             End If
 
-            If Not String.IsNullOrWhiteSpace(txtPrice.Text) AndAlso CDbl(txtPrice.Text.Trim()) <> 0 AndAlso (e.KeyCode = System.Windows.Forms.Keys.Up OrElse e.KeyCode = System.Windows.Forms.Keys.Down) Then
+            If Not String.IsNullOrWhiteSpace(txtPrice.Text) AndAlso CDbl(txtPrice.Text.Trim()) <> 0 AndAlso (e.KeyCode = System.Windows.Forms.Keys.Up OrElse e.KeyCode = System.Windows.Forms.Keys.Down) AndAlso dblTickSize > 0 Then
                 If txtPrice.Text.IndexOf(".") > 0 Then
                     ' This snaps the result to the tick grid at two decimals. E.g. 10.03 with tick
                     ' 0.05: 10.03/0.05 = 200.6, which rounds to 201, and 201 × 0.05 = 10.05. It is
@@ -325,8 +325,8 @@ L1:     'Bringing control here to save code repeatition
                 If Not dblTriggerPrice = dblTickSize Then
                     txtTriggerPrice.Text = dblTriggerPrice - dblTickSize
                 End If
-                ' Only a negative previous trigger price is forced to "0" here.
-                If dblTriggerPrice < 0 Then
+                ' A zero or negative previous trigger price is forced to "0" here.
+                If dblTriggerPrice <= 0 Then
                     txtTriggerPrice.Text = "0"
                 End If
 
@@ -336,7 +336,7 @@ L1:     'Bringing control here to save code repeatition
                 e.Handled = True
             End If
 
-            If Not String.IsNullOrWhiteSpace(txtTriggerPrice.Text) AndAlso CDbl(txtTriggerPrice.Text.Trim()) <> 0 AndAlso (e.KeyCode = System.Windows.Forms.Keys.Up OrElse e.KeyCode = System.Windows.Forms.Keys.Down) Then
+            If Not String.IsNullOrWhiteSpace(txtTriggerPrice.Text) AndAlso CDbl(txtTriggerPrice.Text.Trim()) <> 0 AndAlso (e.KeyCode = System.Windows.Forms.Keys.Up OrElse e.KeyCode = System.Windows.Forms.Keys.Down) AndAlso dblTickSize > 0 Then
                 If txtTriggerPrice.Text.IndexOf(".") > 0 Then
                     txtTriggerPrice.Text = Math.Round((Math.Round(CDbl(txtTriggerPrice.Text) / dblTickSize, MidpointRounding.AwayFromZero) * dblTickSize), 2)
                     If txtTriggerPrice.Text.Trim.Split(".")(1).Length = 1 Then

@@ -243,6 +243,9 @@ Partial Public Class BuySellCashControl
             chkDelivery.Enabled = False
         ElseIf mobjBusinessLogic.LoginDetails.UserType <> USER_TYPE_ADMINISTRATOR AndAlso mobjBusinessLogic.LoginDetails.UserType <> USER_TYPE_EMPLOYEE AndAlso mobjBusinessLogic.LoginDetails.HasSubUsers = False Then
             chkDelivery.Enabled = SpeculativeUser
+        Else
+            ' Other users get delivery back unless the chosen segment locks it.
+            chkDelivery.Enabled = SEGMENT_VALUES.Trim = "" OrElse CmbSegment.SelectedValue = 1 OrElse CmbSegment.SelectedValue = 9
         End If
     End Sub
 

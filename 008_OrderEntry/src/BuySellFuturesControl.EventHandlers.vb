@@ -66,7 +66,7 @@ Partial Public Class BuySellFuturesControl
                     e.Handled = True
                 End If
 
-                If mobjBusinessLogic.EMS.GetMarketId(mobjOrderEntry.Market) = MKT_CURRENCY_VALUE OrElse (mobjBusinessLogic.EMS.GetMarketId(mobjOrderEntry.Market) = MKT_COMMODITIES_VALUE AndAlso mobjOrderEntry.DecimalLocator > MKT_DERIVATIVE_VALUE) Then
+                If mobjBusinessLogic.EMS.GetMarketId(mobjOrderEntry.Market) = MKT_CURRENCY_VALUE OrElse (mobjBusinessLogic.EMS.GetMarketId(mobjOrderEntry.Market) = MKT_COMMODITIES_VALUE AndAlso mobjOrderEntry.DecimalLocator > MKT_DERIVATIVE_VALUE) OrElse mobjBusinessLogic.EMS.GetMarketId(mobjOrderEntry.Market) = MKT_ITP_VALUE Then
                     dblTickSize = Double.Parse(mobjOrderEntry.ContractInfo.TickSize.ToString()) / 10000
                 Else
                     dblTickSize = Double.Parse(mobjOrderEntry.ContractInfo.TickSize.ToString()) / 100
@@ -169,7 +169,7 @@ Partial Public Class BuySellFuturesControl
                             txtControl.Text = txtControl.Text & "000"
                         End If
                     Else
-                        txtControl.Text = txtPrice.Text
+                        txtControl.Text = txtControl.Text & ".0000"
                     End If
                 Else
                     'do nothing
@@ -221,25 +221,23 @@ Partial Public Class BuySellFuturesControl
 
                 If txtControl.Text.Trim.Length > 0 Then
                     If Not CInt(txtControl.Text) = intVolume Then
-                        ' Steps down one board lot, using CInt's round-half-to-even on the
-                        ' quotient. With a lot of 50, 120 gives 2.4 - 1, which rounds to 1, so the
-                        ' result is 50. A value of 125 gives 1.5, which rounds to 2, so the result
-                        ' is 100. A value equal to one lot is left unchanged.
-                        txtControl.Text = CInt(((CInt(txtControl.Text) / intVolume) - 1)) * intVolume
+                        ' Steps down to the next lower board-lot multiple. With a lot of 50, 120
+                        ' and 150 both give 100. A value equal to one lot is left unchanged.
+                        txtControl.Text = CInt(Math.Ceiling(CInt(txtControl.Text) / intVolume) - 1) * intVolume
                     End If
 
-                    ' A step that lands below zero resets to one lot. With a lot of 50, 10 gives
-                    ' -0.8, which rounds to -1, giving -50, so the field is reset to 50.
-                    If CInt(txtControl.Text) < 0 Then
+                    ' A step that lands at or below zero resets to one lot. With a lot of 50, 10
+                    ' gives 0, so the field is reset to 50.
+                    If CInt(txtControl.Text) <= 0 Then
                         txtControl.Text = intVolume
                     End If
                 End If
 
             ElseIf e.KeyCode = Windows.Forms.Keys.Up Then
-                ' With a lot of 50, 120 gives 3.4, which rounds to 3, so the result is 150. An
-                ' empty field makes CInt throw, and the Catch swallows it, so Up does nothing
-                ' there.
-                txtControl.Text = CInt(((CInt(txtControl.Text) / intVolume) + 1)) * intVolume
+                ' Steps up to the next higher board-lot multiple. With a lot of 50, 120 gives
+                ' 150. An empty field makes CInt throw, and the Catch swallows it, so Up does
+                ' nothing there.
+                txtControl.Text = CInt(Math.Floor(CInt(txtControl.Text) / intVolume) + 1) * intVolume
             End If
 
         Catch ex As Exception

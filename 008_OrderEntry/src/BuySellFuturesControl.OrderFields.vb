@@ -179,7 +179,7 @@ Partial Public Class BuySellFuturesControl
                                 cboBookType.Text = Constants.General.ORDER_TYPE_LIMIT
                             End If
                         End If
-                        If (txtPrice.Text.Trim.Length = 0 OrElse (txtPrice.Text.Trim = "/") OrElse Not (txtPrice.Text.Trim.Length <= 0 AndAlso CInt(txtPrice.Text) <> 0)) Then
+                        If (txtPrice.Text.Trim.Length = 0 OrElse (txtPrice.Text.Trim = "/") OrElse Not (txtPrice.Text.Trim.Length > 0 AndAlso CDbl(txtPrice.Text) <> 0)) Then
                             If Not ctlContractSelector.InstrumentName.Contains("SLBINS") Then
                                 ' Stop-loss book types keep the trigger label. Any other book
                                 ' type turns the field into a protection percentage.
@@ -187,12 +187,10 @@ Partial Public Class BuySellFuturesControl
                                     lblTriggerPrice.Text = "Trg Prc"
                                 Else
                                     lblTriggerPrice.Text = "Prot %"
-                                    ' A price that CInt reads as zero enables protection
-                                    ' entry, which may be prefilled when default protection
-                                    ' percentages are configured. A non-zero price clears and
-                                    ' disables the field. Text that CInt cannot convert
-                                    ' throws, and the empty Catch leaves the field unchanged.
-                                    If CInt(txtPrice.Text) = 0 Then
+                                    ' An empty or zero price enables protection entry, which
+                                    ' may be prefilled when default protection percentages
+                                    ' are configured.
+                                    If txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse CDbl(txtPrice.Text) = 0 Then
                                         txtTriggerPrice.Enabled = True
                                         If gblnUseDefaultProtectionPercentage Then
                                             CheckDefaultProtectionPercent()

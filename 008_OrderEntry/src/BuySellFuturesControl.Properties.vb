@@ -293,15 +293,16 @@ Partial Public Class BuySellFuturesControl
     Private Function PopulateOrderEntrObjWithStaticData() As Boolean
         Try
 
-            Dim Info As ContractBase
+            Dim Info As ContractBase = Nothing
 
             ' Try First to get static data from the SQLITE DB. If not available, then get it through service
 
             If gblnLDBSelf OrElse gblnLDBSelf Then
-                ' When gblnLDBSelf is set, the script comes from the local database; otherwise it
-                ' comes from the service.
+                ' When gblnLDBSelf is set, the script comes from the local database; otherwise, or
+                ' when the local database does not have it, it comes from the service.
                 Info = CType(gobjUtilitySQLScript.GetScript(gobjUtilityEMS.GetExchangeId(mobjOrderEntry.Exchange), mobjOrderEntry.Token, gobjUtilityEMS.GetMarketId(mobjOrderEntry.Market, "")), ContractBase)
-            Else
+            End If
+            If Info Is Nothing Then
                 Info = CType(gobjBusinessLogic.ScriptDetails.GetScript(gobjUtilityEMS.GetExchangeId(mobjOrderEntry.Exchange), mobjOrderEntry.Token, gobjUtilityEMS.GetMarketId(mobjOrderEntry.Market, "")), ContractBase)
             End If
 

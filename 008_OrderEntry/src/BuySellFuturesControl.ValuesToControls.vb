@@ -490,7 +490,7 @@ Partial Public Class BuySellFuturesControl
             ' otherwise from the business logic's script details.
             If gblnLDBSelf OrElse gblnLDBAll Then
                 ctlContractSelector.ExpiryDates = gobjUtilitySQLScript.FetchScriptExpiryDates(strExchangeId, strMarketId)
-            Else
+            ElseIf Not mobjBusinessLogic Is Nothing AndAlso Not mobjBusinessLogic.ScriptDetails Is Nothing Then
                 ctlContractSelector.ExpiryDates = mobjBusinessLogic.ScriptDetails.FetchScriptExpiryDates(strExchangeId, strMarketId)
             End If
         End If

@@ -33,6 +33,7 @@ Partial Public Class BuySellFuturesControl
             dtpGoodTillDate.Visible = True
             dtpGoodTillDate.Enabled = True
             pnlGoogTill.Visible = True
+            dtpGoodTillDate.MaxDate = DateTimePicker.MaximumDateTime
             ' In mode 2, today stays selectable only while the validity type is unchanged.
             ' Switching to good-till-date, or any other mode, starts the range tomorrow.
             If mobjOrderEntry.Mode = 2 Then

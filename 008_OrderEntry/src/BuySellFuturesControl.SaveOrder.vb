@@ -198,7 +198,7 @@ Partial Public Class BuySellFuturesControl
                         End If
                     End If
                     If Not gfrmMDIMain.ActiveMdiChild Is Nothing AndAlso gfrmMDIMain.ActiveMdiChild.Visible AndAlso gfrmMDIMain.ActiveMdiChild.Handle <> IntPtr.Zero Then
-                        Putfocus(gfrmMDIMain.Handle)
+                        Putfocus(gfrmMDIMain.ActiveMdiChild.Handle)
                     Else
                         Putfocus(gfrmMDIMain.Handle)
                     End If
@@ -229,7 +229,7 @@ Partial Public Class BuySellFuturesControl
         cboBookType.Items.Clear()
         Dim lstrExchangeId As String
         lstrExchangeId = gobjUtilityEMS.GetExchangeId(pstrExchange)
-        If lstrExchangeId = EX_NMCE_VALUE OrElse lstrExchangeId = gobjUtilityEMS.GetExchangeId(EX_USE) Then
+        If lstrExchangeId = EX_BSE_VALUE OrElse lstrExchangeId = EX_NMCE_VALUE OrElse lstrExchangeId = gobjUtilityEMS.GetExchangeId(EX_USE) Then
             cboBookType.Items.Add(ORDER_TYPE_LIMIT)
             If lstrExchangeId = EX_BSE_VALUE AndAlso gobjUtilityEMS.GetMarketId(mobjOrderEntry.Market, "") = MKT_CURRENCY_VALUE Then
                 cboBookType.Items.Remove(ORDER_TYPE_PF_KILL)

@@ -19,7 +19,7 @@ Partial Public Class BuySellFuturesControl
             ' EX_BSE_VALUE is compared as an id, while EX_USE is a name that is first resolved
             ' through GetExchangeId.
             If gobjUtilityEMS.GetExchangeId(cboExchange.Text) = EX_BSE_VALUE OrElse gobjUtilityEMS.GetExchangeId(cboExchange.Text) = gobjUtilityEMS.GetExchangeId(EX_USE) Then
-                If (txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse (txtPrice.Text.Trim.Length > 0 OrElse CInt(txtPrice.Text) = 0)) Then
+                If (txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CInt(txtPrice.Text) = 0)) Then
                     If mobjBusinessLogic.EMS.GetMarketId(mobjOrderEntry.Market, "") = MKT_SLB_VALUE Then
                         txtTriggerPrice.Enabled = False
                     Else
@@ -68,8 +68,9 @@ Partial Public Class BuySellFuturesControl
                         txtTriggerPrice.Text = ""
                     End If
                 Else
-                    ' The label is set to "Prot %" only after this call, so the helper fills the
-                    ' field only when the label already read "Prot %" from an earlier selection.
+                    ' The label is set to "Prot %" before this call so that the helper can fill
+                    ' the field.
+                    lblTriggerPrice.Text = "Prot %"
                     Call CheckDefaultProtectionPercent()
                 End If
 
@@ -114,7 +115,7 @@ Partial Public Class BuySellFuturesControl
             End If
 
             ' Once a positive price is present, the protection percent cannot be edited.
-            If (lblTriggerPrice.Text.ToString().Contains("Prot %") AndAlso Not String.IsNullOrEmpty(txtPrice.Text.Trim) AndAlso Decimal.Parse(txtPrice.Text.Trim()) > 0) Then
+            If (lblTriggerPrice.Text.ToString().Contains("Prot %") AndAlso Not String.IsNullOrEmpty(txtPrice.Text.Trim) AndAlso IsNumeric(txtPrice.Text.Trim()) AndAlso CDec(txtPrice.Text.Trim()) > 0) Then
                 txtTriggerPrice.Enabled = False
             End If
 

@@ -339,7 +339,7 @@ Public Class CashOrderEntry : Inherits CashOrderInfo
                         llngQuantity = Me.DisclosedVolume
                     End If
 
-                    If (llngQuantity Mod llngBoardLotQuantity <> 0) Then
+                    If (llngBoardLotQuantity <> 0 AndAlso llngQuantity Mod llngBoardLotQuantity <> 0) Then
                         lstrError = "Please enter a valid Qty which is multiple of " & llngBoardLotQuantity
                         pstrError = lstrError
                         pintPropertyId = CMBuySellParameters.DisclosedVolume
@@ -434,6 +434,7 @@ Public Class CashOrderEntry : Inherits CashOrderInfo
                                     If llngTriggerPrice < llngPrice Then
                                         lstrError = "The Trigger Price should be greater than the Price."
                                         pstrError = lstrError
+                                        pintPropertyId = CMBuySellParameters.TriggerPrice
                                         Return False
                                     End If
                                 End If
@@ -552,6 +553,14 @@ Public Class CashOrderEntry : Inherits CashOrderInfo
                             mintOrderEntryState = ORDER_ENTRY_STATE.OrderEntered
                         End If
                         lblnOrderSentOverTCP = Me.sendOrderOverTCP()
+                        ' An order the socket did not take goes over HTTP.
+                        If Not lblnOrderSentOverTCP Then
+                            If pblnIsSOROrder Then
+                                GetDataFromServer(Constants.OrderConstants.URL_ADD_SOR_ORDER, GetNames(), GetValues(), False, mobjMessageArrivedDelegate, False, "")
+                            Else
+                                GetDataFromServer(Constants.OrderConstants.URL_ADD_ORDER, GetNames(), GetValues(), False, mobjMessageArrivedDelegate, False, "")
+                            End If
+                        End If
                     Else
                         If Not pblnAutoQuoteOrder Then
                             mintOrderEntryState = ORDER_ENTRY_STATE.OrderEntered
@@ -573,6 +582,9 @@ Public Class CashOrderEntry : Inherits CashOrderInfo
                         ' even for auto-quote orders.
                         mintOrderEntryState = ORDER_ENTRY_STATE.OrderEntered
                         lblnOrderSentOverTCP = Me.sendOrderOverTCP()
+                        If Not lblnOrderSentOverTCP Then
+                            GetDataFromServer(Constants.OrderConstants.URL_EDIT_ORDER, GetNames(), GetValues(), False, mobjMessageArrivedDelegate, False, "")
+                        End If
                     Else
                         If Not pblnAutoQuoteOrder Then
                             mintOrderEntryState = ORDER_ENTRY_STATE.OrderEntered
@@ -586,7 +598,7 @@ Public Class CashOrderEntry : Inherits CashOrderInfo
                 'If Not TCP based order then do this
                 If lblnOrderSentOverTCP = False AndAlso (Me.Mode = MODES.Add OrElse _
                         Me.Mode = MODES.Edit) Then
-                    ' Reached for every HTTP send and whenever sendOrderOverTCP returned False.
+                    ' Reached for every HTTP send, including the one after a failed socket send.
                     ' OrderSent is raised at once with a locally built message, before any reply
                     ' from the server.
                     If gblnShowOrderSent Then
@@ -643,7 +655,7 @@ Public Class CashOrderEntry : Inherits CashOrderInfo
     Private Sub OrderResponseArrived(ByVal pstrResponse As String)
         Dim lobjRecordHelper As New RecordSplitter.RecordHelper(pstrResponse)
         If lobjRecordHelper.getField(0, 0) <> Constants.General.SUCCESS_FLAG Then
-            If lobjRecordHelper.getField(0, 1).Trim.ToUpper.IndexOf("BUY") > 0 Then
+            If lobjRecordHelper.getField(0, 1).Trim.ToUpper.IndexOf("BUY") >= 0 Then
                 RaiseEvent OrderSent(lobjRecordHelper.getField(0, 1), CStr(1))
             Else
                 RaiseEvent OrderSent(lobjRecordHelper.getField(0, 1), CStr(2))
@@ -967,6 +979,7 @@ Public Class CashOrderEntry : Inherits CashOrderInfo
             End If
             Return False
         Catch ex As Exception
+            Logger.WriteLog("Error in CashOrderEntry sendOrderOverTCP. " + ex.Message)
             Return False
         End Try
     End Function

@@ -69,6 +69,7 @@ Public Class DerivativesOrderEntry
 
 #Region "Constructor"
     Public Sub New()
+        mobjMessageArrivedDelegate = New HTTPRequestHelper.HTTPHelper.ResponseReturned(AddressOf OrderResponseArrived)
     End Sub
     ''' <summary>
     ''' Copies every property that has the same name from the source order by reflection. If
@@ -650,7 +651,7 @@ Public Class DerivativesOrderEntry
                             End If
                         Else
                             If CLng(ShiftDecimalInText(TriggerPrice, 4)) Mod objContract.TickSize <> 0 Then
-                                lstrResult = "Please enter a valid Trigger Price which is a multiple of " & objContract.TickSize & " paise"
+                                lstrResult = "Please enter a valid Trigger Price which is a multiple of " & objContract.TickSize / 100 & " paise"
                                 pstrError = lstrResult
                                 pintPropertyId = FNOBuySellParameters.TriggerPrice
                                 Return False
@@ -713,13 +714,14 @@ Public Class DerivativesOrderEntry
         Dim lblnValidStatus As Boolean = True
         Dim dblLiveLTP As Double = gfrmMDIMain.getLTPForProtectionPercn(Token, Exchange, Market, MWLegID)
         Dim lngTotalPcnValue As Double = 0
-        ' With no LTP available (0), the band is 0. Any buy price of 0 or more then fails, and
-        ' a sell passes only above 0.
+        ' With no LTP available (0), there is no reference price, so the order passes.
         If dblLiveLTP > 0 Then
             ' The price band is the LTP times the percentage over 100. Example: LTP 200 at 5 %
             ' gives a band of 10, so a buy at 210 or above fails and a sell at 190 or below
             ' fails. Both limits are inclusive.
             lngTotalPcnValue = (dblLiveLTP / 100) * plngProtper
+        Else
+            Return lblnValidStatus
         End If
         If BuySellIndicator = BUY Then
             If Price >= dblLiveLTP + lngTotalPcnValue Then
@@ -779,8 +781,8 @@ Public Class DerivativesOrderEntry
         End If
 
         ' Once the state is OrderEntered, nothing is sent and the function falls through to
-        ' return lblnValidateOrder. That value is False, because no validation ran in this
-        ' call.
+        ' return False, because no validation ran in this call. An order the socket took in
+        ' this call returns True.
         If mintOrderEntryState = ORDER_ENTRY_STATE.SendForConfirmation AndAlso (Mode = MODES.Add OrElse Mode = MODES.Edit OrElse Mode = MODES.Arbitrage) Then
             If Mode = MODES.Add OrElse Mode = MODES.Arbitrage Then
 
@@ -847,15 +849,15 @@ Public Class DerivativesOrderEntry
                 Return True
             End If
         End If
-        Return lblnValidateOrder
+        Return lblnValidateOrder OrElse lblnAddOrEditOrder
     End Function
 
     Private Sub OrderResponseArrived(ByVal pstrResponse As String)
         Dim lobjRecord As New RecordHelper(pstrResponse)
-        ' Only non-success replies raise OrderSent, and they carry the server's text. IndexOf
-        ' > 0 means text that starts with "BUY" at position 0 is reported with "2".
+        ' Only non-success replies raise OrderSent, and they carry the server's text. Text
+        ' containing "BUY" anywhere, including at position 0, is reported with "1".
         If lobjRecord.getField(0, 0) <> SUCCESS_FLAG Then
-            Dim lblnIsBuy As Boolean = (lobjRecord.getField(0, 1).Trim.ToUpper.IndexOf("BUY") > 0)
+            Dim lblnIsBuy As Boolean = (lobjRecord.getField(0, 1).Trim.ToUpper.IndexOf("BUY") >= 0)
             If lblnIsBuy Then
                 RaiseEvent OrderSent(lobjRecord.getField(0, 1), CStr(1))
             Else

@@ -91,7 +91,8 @@ Public Class DerivativesOrderInfo
         End Get
         Set(ByVal Value As String)
             If Value Is Nothing Then Value = ""
-            Me.mstrInstrumentName = Value.Trim
+            Value = Value.Trim
+            Me.mstrInstrumentName = Value
             ' Only these instrument types change Segment. Any other name leaves the previous
             ' segment in place, and a later Segment assignment overrides the one set here.
             If Value = INSTRUMENT_TYPE_FUTURE_INDEX Or Value = INSTRUMENT_TYPE_FUTURE_STOCK Or Value = INSTRUMENT_TYPE_FUTURE_INT Then

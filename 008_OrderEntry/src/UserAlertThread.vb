@@ -211,7 +211,7 @@ Public Class UserAlertThread
                                 If Not String.IsNullOrWhiteSpace(strValue) Then
                                     objUserAlertDetails.ArbitragePrice2 = CLng(strValue)
                                     ' As value for percentage arbitrage is calculated on message's value, hence we check ArbitragePrice2 after setting the value of ArbitragePrice2
-                                    If Not String.IsNullOrWhiteSpace(CStr(objUserAlertDetails.ArbitragePrice2)) AndAlso CDec(objUserAlertDetails.ArbitragePrice2) <> 0 Then
+                                    If CDec(objUserAlertDetails.ArbitragePrice1) <> 0 AndAlso Not String.IsNullOrWhiteSpace(CStr(objUserAlertDetails.ArbitragePrice2)) AndAlso CDec(objUserAlertDetails.ArbitragePrice2) <> 0 Then
 
                                         CompareValues(8, objUserAlertDetails, CLng(((objUserAlertDetails.ArbitragePrice1 - objUserAlertDetails.ArbitragePrice2) / objUserAlertDetails.ArbitragePrice1) * 100))
                                     End If
@@ -246,7 +246,7 @@ Public Class UserAlertThread
                                 ' example, a change of 50 with an index value of 950 gives 50 /
                                 ' 1000 * 100 = 5.
                                 Dim strIndexChangePercentage As String = CStr(CDec(CDbl(mobjRecordHelper.getField(0, 3)) / Convert.ToDouble((CDec(mobjRecordHelper.getField(0, 3)) + CDec(mobjRecordHelper.getField(0, 2))))) * CDec(100))
-                                CompareValues(3, objUserAlertDetails, CLng(UtilityValidateChar.GetExactPrecisionWithoutRounding(strIndexChangePercentage, 2) * mintMultiplyingFactor))
+                                CompareValues(3, objUserAlertDetails, UtilityValidateChar.GetExactPrecisionWithoutRounding(strIndexChangePercentage, 2))
                             End If
                         End If
                     End If
@@ -266,18 +266,18 @@ Public Class UserAlertThread
     ''' </summary>
     ''' <param name="pintPositionInMessage">Integer position of the field to be compared, to be used to retrieve value from record object for comparison</param>
     ''' <param name="pobjUserAlertDetails">The current UserAlertDetails object to check condition for</param>
-    ''' <param name="plngCalculatedValue">Optional Long value if comparison value is calculated by us, like for Arbitrage and Spread</param>
-    Private Sub CompareValues(ByVal pintPositionInMessage As Integer, ByVal pobjUserAlertDetails As UserAlertDetails, Optional ByVal plngCalculatedValue As Long = -1)
+    ''' <param name="pdblCalculatedValue">Optional value if comparison value is calculated by us, like for Arbitrage and Spread</param>
+    Private Sub CompareValues(ByVal pintPositionInMessage As Integer, ByVal pobjUserAlertDetails As UserAlertDetails, Optional ByVal pdblCalculatedValue As Double = -1)
         Try
             Dim lngTempValue As Long
             ' If no calculated value is passed, the value is taken from the message
-            If plngCalculatedValue = -1 Then
+            If pdblCalculatedValue = -1 Then
                 ' -1 marks the absence of a calculated value. In that case the field is read from
                 ' the message and scaled, and assigning it to a Long rounds away any remaining
                 ' fraction.
                 lngTempValue = CDbl(mobjRecordHelper.getField(0, pintPositionInMessage)) * mintMultiplyingFactor
             Else
-                lngTempValue = plngCalculatedValue * mintMultiplyingFactor
+                lngTempValue = pdblCalculatedValue * mintMultiplyingFactor
             End If
 
             ' Check whether Condition is ==

@@ -341,6 +341,21 @@ Public Class FastOrderNLTMulticastAlertTests
         lobjThread.CheckValues("1001^5^3", "60|t|5|3|1001|||1500|" & pstrLTP & "|")
         Assert.Equal(If(pblnHit, 1, 0), lintHits)
     End Sub
+
+    ''' <summary>
+    ''' An index at 955.50 up 44.50 has changed by 44.50 / 1000 = 4.45%, scaled like every alert value.
+    ''' </summary>
+    <Fact>
+    Public Sub IndexChangePercentageAlertComparesThePercentToTwoDecimals()
+        Dim lobjAlert As New UserAlert("INDEX")
+        lobjAlert.Count = 1
+        lobjAlert.UserAlertDetails.Add(New UserAlertDetails With {.AlertID = "1", .PriceType = "14", .Type = "1", .Value = 44500L})
+        Dim lobjThread As New UserAlertThread(lobjAlert)
+        Dim lintHits As Integer
+        AddHandler lobjThread.AlertHit, Sub(a, b, c, d, e, f, g, h, i, j, k, l) lintHits += 1
+        lobjThread.CheckValues("INDEX", "69|INDEX|955.50|44.50|")
+        Assert.Equal(1, lintHits)
+    End Sub
 #End Region
 
 End Class

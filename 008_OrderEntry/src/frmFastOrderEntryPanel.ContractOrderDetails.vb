@@ -129,7 +129,7 @@ Partial Public Class frmFastOrderEntryPanel
 
             ' This comes after the default protection step, so a positive price always leaves the
             ' protection field disabled, whatever that step did.
-            If lblTriggerPrice.Text.ToString.Contains("Prot %") AndAlso Not String.IsNullOrEmpty(txtPrice.Text.Trim) AndAlso Decimal.Parse(txtPrice.Text.Trim) > 0 Then
+            If lblTriggerPrice.Text.ToString.Contains("Prot %") AndAlso Not String.IsNullOrEmpty(txtPrice.Text.Trim) AndAlso txtPrice.Text.Trim <> "/" AndAlso Decimal.Parse(txtPrice.Text.Trim) > 0 Then
                 txtTriggerPrice.Enabled = False
 
             End If
@@ -556,6 +556,7 @@ Partial Public Class frmFastOrderEntryPanel
                 Return False
             End If
         Catch Ex As Exception
+            Logger.WriteLog("SetValuesForOrderDtlsContract : " & Ex.ToString)
             Return False
         End Try
     End Function

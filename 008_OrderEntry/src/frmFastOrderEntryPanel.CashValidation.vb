@@ -92,9 +92,9 @@ Partial Public Class frmFastOrderEntryPanel
         If mintExchangeId <> FASTRADE_Constants.General.EX_INDIAINX_VALUE AndAlso mintExchangeId <> FASTRADE_Constants.General.EX_DGCX_VALUE AndAlso mintExchangeId <> FASTRADE_Constants.General.EX_USE_VALUE AndAlso mintMarketId <> FASTRADE_Constants.General.MKT_CURRENCY_VALUE Then
             ' A disclosed quantity of 0 means none, so the lot check is skipped.
             If mobjCashOrderInfo.DisclosedVolume.Trim.Length > 0 AndAlso Int64.Parse(mobjCashOrderInfo.DisclosedVolume) > 0 Then
-                ' BoardLotQuantity must be non-zero here. The same exchange and market set gates
-                ' the quantity lot check further down.
-                If Int64.Parse(mobjCashOrderInfo.DisclosedVolume) Mod Int64.Parse(mobjCashOrderInfo.SecurityInfo.BoardLotQuantity) <> 0 Then
+                ' A board lot of 0 turns the check off. The same exchange and market set gates the
+                ' quantity lot check further down.
+                If mobjCashOrderInfo.SecurityInfo.BoardLotQuantity <> 0 AndAlso Int64.Parse(mobjCashOrderInfo.DisclosedVolume) Mod Int64.Parse(mobjCashOrderInfo.SecurityInfo.BoardLotQuantity) <> 0 Then
                     lstrValidationText = "Please enter a valid Disclosed Qty which is multiple of " & CType(mobjCashOrderInfo.SecurityInfo.BoardLotQuantity, String)
                     pstrError = lstrValidationText
                     txtDisclosedVolume.Focus()
@@ -305,10 +305,10 @@ Partial Public Class frmFastOrderEntryPanel
 
         If mintExchangeId <> FASTRADE_Constants.General.EX_INDIAINX_VALUE AndAlso mintExchangeId <> FASTRADE_Constants.General.EX_DGCX_VALUE AndAlso mintExchangeId <> FASTRADE_Constants.General.EX_USE_VALUE AndAlso mintMarketId <> FASTRADE_Constants.General.MKT_CURRENCY_VALUE Then
             ' Decimal.Remainder avoids floating-point error in the lot-multiple test. A board lot
-            ' of 0 would throw.
+            ' of 0 turns the check off.
             dQty = CDec(mobjCashOrderInfo.Volume)
             dBLQty = New Decimal(mobjCashOrderInfo.SecurityInfo.BoardLotQuantity)
-            If Decimal.Remainder(dQty, dBLQty) <> 0 Then
+            If dBLQty <> 0 AndAlso Decimal.Remainder(dQty, dBLQty) <> 0 Then
                 lstrValidationText = "Please enter a valid Qty which is multiple of " & CType(dBLQty, String)
                 txtVolume.Focus()
                 pstrError = lstrValidationText
@@ -359,8 +359,8 @@ Partial Public Class frmFastOrderEntryPanel
 
             If lblnResult = False Then
                 If gblnSendOrderOverInteractiveIP Then
-                    ' This branch posts to the add URL in every mode.
-                    GetDataFromInteractiveServer(Constants.OrderConstants.URL_ADD_ORDER, GetNamesCash(), GetValuesCash(), False, mobjMessageArrivedDelegate, False, "")
+                    ' This branch posts to the edit URL in Edit mode and to the add URL otherwise.
+                    GetDataFromInteractiveServer(If(Mode = BuySellCashControl.MODES.Edit, Constants.OrderConstants.URL_EDIT_ORDER, Constants.OrderConstants.URL_ADD_ORDER), GetNamesCash(), GetValuesCash(), False, mobjMessageArrivedDelegate, False, "")
                     Me.Close()
                 Else
 

@@ -172,8 +172,8 @@ Partial Public Class frmFastOrderEntryPanel
     End Function
 
     Public Function GetValuesContract() As String()
-        ' If an exception is raised, it is only logged, and the array is returned with just the
-        ' slots filled before the failure.
+        ' If an exception is raised, it is logged and raised again, so no partly filled array is
+        ' returned.
         Dim parameterValues(NO_OF_PARAMETERS + 7) As String
         Try
             parameterValues(0) = CStr(mobjDerOrderInfo.ContractInfo.Id)
@@ -375,6 +375,7 @@ Partial Public Class frmFastOrderEntryPanel
             SetRetainClient()
         Catch ex As Exception
             Infrastructure.Logger.WriteLog("Fast OrderEntry GetValuesDerivative" & ex.Message)
+            Throw
         End Try
         Return parameterValues
     End Function

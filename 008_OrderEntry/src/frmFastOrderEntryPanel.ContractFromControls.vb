@@ -88,7 +88,7 @@ Partial Public Class frmFastOrderEntryPanel
 
                 ' In modify mode this branch leaves OrderType as it already was and only sets the
                 ' immediate-or-cancel flag.
-                If mobjDerOrderInfo.Exchange = Constants.General.EX_BSE_VALUE AndAlso cboBookType.Text = Constants.General.ORDER_TYPE_PF_KILL Then
+                If mobjDerOrderInfo.Exchange = Constants.General.EX_BSE AndAlso cboBookType.Text = Constants.General.ORDER_TYPE_PF_KILL Then
                     mobjDerOrderInfo.ImmediateOrCancel = True
                 Else
                     mobjDerOrderInfo.OrderType = GetOrderTypeIdContract(cboBookType.Text.Trim)

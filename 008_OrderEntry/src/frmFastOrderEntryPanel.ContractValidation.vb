@@ -406,7 +406,7 @@ Partial Public Class frmFastOrderEntryPanel
 
                 If gblnSendOrderOverInteractiveIP = True Then
 
-                    GetDataFromInteractiveServer(Constants.OrderConstants.URL_ADD_ORDER, GetNamesContract, GetValuesContract, False, mobjMessageArrivedDelegate, False, "")
+                    GetDataFromInteractiveServer(If(Mode = BuySellCashControl.MODES.Edit, Constants.OrderConstants.URL_EDIT_ORDER, Constants.OrderConstants.URL_ADD_ORDER), GetNamesContract, GetValuesContract, False, mobjMessageArrivedDelegate, False, "")
                     Me.Close()
 
                 Else

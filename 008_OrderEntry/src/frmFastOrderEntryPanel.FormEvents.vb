@@ -104,6 +104,8 @@ Partial Public Class frmFastOrderEntryPanel
 
         If dblLTP > 0 Then
             dblTriggerPrice = ((dblLTP / 100) * plngProtper)
+        Else
+            Return True
         End If
         If mobjDerOrderInfo.BuySellIndicator = BUY Then
             If CDbl(mobjDerOrderInfo.Price) >= (dblLTP + dblTriggerPrice) Then
@@ -123,14 +125,14 @@ Partial Public Class frmFastOrderEntryPanel
 
 
     ''' <summary>
-    ''' Only a failed response raises OrderSent. Code 1 is used when "BUY" appears after the first
-    ''' character of the message, otherwise code 2. A success response raises nothing.
+    ''' Only a failed response raises OrderSent. Code 1 is used when "BUY" appears anywhere in the
+    ''' message, otherwise code 2. A success response raises nothing.
     ''' </summary>
     Private Sub OrderResponseArrived(ByVal pstrResponse As String)
         Dim lobjRecordHelper As New RecordSplitter.RecordHelper(pstrResponse)
 
         If lobjRecordHelper.getField(0, 0) <> SUCCESS_FLAG Then
-            If lobjRecordHelper.getField(0, 1).Trim.ToUpper.IndexOf("BUY") > 0 Then
+            If lobjRecordHelper.getField(0, 1).Trim.ToUpper.IndexOf("BUY") >= 0 Then
                 RaiseEvent OrderSent(lobjRecordHelper.getField(0, 1), 1)
             Else
                 RaiseEvent OrderSent(lobjRecordHelper.getField(0, 1), 2)
@@ -408,7 +410,7 @@ Partial Public Class frmFastOrderEntryPanel
 
     Private Sub txtPrice_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtPrice.Leave
         'Show Trigger Price textbox on Price change for RL order if Price is 0
-        If (txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CInt(txtPrice.Text) = 0)) AndAlso cboBookType.Text = ORDER_TYPE_RL Then
+        If (txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CDbl(txtPrice.Text) = 0)) AndAlso cboBookType.Text = ORDER_TYPE_RL Then
             lblTriggerPrice.Visible = True
             txtTriggerPrice.Visible = True
             txtTriggerPrice.Enabled = True
@@ -441,14 +443,14 @@ Partial Public Class frmFastOrderEntryPanel
                                 cboBookType.Text = ORDER_TYPE_LIMIT
                             End If
                         End If
-                        If txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse (txtPrice.Text.Trim.Length > 0 OrElse CInt(txtPrice.Text) = 0) Then
+                        If txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CDbl(txtPrice.Text) = 0) Then
                             If cboBookType.Text = ORDER_TYPE_STOPLOSS_NONCONV OrElse cboBookType.Text = ORDER_TYPE_SL Then
                                 lblTriggerPrice.Text = "Trg Prc"
                             Else
                                 lblTriggerPrice.Text = "Prot %"
-                                ' A zero price unlocks the protection % box and may prefill it.
-                                ' Any other price clears and locks the box.
-                                If CInt(txtPrice.Text) = 0 Then
+                                ' An empty or zero price unlocks the protection % box and may
+                                ' prefill it.
+                                If txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse CDbl(txtPrice.Text) = 0 Then
                                     txtTriggerPrice.Enabled = True
                                     If gblnUseDefaultProtectionPercentage Then
                                         CheckDefaultProtectionPercent()
@@ -489,7 +491,7 @@ Partial Public Class frmFastOrderEntryPanel
         If Mode = BuySellCashControl.MODES.Add OrElse Mode = BuySellCashControl.MODES.Arbitrage Then
             If cboBookType.Text.Trim.ToUpper = ORDER_TYPE_RL.ToUpper OrElse cboBookType.Text.Trim.ToUpper = ORDER_TYPE_PF_CONV.ToUpper Then
                 If lblTriggerPrice.Text = "Prot %" Then
-                    If txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CInt(txtPrice.Text) = 0) Then
+                    If txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CDbl(txtPrice.Text) = 0) Then
                         If gblnUseDefaultProtectionPercentage Then
                             txtTriggerPrice.Text = glngDefaultProtectionPercentage
                             ' A zero default shows as a blank box instead of "0.0000".

@@ -27,16 +27,16 @@ Partial Public Class frmFastOrderEntryPanel
                     If Not (CInt(objTextBox.Text) = mlngBoardLotQuantity) Then
                         ' Steps down one lot from the current multiple. For example, 300 with lot
                         ' 100 gives 200. A value that is already one lot is left as it is.
-                        objTextBox.Text = CInt((CInt(objTextBox.Text) / mlngBoardLotQuantity) - 1) * mlngBoardLotQuantity
+                        objTextBox.Text = CInt(Math.Ceiling(CInt(objTextBox.Text) / mlngBoardLotQuantity) - 1) * mlngBoardLotQuantity
                     End If
 
-                    'Handle negative
-                    If CInt(objTextBox.Text) < 0 Then objTextBox.Text = mlngBoardLotQuantity
+                    'Handle zero or negative
+                    If CInt(objTextBox.Text) <= 0 Then objTextBox.Text = mlngBoardLotQuantity
                 End If
 
             ElseIf e.KeyCode = Keys.Up Then
                 'Up key was pressed
-                objTextBox.Text = CInt((CInt(objTextBox.Text) / mlngBoardLotQuantity) + 1) * mlngBoardLotQuantity
+                objTextBox.Text = CInt(Math.Floor(CInt(objTextBox.Text) / mlngBoardLotQuantity) + 1) * mlngBoardLotQuantity
             End If
 
         Catch ex As Exception
@@ -213,7 +213,7 @@ Partial Public Class frmFastOrderEntryPanel
                     Else
                         objTextBox.Text += ".0000"
                     End If
-                ElseIf CDbl(objTextBox.Text.Trim) <> 0.0 AndAlso (e.KeyCode = Keys.Up OrElse e.KeyCode = Keys.Down) Then
+                ElseIf CDbl(objTextBox.Text.Trim) <> 0.0 AndAlso (e.KeyCode = Keys.Up OrElse e.KeyCode = Keys.Down) AndAlso dblChange > 0 Then
                     ' Other markets snap only on arrow keys, to two decimals. For example, 101.23
                     ' with step 0.05 gives 101.25.
                     objTextBox.Text = Math.Round(Math.Round(CDbl(objTextBox.Text) / dblChange, MidpointRounding.AwayFromZero) * dblChange, 2)
@@ -232,7 +232,7 @@ Partial Public Class frmFastOrderEntryPanel
     End Sub
 
     Private Sub txtTriggerPrice_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If (((mintExchangeId = EX_USE_VALUE) OrElse (mintExchangeId = EX_BSE_VALUE)) AndAlso (mintExchangeId = MKT_CURRENCY_VALUE)) OrElse (mintExchangeId = EX_BSE_VALUE AndAlso mintMarketId = MKT_DERIVATIVE_VALUE AndAlso IsSpreadContract) Then
+        If (((mintExchangeId = EX_USE_VALUE) OrElse (mintExchangeId = EX_BSE_VALUE)) AndAlso (mintMarketId = MKT_CURRENCY_VALUE)) OrElse (mintExchangeId = EX_BSE_VALUE AndAlso mintMarketId = MKT_DERIVATIVE_VALUE AndAlso IsSpreadContract) Then
             If (Not (e.Handled)) Then
                 e.Handled = True
                 ' Digits, backspace, '.', tab, '/' and '-' pass. Only one '-' is accepted. A

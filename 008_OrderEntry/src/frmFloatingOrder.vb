@@ -236,6 +236,7 @@ Public Class frmFloatingOrder
         ''Close Order Entry Issue
         ctlBuySellControl.BeginInvoke(DirectCast(Sub() Me.Visible = False, System.Windows.Forms.MethodInvoker))
         ShiftBetweenPopupWindowsOnEscape(True)
+        Me.ResumeLayout()
 
     End Sub
 
@@ -260,6 +261,7 @@ Public Class frmFloatingOrder
     End Sub
 
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
+        MyBase.OnResize(e)
         ' Any resize forces the window back to Normal, so it never stays minimized or maximized.
         Me.WindowState = FormWindowState.Normal
     End Sub

@@ -132,7 +132,7 @@ Public Class frmMulticastSettings
 
             If validationmsg = "" Then
                 inxIP = txtCurrMulticastIP.Text
-                inxport = txtCurrMulticastPort.Text
+                If IsNumeric(txtCurrMulticastPort.Text) Then inxport = txtCurrMulticastPort.Text
                 inxInterfacIP = cboCurrInterfaceIP.SelectedItem
                 cListenIP = txtClientListenIP.Text
                 cListenPort = txtClientListenPort.Text
@@ -147,7 +147,7 @@ Public Class frmMulticastSettings
                     If (DirectCast(ienum.Current, Xml.XmlNode).Attributes("key").Value.Trim().ToUpper() = "BSEINXMultiCastIP".ToUpper()) Then
                         DirectCast(ienum.Current, Xml.XmlNode).Attributes("value").Value = inxIP
                     ElseIf (DirectCast(ienum.Current, Xml.XmlNode).Attributes("key").Value.Trim().ToUpper() = "BSEINXMultiCastPort".ToUpper()) Then
-                        DirectCast(ienum.Current, Xml.XmlNode).Attributes("value").Value = inxport
+                        If IsNumeric(txtCurrMulticastPort.Text) Then DirectCast(ienum.Current, Xml.XmlNode).Attributes("value").Value = inxport
                     ElseIf (DirectCast(ienum.Current, Xml.XmlNode).Attributes("key").Value.Trim().ToUpper() = "ClientListenIP".ToUpper()) Then
                         DirectCast(ienum.Current, Xml.XmlNode).Attributes("value").Value = cListenIP
                     ElseIf (DirectCast(ienum.Current, Xml.XmlNode).Attributes("key").Value.Trim().ToUpper() = "ClientListenPort".ToUpper()) Then

@@ -775,7 +775,7 @@ Public Class frmMultilegOrderEntryPanel
                     lstrVals(FNOBuySellParameters.TriggerPrice) = ""
 
                     If Not mintExchangeId = EX_BSE_VALUE OrElse Not (lovMultlilegOrderEntryControl.ScriptDetail.MarketId = MKT_DERIVATIVE_VALUE OrElse lovMultlilegOrderEntryControl.ScriptDetail.MarketId = MKT_CURRENCY_VALUE) OrElse Not CDec(lovMultlilegOrderEntryControl.txtrate.Text) > 0 Then
-                        lstrVals(FNOBuySellParameters.SolicitorPeriod) = True
+                        lstrVals(FNOBuySellParameters.SolicitorPeriod) = ""
                     Else
                         If lobjContractBase.IsDefaultOrdSettings AndAlso IsNumeric(lobjContractBase.defaultProtPer) AndAlso CDbl(lobjContractBase.defaultProtPer) > 0 Then
                             lstrVals(FNOBuySellParameters.GoodTillDate) = CDbl(lobjContractBase.defaultProtPer) * 100000000
@@ -828,14 +828,14 @@ Public Class frmMultilegOrderEntryPanel
             lstrVals(FNOBuySellParameters.GoodTillDate) = ""
             lstrVals(FNOBuySellParameters.VolumeRemaining) = ""
             ' Pro orders go out with indicator "2", back office "BROKER" and client type "PRO".
-            ' Client orders carry the selected client type in the Source slot.
+            ' Client orders carry the selected client type in the ClientType slot.
             If chkProClient.Checked Then
                 lstrVals(FNOBuySellParameters.ProClientIndicator) = "2"
                 lstrVals(FNOBuySellParameters.BackOfficeId) = "BROKER"
                 lstrVals(FNOBuySellParameters.ClientType) = "PRO"
             Else
                 lstrVals(FNOBuySellParameters.IOC) = "1"
-                lstrVals(FNOBuySellParameters.Source) = cboClientType.Text.Trim()
+                lstrVals(FNOBuySellParameters.ClientType) = cboClientType.Text.Trim()
                 If ctlbackofficeid.SubUserDetail = ctlbackofficeid.MyTextData Then
                     lstrVals(FNOBuySellParameters.BackOfficeId) = ctlbackofficeid.SubUserBackOfficeId
                 Else
@@ -866,8 +866,9 @@ Public Class frmMultilegOrderEntryPanel
                 lstrVals(FNOBuySellParameters.OEFIELD3) = Constants.General.YESNO_N
             End If
         Catch ex As Exception
-            ' Errors are only logged. The partly filled array is still returned and sent.
+            ' Errors are logged and raised again, so no partly filled array is sent.
             Logger.WriteLog("Multileg OrderEntry GetValuesDerivative" & ex.Message)
+            Throw
         End Try
         Return lstrVals
     End Function
@@ -989,7 +990,7 @@ Public Class frmMultilegOrderEntryPanel
     End Sub
     ''' <summary>
     ''' Only failures raise OrderSent, carrying the server's reason. The side is 1 when "BUY"
-    ''' appears after the first character of the reason, otherwise 2. A success reply raises
+    ''' appears anywhere in the reason, otherwise 2. A success reply raises
     ''' nothing.
     ''' </summary>
     Private Sub OrderResponseArrived(ByVal pstrResponse As String)
@@ -998,7 +999,7 @@ Public Class frmMultilegOrderEntryPanel
         lobjRecordHelper = New RecordSplitter.RecordHelper(pstrResponse)
         lstrResponse = lobjRecordHelper.getField(0, 0)
         If lstrResponse <> SUCCESS_FLAG Then
-            If lobjRecordHelper.getField(0, 1).Trim.ToUpper.IndexOf("BUY") > 0 Then
+            If lobjRecordHelper.getField(0, 1).Trim.ToUpper.IndexOf("BUY") >= 0 Then
                 RaiseEvent OrderSent(lobjRecordHelper.getField(0, 1), 1)
             Else
                 RaiseEvent OrderSent(lobjRecordHelper.getField(0, 1), 2)
@@ -1088,6 +1089,7 @@ Public Class frmMultilegOrderEntryPanel
         ' Size and location are saved before ResetControl, because removing each leg shrinks the
         ' form by 30 pixels.
         SaveWinSizenLoc()
+        If Not chkRetainControl.Checked Then SendCloseMessage()
         ResetControl()
         Me.Hide()
         e.Cancel = True
@@ -1120,6 +1122,7 @@ Public Class frmMultilegOrderEntryPanel
         ' KeyPreview lets the form see Escape before the focused box does. This resets and hides
         ' like closing, but without saving size.
         If e.KeyCode = Keys.Escape Then
+            If Not chkRetainControl.Checked Then SendCloseMessage()
             ResetControl()
             Me.Hide()
             If gfrmMDIMain.ActiveMdiChild IsNot Nothing AndAlso gfrmMDIMain.ActiveMdiChild.Visible AndAlso gfrmMDIMain.ActiveMdiChild.Handle <> IntPtr.Zero Then
@@ -1132,10 +1135,11 @@ Public Class frmMultilegOrderEntryPanel
     ''' <summary>
     ''' Removes the leg at index 1 and calls itself until only the header at index 0 is left. Each
     ''' removal fires both ControlRemoved handlers, which update the counter, the height, the token
-    ''' list and the group lock. This method sends no close message for the removed legs.
+    ''' list and the group lock. A click on the button first sends close messages for every leg.
     ''' </summary>
     Private Sub btnClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClear.Click
         Dim lintCount As Integer
+        If sender IsNot Nothing Then SendCloseMessage()
         For lintCount = 1 To pnlBase.Controls.Count - 1
             If pnlBase.Controls.Count > lintCount Then
                 pnlBase.Controls.RemoveAt(lintCount)

@@ -53,6 +53,7 @@ Public Class MultiLegOrderTests
             Assert.Equal({"2", "1100001", "1", "2", "100.50", "1100002", "2", "3", "101.25"},
                          {order("TotalMultiLegOrders"), order("OEToken"), order("OEBuySellIndicator"), order("OEVolume"), order("OEPrice"),
                           order("OEToken2"), order("OEBuySellIndicator2"), order("OEVolume2"), order("OEPrice2")})
+            Assert.Equal("", order("OESolicitorPeriod"))
         End Using
     End Sub
 

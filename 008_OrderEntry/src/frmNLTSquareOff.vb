@@ -51,7 +51,7 @@ Public Class frmNLTSquareOff
         End If
 
         mobjNLTDetail = New NLTSquareoffDetail
-        mobjNLTDetail.SelectedQty = txtQty.Text.Trim : mobjNLTDetail.Price = txtPrice.Text.Trim : mobjNLTDetail.BrokerId = CInt(txtBrokerId.Text.Trim)
+        mobjNLTDetail.SelectedQty = txtQty.Text.Trim : mobjNLTDetail.Price = txtPrice.Text.Trim : mobjNLTDetail.BrokerId = txtBrokerId.Text.Trim
         Me.Close()
     End Sub
 

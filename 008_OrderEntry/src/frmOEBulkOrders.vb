@@ -446,6 +446,7 @@ Public Class OrderInfo
             frmPwd.TransactionPwdValidation = True
             ' The dialog is modal and blocks the calling thread until it is closed.
             frmPwd.ShowDialog()
+            frmPwd.Dispose()
             frmPwd = Nothing
         End If
         If String.IsNullOrWhiteSpace(gstrTransactionPwd) Then

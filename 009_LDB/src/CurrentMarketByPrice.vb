@@ -254,7 +254,8 @@ Public Class CurrentMarketByPrice
             End If
             Return strQuery
         Catch e As Exception
-
+            Logger.WriteLog("Error in GetSaveStatement : " & e.Message)
+            Throw
         End Try
         Return strQuery
     End Function

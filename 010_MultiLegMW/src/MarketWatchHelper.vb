@@ -420,6 +420,12 @@ Public Class MarketWatchHelper
     ''' cells before showing.
     ''' </summary>
     Public Sub EditColumns()
+        mobjMarketWatchControl.MW_Rows_Array = Nothing
+        mobjMarketWatchControl.MWData_2D_Array = Nothing
+        For Each lobjMWRef As MWRef In mDatahash.Values
+            lobjMWRef.Rows.Clear()
+            lobjMWRef.LegIDs.Clear()
+        Next
         FillMarketWatchData()
         SortOnColumn()
         InitializeEvaluator()
@@ -474,7 +480,9 @@ Public Class MarketWatchHelper
             ' The data and row sections are optional. A response that ends after the columns
             ' leaves rows, evaluator and cell data unloaded.
             If mobjRecordHelper.numberOfRecords() > lintBC_Message_Holder Then
-                FillDatahash_BC_And_Attribute(lintBC_Message_Holder, "")
+                If FillDatahash_BC_And_Attribute(lintBC_Message_Holder, "") Is Nothing Then
+                    Throw New Exception("Error in FillDatahash_BC_And_Attribute")
+                End If
             End If
             If mobjRecordHelper.numberOfRecords() > lintBC_Message_Holder Then
                 FillRows(lintBC_Message_Holder)
@@ -721,7 +729,6 @@ Public Class MarketWatchHelper
                             End If
                         End SyncLock
                     End If
-                    pintReocrdPointer += 1
                     larrMWRef.Add(lobjMWRef)
                     If lblnIsBCMessage Then
                         pstrBCMessageArrived_OR_ReturnKeys = pstrBCMessageArrived_OR_ReturnKeys & lstrNewBuffer & lstrKeys
@@ -729,6 +736,7 @@ Public Class MarketWatchHelper
                     End If
                     lstrKeys = Nothing
                 End If
+                pintReocrdPointer += 1
             Next
             larrData = Nothing
             lrecordhelper = Nothing
@@ -1108,8 +1116,13 @@ Public Class MarketWatchHelper
                     End If
                     lstrKeys = ""
                     larrLocalKeys = FillDatahash_BC_And_Attribute(lintDataRecordPointer, lstrKeys)
+                    If larrLocalKeys Is Nothing Then
+                        Throw New Exception("Error in FillDatahash_BC_And_Attribute")
+                    End If
+                    Dim lintFirstNewRow As Int16 = 0
+                    If mobjMarketWatchControl.MW_Rows_Array IsNot Nothing Then lintFirstNewRow = CType(mobjMarketWatchControl.MW_Rows_Array.Length, Int16)
                     FillRows(lintDataRecordPointer)
-                    FillDatahash_Rows_And_Legids()
+                    FillDatahash_Rows_And_Legids(lintFirstNewRow)
                     FillLegWiseCols()
                     InitializeEvaluator()
                     InitializeCellData()
@@ -1438,7 +1451,7 @@ Public Class MarketWatchHelper
 
     ''' <summary>
     ''' Builds one segment per linked row, joined by "~", in the form "610|Market Watch -
-    ''' name|row|col,value,colour|...". Leg columns add 2 to the row and 3 to the column:
+    ''' name|row|col,value,colour|...". Leg and formula cells add 2 to the row and 3 to the column:
     ''' PositionOnScreen 4 and Position 0 give "6" and "3,". Colour codes are 4 for UP, 3 for Down
     ''' and 1 for NoChange. A cell in state None gets nothing after its last comma. Errors are
     ''' logged, and whatever was built so far is returned.
@@ -1490,13 +1503,13 @@ Public Class MarketWatchHelper
 
                 Next
 
-                ' Formula cells are written with their Position unchanged. They use 17 for UP, 3
+                ' Formula cells add 3 to their Position, as leg cells do. They use 17 for UP, 3
                 ' for Down and the OLE value of black for NoChange.
                 For lintCtr2 As Int16 = 0 To mFormulaCols.Count - 1
                     Dim objColumn As MWColumn = CType(mFormulaCols(lintCtr2), MWColumn)
                     lintLegId = objColumn.Position
                     lsbMsgForExcelTicks.Append("|")
-                    lsbMsgForExcelTicks.Append(lintLegId)
+                    lsbMsgForExcelTicks.Append(lintLegId + 3)
                     lsbMsgForExcelTicks.Append(",")
                     lsbMsgForExcelTicks.Append(getMarketWatchControl.MWData_2D_Array(lintPosition)(lintLegId).Value)
                     lsbMsgForExcelTicks.Append(",")
@@ -1630,10 +1643,10 @@ Public Class MarketWatchHelper
         CommonDialog.MyMessage.Show(pStrError, "", "Error While Add Row", CommonDialog.CustomDialogIcons.CriticalError)
     End Sub
     ''' <summary>
-    ''' Builds the key as exchange^market^token, in that order.
+    ''' Builds the key as token^exchange^market, in that order.
     ''' </summary>
     Public Function getPrice(ByVal PintExchange As Integer, ByVal PintMarket As Integer, ByVal PintToken As Integer, ByVal pblnIsBuy As Boolean) As Double
-        Dim larrKey As String = PintExchange & "^" & PintMarket & "^" & PintToken
+        Dim larrKey As String = PintToken & "^" & PintExchange & "^" & PintMarket
         Dim ldblPrice As Double = 0
         ldblPrice = getPrice(larrKey, pblnIsBuy)
         Return ldblPrice
@@ -1663,7 +1676,7 @@ Public Class MarketWatchHelper
     End Function
 
     Public Function getQuantity(ByVal PintExchange As Integer, ByVal PintMarket As Integer, ByVal PintToken As Integer, ByVal pblnIsBuy As Boolean) As Integer
-        Dim larrKeys As String = PintExchange & "^" & PintMarket & "^" & PintToken
+        Dim larrKeys As String = PintToken & "^" & PintExchange & "^" & PintMarket
         Dim lintQuantity As Integer = 0
         lintQuantity = getQuantity(larrKeys, pblnIsBuy)
         Return lintQuantity
@@ -1768,7 +1781,7 @@ Public Class MarketWatchHelper
 
     Public Function getCurrentTokens() As String()
         Dim larrKeys() As String = getCurrentKeys()
-        Dim larrTokens() As Integer = Nothing
+        Dim larrTokens() As String = Nothing
         Dim larrtemp() As String = Nothing
 
         If IsNothing(larrKeys) Then Return Nothing
@@ -1776,9 +1789,9 @@ Public Class MarketWatchHelper
         ReDim larrTokens(0 To larrKeys.Length - 1)
         For lintCounter As Int16 = 0 To larrKeys.Length - 1
             larrtemp = Split(larrKeys(lintCounter), "^")
-            larrTokens(lintCounter) = CInt(larrtemp(0))
+            larrTokens(lintCounter) = CInt(larrtemp(0)).ToString()
         Next
-        Return larrtemp
+        Return larrTokens
 
     End Function
 

@@ -402,7 +402,8 @@ Public Class frmFormulaBuilder : Inherits cmpForm
                 End If
 
             Catch ex As Exception
-                ' Any exception during a save closes the form without a message.
+                ' Any exception during a save is reported and then the form is closed.
+                MyMessage.Show("Error : " & ex.Message & " occured while saving formula", , Me.MyText, CustomDialogIcons.cdiExclamation)
                 Me.Close()
             End Try
 
@@ -413,8 +414,8 @@ Public Class frmFormulaBuilder : Inherits cmpForm
 
     Private Function CallPreEdit() As Boolean
 
-        ' The function returns True whenever no exception occurs. This includes the case where the
-        ' server reports an error and the form is only hidden.
+        ' The function returns True only when no exception occurs and the server reports no error.
+        ' When the server reports an error the form is hidden and False is returned.
         CallPreEdit = False
 
         Try
@@ -432,6 +433,7 @@ Public Class frmFormulaBuilder : Inherits cmpForm
             If lintError > 0 Then
                 MyMessage.Show(lsarePaser.getField(0, 1), , Me.MyText, CustomDialogIcons.cdiExclamation)
                 Me.Hide()
+                Return False
             Else
 
                 ' Record fields used: 0 id, 2 name, 3 formula, 4 highest leg index, 13 row state,
@@ -447,7 +449,7 @@ Public Class frmFormulaBuilder : Inherits cmpForm
                 ' Convert.ToInt16 throws for values outside the Int16 range. That exception is
                 ' caught below and makes the edit fail to open.
                 mintRowState = Convert.ToInt16(strRecord(13))
-                mIntFormulaID = Convert.ToInt16(strRecord(0))
+                mIntFormulaID = Convert.ToInt32(strRecord(0))
                 Me.BackOffice1.SetTxtBackOfficeId = strRecord(14)
             End If
             Return True
@@ -545,7 +547,6 @@ Public Class frmFormulaBuilder : Inherits cmpForm
 
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
 
-        RaiseEvent Cancel()
         Me.Close()
 
     End Sub
@@ -582,7 +583,9 @@ Public Class frmFormulaBuilder : Inherits cmpForm
     Private Sub frmFormulaBuilder_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         ' Cancel is raised on every close, including after a successful save.
         RaiseEvent Cancel()
-        RemoveHandler mobjFrmUserSearch.SelectionFinished, AddressOf Me.ReceiveSelectedUser
+        If mobjFrmUserSearch IsNot Nothing Then
+            RemoveHandler mobjFrmUserSearch.SelectionFinished, AddressOf Me.ReceiveSelectedUser
+        End If
     End Sub
 
 

@@ -112,6 +112,7 @@ Partial Public Class frmContractAFX
             strResponse = mobjGetDataForStock.GetDataFromServer(Constants.AFXContractBean.SERVLET_NAME_GET_AFX_CONTRACT_DETAILS, arrParamNames, arrParamValues, False, Nothing)
         Catch exp As Exception
             WriteLog("Error in frmContractAFX inside FetchAllData" + exp.Message)
+            MyMessage.Show(exp.Message, "", Text, CustomDialogIcons.smiError)
             Return False
         Finally
             Me.Cursor = Cursors.Default
@@ -231,6 +232,7 @@ Partial Public Class frmContractAFX
             ' again.
             dockmanger.HideAllContents()
 
+            lstContract.Items.Clear()
             FillListView()
 
             ' A search with results loads the first contract straight away. An empty result clears
@@ -290,14 +292,18 @@ Partial Public Class frmContractAFX
                 strResponse = mobjGetDataForStock.GetDataFromServer(Constants.AFXContractBean.SERVLET_NAME_AFX_CONTRACTS_SEARCH, arrParamNames, arrParamValues, False, Nothing)
             Catch exp As Exception
                 WriteLog("Error in frmContractAFX inside btnFind_Click" + exp.Message)
+                lstContract.Items.Clear()
+                MyMessage.Show(exp.Message, "", Text, CustomDialogIcons.smiError)
+                Exit Sub
             Finally
                 Me.Cursor = Cursors.Default
             End Try
 
             ' A leading "1" marks a server error, and "NULL" at positions 2 to 5 marks no match;
-            ' both show the text from position 2. If the server call threw, strResponse is still
-            ' "", so Substring throws here and the outer Catch only logs it.
+            ' both show the text from position 2. A server call that threw has already shown its
+            ' error and left this Sub.
             If strResponse.Substring(0, 1) = "1" OrElse strResponse.Substring(2, 4).ToUpper = "NULL" Then
+                lstContract.Items.Clear()
                 MyMessage.Show(strResponse.Substring(2), "", Text, CustomDialogIcons.smiError)
             Else
                 Dim objRecordHelper As RecordHelper

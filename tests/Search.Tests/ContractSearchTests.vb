@@ -61,11 +61,14 @@ Public Class ContractSearchTests
             Assert.Equal({"Please enter the Symbol"}, MessagesShownBy(Sub() Ctl(Of Button)(objForm, "btnFind").PerformClick()))
             Assert.Empty(server.Received)
 
-            ' A search the server finds nothing for shows the server's message and lists nothing.
+            ' A search the server finds nothing for, after one that listed a contract, shows the
+            ' server's message and lists nothing.
             Ctl(Of GUI.AutoCompleteTextBox)(objForm, "txtSymbol").Text = "ABCITP"
+            Ctl(Of Button)(objForm, "btnFind").PerformClick()
+            Assert.Single(Ctl(Of ListView)(objForm, "lstContract").Items)
             Ctl(Of TextBox)(objForm, "txtOptionType").Text = "CE"
             Assert.Equal({"No contract found"}, MessagesShownBy(Sub() Ctl(Of Button)(objForm, "btnFind").PerformClick()))
-            Assert.Equal("CE", server.Received.Single()("OptionType"))
+            Assert.Equal("CE", server.Received(1)("OptionType"))
             Assert.Empty(Ctl(Of ListView)(objForm, "lstContract").Items)
         Finally
             objForm.Close()

@@ -371,7 +371,7 @@ Partial Public Class BuySellFuturesControl
             mobjOrderEntry.GoodTillCancel = cboGoodTillCancel.Text.Trim
             ' For a modified PF kill order, ImmediateOrCancel is set but OrderType keeps its
             ' previous value.
-            If mobjOrderEntry.Exchange = Constants.General.EX_BSE_VALUE AndAlso cboBookType.Text = Constants.General.ORDER_TYPE_PF_KILL Then
+            If mobjOrderEntry.Exchange = Constants.General.EX_BSE AndAlso cboBookType.Text = Constants.General.ORDER_TYPE_PF_KILL Then
                 mobjOrderEntry.ImmediateOrCancel = True
             Else
                 mobjOrderEntry.OrderType = GetOrderTypeId(cboBookType.Text.Trim)

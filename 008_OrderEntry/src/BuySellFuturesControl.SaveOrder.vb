@@ -88,7 +88,7 @@ Partial Public Class BuySellFuturesControl
                     If MessageBox_Show(Me.ParentForm, lstrValidationMessage + vbCrLf + " Do you want to proceed ?", gstrMyTitle, mstrTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Information) = System.Windows.Forms.DialogResult.Yes Then
                         ' In this branch the flag is always False, so the repeat save passes
                         ' False for it. The flag is set only after that save.
-                        lblnSuccess = mobjOrderEntry.SaveOrder(lstrValidationMessage, llngError, If(mblnIsMaxQtyValidationDone, True, False), True, True, False)
+                        lblnSuccess = mobjOrderEntry.SaveOrder(lstrValidationMessage, llngError, mblnIsMaxQtyValidationDone, True, True, False)
                         mblnIsMaxQtyValidationDone = True
                     Else
                         mblnIsMaxQtyValidationDone = False

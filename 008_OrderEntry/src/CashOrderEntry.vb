@@ -553,20 +553,15 @@ Public Class CashOrderEntry : Inherits CashOrderInfo
                             mintOrderEntryState = ORDER_ENTRY_STATE.OrderEntered
                         End If
                         lblnOrderSentOverTCP = Me.sendOrderOverTCP()
-                        ' An order the socket did not take goes over HTTP.
-                        If Not lblnOrderSentOverTCP Then
-                            If pblnIsSOROrder Then
-                                GetDataFromServer(Constants.OrderConstants.URL_ADD_SOR_ORDER, GetNames(), GetValues(), False, mobjMessageArrivedDelegate, False, "")
-                            Else
-                                GetDataFromServer(Constants.OrderConstants.URL_ADD_ORDER, GetNames(), GetValues(), False, mobjMessageArrivedDelegate, False, "")
-                            End If
-                        End If
                     Else
                         If Not pblnAutoQuoteOrder Then
                             mintOrderEntryState = ORDER_ENTRY_STATE.OrderEntered
                         End If
-                        ' The SOR address is used only for new orders over HTTP; a SOR order
-                        ' routed over the socket uses the normal TCP message.
+                    End If
+                    ' Everything the socket did not take goes over HTTP. The SOR address is used
+                    ' only for new orders over HTTP; a SOR order routed over the socket uses the
+                    ' normal TCP message.
+                    If Not lblnOrderSentOverTCP Then
                         If pblnIsSOROrder Then
                             GetDataFromServer(Constants.OrderConstants.URL_ADD_SOR_ORDER, GetNames(), GetValues(), False, mobjMessageArrivedDelegate, False, "")
                         Else
@@ -582,13 +577,13 @@ Public Class CashOrderEntry : Inherits CashOrderInfo
                         ' even for auto-quote orders.
                         mintOrderEntryState = ORDER_ENTRY_STATE.OrderEntered
                         lblnOrderSentOverTCP = Me.sendOrderOverTCP()
-                        If Not lblnOrderSentOverTCP Then
-                            GetDataFromServer(Constants.OrderConstants.URL_EDIT_ORDER, GetNames(), GetValues(), False, mobjMessageArrivedDelegate, False, "")
-                        End If
                     Else
                         If Not pblnAutoQuoteOrder Then
                             mintOrderEntryState = ORDER_ENTRY_STATE.OrderEntered
                         End If
+                    End If
+                    ' Everything the socket did not take goes over HTTP.
+                    If Not lblnOrderSentOverTCP Then
                         GetDataFromServer(Constants.OrderConstants.URL_EDIT_ORDER, GetNames(), GetValues(), False, mobjMessageArrivedDelegate, False, "")
                     End If
                 Else

@@ -39,12 +39,11 @@ namespace DirectMessageController.Buffer
         }
 
         /// <summary>
-        /// If the table was never created the result is 1. An unknown key in an existing table
-        /// gives null, and unboxing that to int throws NullReferenceException.
+        /// If the table was never created, or holds no value for the key, the result is 1.
         /// </summary>
         public static int GetValueFromCollection(Int64 pintKey)
         {
-            if (mobjContractCollection != null)
+            if (mobjContractCollection != null && mobjContractCollection.ContainsKey(pintKey))
             {
                 return (int)mobjContractCollection[pintKey];
             }

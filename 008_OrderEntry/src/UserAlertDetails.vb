@@ -1,7 +1,7 @@
 ''' <summary>
-''' One condition of a user alert. Value (and the arbitrage prices) are in the scaled units
-''' UserAlertThread compares with (message value x 10000). NoOfTimesHit and LastHitAt are written by
-''' UserAlertThread on each hit.
+''' One condition of a user alert. Value is in the scaled units UserAlertThread compares with
+''' (message value x 10000); the arbitrage prices are the legs' last traded prices, unscaled.
+''' NoOfTimesHit and LastHitAt are written by UserAlertThread on each hit.
 ''' </summary>
 Public Class UserAlertDetails
     Public Property AlertID As String
@@ -11,6 +11,6 @@ Public Class UserAlertDetails
     Public Property Value As Long
     Public Property NoOfTimesHit As Integer
     Public Property LastHitAt As Date
-    Public Property ArbitragePrice1 As Long
-    Public Property ArbitragePrice2 As Long
+    Public Property ArbitragePrice1 As Double
+    Public Property ArbitragePrice2 As Double
 End Class

@@ -165,7 +165,7 @@ Public Class UserAlertThread
                                 strValue = mobjRecordHelper.getField(0, 8)
                                 If Not String.IsNullOrWhiteSpace(strValue) Then
                                     ' LTP will be ArbitragePrice1
-                                    objUserAlertDetails.ArbitragePrice1 = CLng(strValue)
+                                    objUserAlertDetails.ArbitragePrice1 = CDbl(strValue)
 
                                     ' CStr of a number is never blank, so this test reduces to
                                     ' both legs being nonzero. The comparison waits until a
@@ -179,14 +179,13 @@ Public Class UserAlertThread
                                 ' LTP will be ArbitragePrice1
                                 strValue = mobjRecordHelper.getField(0, 8)
                                 If Not String.IsNullOrWhiteSpace(strValue) Then
-                                    objUserAlertDetails.ArbitragePrice1 = CLng(strValue)
+                                    objUserAlertDetails.ArbitragePrice1 = CDbl(strValue)
                                     If Not String.IsNullOrWhiteSpace(CStr(objUserAlertDetails.ArbitragePrice1)) AndAlso CDec(objUserAlertDetails.ArbitragePrice1) <> 0 AndAlso Not String.IsNullOrWhiteSpace(CStr(objUserAlertDetails.ArbitragePrice2)) AndAlso CDec(objUserAlertDetails.ArbitragePrice2) <> 0 Then
 
-                                        ' The percentage is taken relative to leg 1 and rounded to
-                                        ' a whole number before scaling. For example, (105 - 100)
-                                        ' / 105 * 100 = 4.76 becomes 5, which is compared as
-                                        ' 50000.
-                                        CompareValues(8, objUserAlertDetails, CLng(((objUserAlertDetails.ArbitragePrice1 - objUserAlertDetails.ArbitragePrice2) / objUserAlertDetails.ArbitragePrice1) * 100))
+                                        ' The percentage is taken relative to leg 1 and scaled like
+                                        ' every alert value. For example, (105 - 100) / 105 * 100 =
+                                        ' 4.7619 is compared as 47619.
+                                        CompareValues(8, objUserAlertDetails, ((objUserAlertDetails.ArbitragePrice1 - objUserAlertDetails.ArbitragePrice2) / objUserAlertDetails.ArbitragePrice1) * 100)
                                     End If
                                 End If
                             End If
@@ -198,7 +197,7 @@ Public Class UserAlertThread
                                 strValue = mobjRecordHelper.getField(0, 8)
                                 If Not String.IsNullOrWhiteSpace(strValue) Then
                                     ' LTP will be ArbitragePrice2
-                                    objUserAlertDetails.ArbitragePrice2 = CLng(strValue)
+                                    objUserAlertDetails.ArbitragePrice2 = CDbl(strValue)
 
                                     If Not String.IsNullOrWhiteSpace(CStr(objUserAlertDetails.ArbitragePrice1)) AndAlso CDec(objUserAlertDetails.ArbitragePrice1) <> 0 AndAlso Not String.IsNullOrWhiteSpace(CStr(objUserAlertDetails.ArbitragePrice2)) AndAlso CDec(objUserAlertDetails.ArbitragePrice2) <> 0 Then
                                         CompareValues(8, objUserAlertDetails, objUserAlertDetails.ArbitragePrice1 - objUserAlertDetails.ArbitragePrice2)
@@ -209,11 +208,11 @@ Public Class UserAlertThread
                                 ' LTP will be ArbitragePrice2
                                 strValue = mobjRecordHelper.getField(0, 8)
                                 If Not String.IsNullOrWhiteSpace(strValue) Then
-                                    objUserAlertDetails.ArbitragePrice2 = CLng(strValue)
+                                    objUserAlertDetails.ArbitragePrice2 = CDbl(strValue)
                                     ' As value for percentage arbitrage is calculated on message's value, hence we check ArbitragePrice2 after setting the value of ArbitragePrice2
                                     If CDec(objUserAlertDetails.ArbitragePrice1) <> 0 AndAlso Not String.IsNullOrWhiteSpace(CStr(objUserAlertDetails.ArbitragePrice2)) AndAlso CDec(objUserAlertDetails.ArbitragePrice2) <> 0 Then
 
-                                        CompareValues(8, objUserAlertDetails, CLng(((objUserAlertDetails.ArbitragePrice1 - objUserAlertDetails.ArbitragePrice2) / objUserAlertDetails.ArbitragePrice1) * 100))
+                                        CompareValues(8, objUserAlertDetails, ((objUserAlertDetails.ArbitragePrice1 - objUserAlertDetails.ArbitragePrice2) / objUserAlertDetails.ArbitragePrice1) * 100)
                                     End If
                                 End If
                             End If

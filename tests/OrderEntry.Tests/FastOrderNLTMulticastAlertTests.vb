@@ -342,6 +342,20 @@ Public Class FastOrderNLTMulticastAlertTests
         Assert.Equal(If(pblnHit, 1, 0), lintHits)
     End Sub
 
+    ''' <summary>An absolute arbitrage alert on legs at 100.25 and 100.00 is hit by their 0.25 difference.</summary>
+    <Fact>
+    Public Sub ArbitrageAlertComparesTheLegsWithTheirDecimals()
+        Dim lobjAlert As New UserAlert("1001^5^3")
+        lobjAlert.Count = 1
+        lobjAlert.UserAlertDetails.Add(New UserAlertDetails With {.AlertID = "1", .PriceType = "10", .Type = "1", .Value = 2500L})
+        Dim lobjThread As New UserAlertThread(lobjAlert)
+        Dim lintHits As Integer
+        AddHandler lobjThread.AlertHit, Sub(a, b, c, d, e, f, g, h, i, j, k, l) lintHits += 1
+        lobjThread.CheckValues("1001^5^3", "60|t|5|3|1001|||1500|100.25|")
+        lobjThread.CheckValues("1002^5^3", "60|t|5|3|1002|||800|100.00|")
+        Assert.Equal(1, lintHits)
+    End Sub
+
     ''' <summary>
     ''' An index at 955.50 up 44.50 has changed by 44.50 / 1000 = 4.45%, scaled like every alert value.
     ''' </summary>

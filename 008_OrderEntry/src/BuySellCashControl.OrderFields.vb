@@ -283,7 +283,7 @@ Partial Public Class BuySellCashControl
             ' Retain client is cleared because a pro order uses the broker's own account.
             chkRetainClient.Checked = False
             ''' Set the beckoffice of the owner company as user is doing pro order now
-            mstrTempBackOfficeId = BACKOFFICE_ID_OF_PREVIOUS_ORDER
+            mstrTempBackOfficeId = ctlBackOfficeId.SubUserDetail
             ctlBackOfficeId.SetBackOfficeText = modMDI.BROKER_ID
             ctlBackOfficeId.Enabled = False
             cboInstitutionalClient.Text = ""

@@ -386,9 +386,9 @@ Partial Public Class BuySellFuturesControl
                 Me.cboClientType.Text = ""
                 Me.cboClientType.Enabled = False
                 Me.chkRetainClient.Checked = False
-                ' Keeps the previous order's id so it can be restored when the pro-client box is
+                ' Keeps the entered id so it can be restored when the pro-client box is
                 ' unchecked.
-                mstrTempBackOfficeId = BACKOFFICE_ID_OF_PREVIOUS_ORDER
+                mstrTempBackOfficeId = Me.ctlBackOfficeId.SubUserDetail
                 Me.ctlBackOfficeId.SetBackOfficeText = BROKER_ID
                 Me.ctlBackOfficeId.Enabled = False
                 ' Participant code is locked on NSE pro orders and editable elsewhere.

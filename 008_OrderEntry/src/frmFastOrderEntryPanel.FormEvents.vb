@@ -367,7 +367,7 @@ Partial Public Class frmFastOrderEntryPanel
 
     ''' <summary>
     ''' mblnClearingControls stops programmatic resets from running this logic. Checking pro stores
-    ''' the previous order's ID so it can be restored when the box is unchecked.
+    ''' the entered ID so it can be restored when the box is unchecked.
     ''' </summary>
     Private Sub chkProClient_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkProClient.CheckedChanged
 
@@ -376,7 +376,7 @@ Partial Public Class frmFastOrderEntryPanel
                 cboClientType.Text = ""
                 cboClientType.Enabled = False
                 chkRetainClient.Checked = False
-                mstrTempBackOfficeId = BACKOFFICE_ID_OF_PREVIOUS_ORDER
+                mstrTempBackOfficeId = ctlBackOfficeId.SubUserDetail
                 ctlBackOfficeId.SetTxtBackOfficeId = BROKER_ID
                 ctlBackOfficeId.Enabled = False
             Else

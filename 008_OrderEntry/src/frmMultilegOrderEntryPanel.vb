@@ -156,14 +156,14 @@ Public Class frmMultilegOrderEntryPanel
         End If
     End Sub
     ''' <summary>
-    ''' Checking Pro stores the previous order's back office id and shows BROKER_ID in a disabled
+    ''' Checking Pro stores the entered back office id and shows BROKER_ID in a disabled
     ''' box. Unchecking restores the stored id once and then clears it.
     ''' </summary>
     Private Sub chkProClient_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkProClient.CheckedChanged
         If chkProClient.Checked Then
             cboClientType.Text = ""
             cboClientType.Enabled = False
-            mstrTempBackOfficeId = BACKOFFICE_ID_OF_PREVIOUS_ORDER
+            mstrTempBackOfficeId = ctlbackofficeid.SubUserDetail
             ctlbackofficeid.SetTxtBackOfficeId = BROKER_ID
             ctlbackofficeid.Enabled = False
         Else

@@ -162,6 +162,18 @@ Public Class OrderTicketTests
         Assert.Empty(Orders(0))
     End Sub
 
+    ''' <summary>Pro ticked and unticked again gives back the account entered, not the previous order's.</summary>
+    <Fact>
+    Public Sub ProClientTickedAndUntickedGivesBackTheEnteredAccount()
+        Dim ticket = OpenTicket("&Buy")
+        EnterCashOrder(ticket, "10")
+        BuySellCashControl.BACKOFFICE_ID_OF_PREVIOUS_ORDER = "C0999"
+        DirectCast(Field(ticket, "chkProClient"), CheckBox).Checked = True
+        DirectCast(Field(ticket, "chkProClient"), CheckBox).Checked = False
+        Assert.True(Save(ticket))
+        Assert.Equal("C1001", Orders(1).Single()("UserBackOfficeId"))
+    End Sub
+
     <Fact>
     Public Sub DerivativesOrderLoadsTheContractOfTheChosenExpiry()
         Dim ticket = OpenTicket("&Derivatives Buy")
@@ -209,6 +221,19 @@ Public Class OrderTicketTests
         Assert.False(DirectCast(ticket, IBuySellControl).SaveOrder())
         Pump(300)
         Assert.Equal("Please enter TriggerPrice for StopLoss order.", mlstMessages.Single())
+    End Sub
+
+    ''' <summary>On BSE a limit order's price below one is a price: the protection percent stays closed.</summary>
+    <Fact>
+    Public Sub ALimitPriceBelowOneOnBSEKeepsTheProtectionPercentClosed()
+        gfrmMDIMain.Close()
+        StartFrontEnd("1:2:2", "")
+        Dim ticket = TicketOf(gfrmMDIMain.OpenOrderWindow(gfrmMDIMain.GetCurrentlySelectedScript("860001^1^2", 1, 0, False, "860001^1^2", False)(0), "BUY"))
+        Dim objBookType = DirectCast(Field(ticket, "cboBookType"), ComboBox)
+        objBookType.SelectedItem = Constants.General.ORDER_TYPE_SL
+        DirectCast(Field(ticket, "txtPrice"), TextBox).Text = "0.40"
+        objBookType.SelectedItem = Constants.General.ORDER_TYPE_LIMIT
+        Assert.False(DirectCast(Field(ticket, "txtTriggerPrice"), TextBox).Enabled)
     End Sub
 
     ''' <summary>As a market watch row's Buy opens it: the contract's order at the row's price, shown with four decimals.</summary>

@@ -70,9 +70,9 @@ Partial Public Class BuySellFuturesControl
                         ' the "Prot %" check below so that check sees its result.
                         HandlePriceChangeForProtectionPrice(Nothing, Nothing)
 
-                        ' A price that is not numeric makes CInt throw. The catch at the end
+                        ' A price that is not numeric makes CDbl throw. The catch at the end
                         ' logs it, and every later step in this method is skipped.
-                        If lblTriggerPrice.Text = "Prot %" AndAlso ((txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/") OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CInt(txtPrice.Text) = 0)) Then
+                        If lblTriggerPrice.Text = "Prot %" AndAlso ((txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/") OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CDbl(txtPrice.Text) = 0)) Then
                             If gblnUseDefaultProtectionPercentage Then
                                 txtTriggerPrice.Text = glngDefaultProtectionPercentage
                                 ' Only the exact text "0.0000" is cleared, so a zero default
@@ -164,7 +164,7 @@ Partial Public Class BuySellFuturesControl
 
                 If mobjOrderEntry.Mode = Mode.AddOrder OrElse mobjOrderEntry.Mode = Mode.AddConstantOrder Then
                     If lblTriggerPrice.Text = "Prot %" Then
-                        If txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse CInt(txtPrice.Text) = 0 Then
+                        If txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse CDbl(txtPrice.Text) = 0 Then
                             If gblnUseDefaultProtectionPercentage Then
                                 txtTriggerPrice.Text = glngDefaultProtectionPercentage
                                 If txtTriggerPrice.Text = "0.0000" Then

@@ -19,7 +19,7 @@ Partial Public Class BuySellFuturesControl
             ' EX_BSE_VALUE is compared as an id, while EX_USE is a name that is first resolved
             ' through GetExchangeId.
             If gobjUtilityEMS.GetExchangeId(cboExchange.Text) = EX_BSE_VALUE OrElse gobjUtilityEMS.GetExchangeId(cboExchange.Text) = gobjUtilityEMS.GetExchangeId(EX_USE) Then
-                If (txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CInt(txtPrice.Text) = 0)) Then
+                If (txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CDbl(txtPrice.Text) = 0)) Then
                     If mobjBusinessLogic.EMS.GetMarketId(mobjOrderEntry.Market, "") = MKT_SLB_VALUE Then
                         txtTriggerPrice.Enabled = False
                     Else
@@ -174,7 +174,7 @@ Partial Public Class BuySellFuturesControl
         If mobjOrderEntry.Mode = 1 OrElse mobjOrderEntry.Mode = 3 Then
             If (cboBookType.Text.Trim.ToUpper = ORDER_TYPE_RL.ToUpper() OrElse cboBookType.Text.Trim.ToUpper = ORDER_TYPE_PF_CONV.ToUpper()) Then
                 If lblTriggerPrice.Text = "Prot %" Then
-                    If (txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CInt(txtPrice.Text) = 0)) Then
+                    If (txtPrice.Text.Trim.Length = 0 OrElse txtPrice.Text.Trim = "/" OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CDbl(txtPrice.Text) = 0)) Then
                         If gblnUseDefaultProtectionPercentage Then
                             txtTriggerPrice.Text = glngDefaultProtectionPercentage
                             If txtTriggerPrice.Text = "0.0000" Then

@@ -22,10 +22,8 @@ Partial Public Class frmFastOrderEntryPanel
 
             If mintExchangeId = EX_BSE_VALUE OrElse mintExchangeId = gobjUtilityEMS.GetExchangeId(EX_USE) Then
 
-                ' OrElse short-circuits, so CInt only runs on text that is neither empty nor "/".
-                ' CInt rounds, so a price of 0.40 counts as zero here, while the later refill test
-                ' uses CDbl and treats 0.40 as non-zero.
-                If (txtPrice.Text.Trim.Length = 0) OrElse (txtPrice.Text.Trim = "/") OrElse ((txtPrice.Text.Trim.Length > 0) AndAlso CInt(txtPrice.Text) = 0) Then
+                ' OrElse short-circuits, so CDbl only runs on text that is neither empty nor "/".
+                If (txtPrice.Text.Trim.Length = 0) OrElse (txtPrice.Text.Trim = "/") OrElse ((txtPrice.Text.Trim.Length > 0) AndAlso CDbl(txtPrice.Text) = 0) Then
                     ' SLB limit orders never allow protection percent.
                     If mintMarketId = MKT_SLB_VALUE Then
                         txtTriggerPrice.Enabled = False
@@ -63,7 +61,7 @@ Partial Public Class frmFastOrderEntryPanel
 
             ' The price was just set to 0.00, so the price part of this test always holds and the
             ' outcome depends only on exchange and market.
-            If mintExchangeId <> EX_BSE_VALUE AndAlso mintExchangeId <> gobjUtilityEMS.GetExchangeId(EX_USE) AndAlso mintMarketId = MKT_CURRENCY_VALUE AndAlso ((txtPrice.Text.Trim.Length = 0) OrElse (txtPrice.Text.Trim = "/") OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CInt(txtPrice.Text) = 0)) Then
+            If mintExchangeId <> EX_BSE_VALUE AndAlso mintExchangeId <> gobjUtilityEMS.GetExchangeId(EX_USE) AndAlso mintMarketId = MKT_CURRENCY_VALUE AndAlso ((txtPrice.Text.Trim.Length = 0) OrElse (txtPrice.Text.Trim = "/") OrElse (txtPrice.Text.Trim.Length > 0 AndAlso CDbl(txtPrice.Text) = 0)) Then
                 lblTriggerPrice.Text = "Prot %"
                 txtTriggerPrice.Enabled = False
             Else
@@ -106,7 +104,7 @@ Partial Public Class frmFastOrderEntryPanel
             lblTriggerPrice.Text = "Prot %"
 
             ' Protection percent is shown only when no real price is entered.
-            If (txtPrice.Text.Trim.Length = 0) OrElse (txtPrice.Text.Trim = "/") OrElse ((txtPrice.Text.Trim.Length > 0) AndAlso CInt(txtPrice.Text) = 0) Then
+            If (txtPrice.Text.Trim.Length = 0) OrElse (txtPrice.Text.Trim = "/") OrElse ((txtPrice.Text.Trim.Length > 0) AndAlso CDbl(txtPrice.Text) = 0) Then
                 lblTriggerPrice.Visible = True
                 txtTriggerPrice.Visible = True
                 txtTriggerPrice.Enabled = True

@@ -324,6 +324,23 @@ Public Class FastOrderNLTMulticastAlertTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Hands the lines, each after its key (key, line, key, line ...), to the thread of an alert on
+    ''' pstrAlertKey with the one condition given; returns the hits.
+    ''' </summary>
+    Private Shared Function AlertHits(ByVal pstrAlertKey As String, ByVal pstrPriceType As String, ByVal pstrType As String, ByVal plngValue As Long, ByVal ParamArray pstrKeysAndLines() As String) As Integer
+        Dim lobjAlert As New UserAlert(pstrAlertKey)
+        lobjAlert.Count = 1
+        lobjAlert.UserAlertDetails.Add(New UserAlertDetails With {.AlertID = "1", .PriceType = pstrPriceType, .Type = pstrType, .Value = plngValue})
+        Dim lobjThread As New UserAlertThread(lobjAlert)
+        Dim lintHits As Integer
+        AddHandler lobjThread.AlertHit, Sub(a, b, c, d, e, f, g, h, i, j, k, l) lintHits += 1
+        For i = 0 To pstrKeysAndLines.Length - 1 Step 2
+            lobjThread.CheckValues(pstrKeysAndLines(i), pstrKeysAndLines(i + 1))
+        Next
+        Return lintHits
+    End Function
+
     <Theory>
     <InlineData("1", 1055000L, "1001^5^3", "105.50", True)>
     <InlineData("1", 1050000L, "1001^5^3", "105.50", False)>
@@ -332,28 +349,13 @@ Public Class FastOrderNLTMulticastAlertTests
     <InlineData("3", 1060000L, "1001^5^3", "0.00", False)>
     <InlineData("2", 1000000L, "1002^5^3", "105.50", False)>
     Public Sub AlertComparesTheLastTradedPriceOfItsOwnScriptOnly(ByVal pstrType As String, ByVal plngValue As Long, ByVal pstrKey As String, ByVal pstrLTP As String, ByVal pblnHit As Boolean)
-        Dim lobjAlert As New UserAlert(pstrKey)
-        lobjAlert.Count = 1
-        lobjAlert.UserAlertDetails.Add(New UserAlertDetails With {.AlertID = "1", .PriceType = "1", .Type = pstrType, .Value = plngValue})
-        Dim lobjThread As New UserAlertThread(lobjAlert)
-        Dim lintHits As Integer
-        AddHandler lobjThread.AlertHit, Sub(a, b, c, d, e, f, g, h, i, j, k, l) lintHits += 1
-        lobjThread.CheckValues("1001^5^3", "60|t|5|3|1001|||1500|" & pstrLTP & "|")
-        Assert.Equal(If(pblnHit, 1, 0), lintHits)
+        Assert.Equal(If(pblnHit, 1, 0), AlertHits(pstrKey, "1", pstrType, plngValue, "1001^5^3", "60|t|5|3|1001|||1500|" & pstrLTP & "|"))
     End Sub
 
     ''' <summary>An absolute arbitrage alert on legs at 100.25 and 100.00 is hit by their 0.25 difference.</summary>
     <Fact>
     Public Sub ArbitrageAlertComparesTheLegsWithTheirDecimals()
-        Dim lobjAlert As New UserAlert("1001^5^3")
-        lobjAlert.Count = 1
-        lobjAlert.UserAlertDetails.Add(New UserAlertDetails With {.AlertID = "1", .PriceType = "10", .Type = "1", .Value = 2500L})
-        Dim lobjThread As New UserAlertThread(lobjAlert)
-        Dim lintHits As Integer
-        AddHandler lobjThread.AlertHit, Sub(a, b, c, d, e, f, g, h, i, j, k, l) lintHits += 1
-        lobjThread.CheckValues("1001^5^3", "60|t|5|3|1001|||1500|100.25|")
-        lobjThread.CheckValues("1002^5^3", "60|t|5|3|1002|||800|100.00|")
-        Assert.Equal(1, lintHits)
+        Assert.Equal(1, AlertHits("1001^5^3", "10", "1", 2500L, "1001^5^3", "60|t|5|3|1001|||1500|100.25|", "1002^5^3", "60|t|5|3|1002|||800|100.00|"))
     End Sub
 
     ''' <summary>
@@ -361,14 +363,7 @@ Public Class FastOrderNLTMulticastAlertTests
     ''' </summary>
     <Fact>
     Public Sub IndexChangePercentageAlertComparesThePercentToTwoDecimals()
-        Dim lobjAlert As New UserAlert("INDEX")
-        lobjAlert.Count = 1
-        lobjAlert.UserAlertDetails.Add(New UserAlertDetails With {.AlertID = "1", .PriceType = "14", .Type = "1", .Value = 44500L})
-        Dim lobjThread As New UserAlertThread(lobjAlert)
-        Dim lintHits As Integer
-        AddHandler lobjThread.AlertHit, Sub(a, b, c, d, e, f, g, h, i, j, k, l) lintHits += 1
-        lobjThread.CheckValues("INDEX", "69|INDEX|955.50|44.50|")
-        Assert.Equal(1, lintHits)
+        Assert.Equal(1, AlertHits("INDEX", "14", "1", 44500L, "INDEX", "69|INDEX|955.50|44.50|"))
     End Sub
 #End Region
 
